@@ -84,8 +84,7 @@ class DatabaseCommandMonitor
 
                                 Queue("102", DeviceID, "", "", "HIGH", "", "", "", "") '  Ok Break PC Comm
                                 ' Door number "2" with delay "7" gives "F01027".
-                                Queue("104", DeviceID, "F010" + doorNum.TrimEnd + delayStr.PadLeft(2, "0"c), "", "HIGH", "200", "", "", "")
-                                Queue("104", DeviceID, "", "SUCCESS", "HIGH", "207", "Access Granted by Operator: " + currentOperator, DoorName, "")
+                                Queue("104", DeviceID, "F010" + doorNum.TrimEnd + delayStr.PadLeft(2, "0"c), "SUCCESS", "HIGH", "203", "Access Granted by Operator: " + currentOperator, DoorName, "OK")
 
                             Case "8"
 
@@ -118,10 +117,8 @@ class DatabaseCommandMonitor
                                 doorNum = da.LookupDoorNumberByDoorID(strPTA)
                                 delayStr = da.LookupUnlockDelayForDoor(strPTA)
 
-                                Queue("102", DeviceID, "", "", "HIGH", "", "", "", "")  ' WARNING... GET ACK after this command ends with " "  <<<<<<<<<<<<<
-                                Queue("104", DeviceID, "F010" + doorNum.TrimEnd + delayStr.PadLeft(2, "0"c), "", "HIGH", "200", "", "", "")
-
-                                Queue("104", DeviceID, "", "SUCCESS", "HIGH", "207", "Access Granted by Operator: " + currentOperator, DoorName, "")
+                                Queue("102", DeviceID, "", "", "HIGH", "", "", "", "")
+                                Queue("104", DeviceID, "F010" + doorNum.TrimEnd + delayStr.PadLeft(2, "0"c), "SUCCESS", "HIGH", "203", "Access Granted by Operator: " + currentOperator, DoorName, "OK")
 
                             Case Else
                                 ' do nothing...

@@ -38,6 +38,7 @@ Public Class Main
             Me.EventLog.Source = "ObdeTro"
             Me.EventLog.WriteEntry("The ObdeTro could not reach the SQL Server Database.", EventLogEntryType.Error)
             Me.Stop()
+            Exit Sub
         End If
 
         Dim DatabaseChecker As New DatabaseChecker
@@ -56,6 +57,7 @@ Public Class Main
             Me.EventLog.Source = "ObdeTro"
             Me.EventLog.WriteEntry("The ObdeTro could not be started because the database version is incorrect.", EventLogEntryType.Error)
             Me.Stop()
+            Exit Sub
         End If
 
         p_DataAccess.ClearAllDeviceTimeReturns()
@@ -232,7 +234,7 @@ Public Class Main
 
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.ServiceName = "Service1"
+        Me.ServiceName = "ObdeTro"
     End Sub
 
     Private components As System.ComponentModel.IContainer

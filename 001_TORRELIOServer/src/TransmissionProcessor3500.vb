@@ -229,9 +229,7 @@ Class TransmissionProcessor3500
                 Access.Log("First person in feature disabled.", "SUCCESS", 0, "", "", "", "", "", "", "", Access.LookupDoorNameByDoorID(doorID), "", Access.LookupDoorNameByDoorID(doorID), "", "", "")
         End Select
         Try
-            ' TimeSpan.Milliseconds is only the millisecond component, so an elapsed time of 1,250
-            ' ms is recorded as "250 ms.".
-            Access.SetDeviceReturnTime(deviceID, (DateTime.Now.Subtract(startTime)).Milliseconds.ToString & " ms.")
+            Access.SetDeviceReturnTime(deviceID, CInt(DateTime.Now.Subtract(startTime).TotalMilliseconds).ToString & " ms.")
         Catch
         End Try
     End Sub

@@ -340,7 +340,7 @@ Public Class TransmissionProcessorJ
                             remote.Log(Date.Now, "Cannot grant access to valid ID, door is in lock-down mode.", "Success", 437, ipAddress, devicePort.ToString, "", "", "0", "", "", Location, "", "", "", "", "")
                         Else
                             If PassageMode = True Then
-                                remote.Log(Date.Now, "Cannot grant access, door is already in passage mode.", "Success", 438, ipAddress, devicePort.ToString,,, "", "0",, Location)
+                                remote.Log(Date.Now, "Cannot grant access, door is already in passage mode.", "Success", 438, ipAddress, devicePort.ToString,,, "0", "",, Location)
                             Else
                                 If UnlockScheduleActive = True Then
                                     'grant access cannot be completed because unlock schedule is active
@@ -722,7 +722,8 @@ Public Class TransmissionProcessorJ
                     Next
                 End If
                 If checkReswipeHistory.Tables(0).Rows.Count > 0 Then
-                    For y As Integer = 0 To checkReswipeHistory.Tables(0).Rows.Count
+                    For y As Integer = 0 To checkReswipeHistory.Tables(0).Rows.Count - 1
+                        If checkReswipeHistory.Tables(0).Rows(y).RowState = DataRowState.Deleted Then Continue For
                         Dim historydoorID As String = Convert.ToString(checkReswipeHistory.Tables(0).Rows(y).Item("DoorID")).Trim
                         Dim swipecheck As String = access.GetDoorReswipeInterval(doorID)
                         If String.IsNullOrEmpty(swipecheck) = False Then

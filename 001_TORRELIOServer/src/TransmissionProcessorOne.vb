@@ -506,7 +506,7 @@ Friend Class TransmissionProcessorOne
 			Catch
 				OKToTerminate = True
 			Finally
-				Remote.SetDeviceReturnTime(deviceID, (DateTime.Now.Subtract(TimeCommand).Milliseconds.ToString) & " ms.")
+				Remote.SetDeviceReturnTime(deviceID, CInt(DateTime.Now.Subtract(TimeCommand).TotalMilliseconds).ToString & " ms.")
 			End Try
 		Else    ' If no network encryption password, handle backwards compatibility and do the things "normally"....
 			Try
@@ -531,7 +531,7 @@ Friend Class TransmissionProcessorOne
 			Catch
 				OKToTerminate = True
 			Finally
-				Remote.SetDeviceReturnTime(deviceID, (DateTime.Now.Subtract(TimeCommand).Milliseconds.ToString) & " ms.")
+				Remote.SetDeviceReturnTime(deviceID, CInt(DateTime.Now.Subtract(TimeCommand).TotalMilliseconds).ToString & " ms.")
 			End Try
 		End If
 		Return ResponseString.ToString
@@ -1126,6 +1126,7 @@ Friend Class TransmissionProcessorOne
 
 
 			Dim RecordIndex As Integer
+			usLocked = False
 
 
 			' create the schedules n1, n2, n3, n4
@@ -1179,12 +1180,13 @@ Friend Class TransmissionProcessorOne
 				HPschedulenumber = 999 'start with two reserved
 				ScheduleTable = scd.Tables("Schedules")
 				Dim ScheduleLength As Integer = scd.Tables("Schedules").Rows.Count
-				For i = 0 To ScheduleLength
+				For i = 0 To ScheduleLength - 1
 					If scd.Tables("Schedules").Rows(i)("ScheduleID").ToString.TrimEnd = SearchScheduleID Then
 						usScheduleIdx = i
 						Exit For
 					End If
 				Next
+				If i = ScheduleLength Then Continue For
 
 				HPscheduleText = HPschedulenumber.ToString.PadLeft(3, "0"c)
 
@@ -1694,6 +1696,7 @@ Friend Class TransmissionProcessorOne
 		cardListTable.Locale = System.Globalization.CultureInfo.InvariantCulture
 
 		For Address As Integer = 0 To Controllers
+			DoorID = ""
 			For RecordIndex = 0 To DoorsTable.Rows.Count - 1
 				Dim currentDoorNumber As String = Convert.ToString(DoorsTable.Rows(RecordIndex)("DoorNumber")).Trim
 				If (Convert.ToString(DoorsTable.Rows(RecordIndex)("DeviceID")).Trim = deviceID.Trim) And (currentDoorNumber = Address.ToString.Trim) Then

@@ -475,13 +475,13 @@ namespace DalvaNix
                 string loopExpr = this.DeviceTypeNumber ?? "";
                 if (loopExpr == "8")
                 {
-                    _ = serverAccess.Log2(DateTime.Now, "Device Added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
+                    serverAccess.Log2(DateTime.Now, "Device Added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
                     _ = serverComm.SendCommandToServer("102", deviceID, "", "", "LOW");
                 }
                 else if (loopExpr == "100")
                 {
 
-                    _ = serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), Global.AdminID);
+                    serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
                     _ = serverComm.SendCommandToServer("102", deviceID, "", "", "HIGH");
                     // Only types 100, 150 and 160 can flag the client for a full synchronization.
                     // Type 110 does not.
@@ -491,13 +491,13 @@ namespace DalvaNix
                 else if (loopExpr == "110")
                 {
 
-                    _ = serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), Global.AdminID);
+                    serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
                     _ = serverComm.SendCommandToServer("102", deviceID, "", "", "HIGH");
                 }
                 else if (loopExpr == "150")
                 {
 
-                    _ = serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), Global.AdminID);
+                    serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
                     _ = serverComm.SendCommandToServer("102", deviceID, "", "", "HIGH");
                     if (Global.SyncableDevicesPresent())
                         _ = serverAccess.SetClientStatus("System requires full synchronization.");
@@ -505,7 +505,7 @@ namespace DalvaNix
                 else if (loopExpr == "160")
                 {
 
-                    _ = serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), Global.AdminID);
+                    serverAccess.Log("Device added: " + DeviceType.Text.TrimEnd() + " ", "MESSAGE", 7, "", "", "", "", "", "", "", serverAccess.LookupIPByDeviceID(deviceID), "", "", "", "", Global.AdminID);
                     _ = serverComm.SendCommandToServer("102", deviceID, "", "", "HIGH");
                     if (Global.SyncableDevicesPresent())
                         _ = serverAccess.SetClientStatus("System requires full synchronization.");

@@ -242,7 +242,7 @@ namespace DalvaNix
             DateTime StartDateTime = new DateTime(DateTimePicker1.Value.Year, DateTimePicker1.Value.Month, DateTimePicker1.Value.Day, Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(StartTime.Text.Substring(0,2)), Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(StartTime.Text.Substring(2,2)),0);
             DateTime EndDateTime = new DateTime(DateTimePicker2.Value.Year, DateTimePicker2.Value.Month, DateTimePicker2.Value.Day, Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(EndTime.Text.Substring(0, 2)), Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(EndTime.Text.Substring(2, 2)),0);
             ImportFunctions.AddEventHolidayToDatabase(HolidayName.Text, StartDateTime, EndDateTime);
-            ImportFunctions.Log("Event holiday added: " + HolidayName.Text.TrimEnd() + ", " + StartDateTime.ToShortDateString() + " " + StartDateTime.ToShortTimeString() + " - " + EndDateTime.ToShortDateString() + " " + EndDateTime.ToShortTimeString(),"MESSAGE",9,"","","","","","","","","","","","","", Global.AdminID);
+            ImportFunctions.Log("Event holiday added: " + HolidayName.Text.TrimEnd() + ", " + StartDateTime.ToShortDateString() + " " + StartDateTime.ToShortTimeString() + " - " + EndDateTime.ToShortDateString() + " " + EndDateTime.ToShortTimeString(),"MESSAGE",9,"","","","","","","","","","","","", Global.AdminID);
             ButtonPressed = "OK";
             Close();
         }

@@ -492,7 +492,7 @@ public class AddRecurringHoliday : Form
         string text4 = dateTime2.ToShortTimeString();
         // The log uses the month names and the formatted times rather than the stored numbers and
         // HHMM strings.
-        serverDataAccess.Log("Recurring Holiday Added: " + HolidayName.Text.TrimEnd() + ", " + MonthCombo.Text.TrimEnd() + " " + DateCombo.Text.TrimEnd() + ", " + text3.TrimEnd() + " - " + EndMonthCombo.Text.TrimEnd() + " " + EndDateCombo.Text.TrimEnd() + ", " + text4.TrimEnd(), "MESSAGE", 9, "", "", "", "", "", "", "", "", "", "", "", "", "", Global.AdminID);
+        serverDataAccess.Log("Recurring Holiday Added: " + HolidayName.Text.TrimEnd() + ", " + MonthCombo.Text.TrimEnd() + " " + DateCombo.Text.TrimEnd() + ", " + text3.TrimEnd() + " - " + EndMonthCombo.Text.TrimEnd() + " " + EndDateCombo.Text.TrimEnd() + ", " + text4.TrimEnd(), "MESSAGE", 9, "", "", "", "", "", "", "", "", "", "", "", "", Global.AdminID);
         // The caller reads ButtonPressed: "OK" after a save, "CANCEL" from Cancel. With the
         // control box off, these buttons are the only ways out offered to the user.
         ButtonPressed = "OK";

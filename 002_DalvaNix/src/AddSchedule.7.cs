@@ -883,7 +883,7 @@ namespace DalvaNix
                 // The log entry is written only after the save reports success, so a failed save
                 // leaves no "Schedule added" record. The schedule name is trimmed the same way as
                 // in the save call, so the two match.
-                _ = serverDataAccess.Log("Schedule added: " + ScheduleName.Text.TrimEnd(), "MESSAGE", 15, "", "", "", "", "", "", "", "", "", "", "", "", global::DalvaNix.Global.AdminID);
+                serverDataAccess.Log("Schedule added: " + ScheduleName.Text.TrimEnd(), "MESSAGE", 15, "", "", "", "", "", "", "", "", "", "", "", "", global::DalvaNix.Global.AdminID);
             }
             else
             {

@@ -11,6 +11,7 @@ using System.IO;
 using System.Linq;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
+using Cryptography = TORRELIOServer.Cryptography;
 
 namespace DalvaNix
 {
@@ -2812,7 +2813,7 @@ namespace DalvaNix
             Data14Text.DataBindings.Clear();
             Data14Text.MaxLength = 40;
             NotesText.DataBindings.Clear();
-            Data1Text.MaxLength = 6000;
+            NotesText.MaxLength = 6000;
             AdminCheck.DataBindings.Clear();
             AdminLogin.DataBindings.Clear();
             AdminLogin.MaxLength = 20;

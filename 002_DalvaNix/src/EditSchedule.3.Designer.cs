@@ -9,7 +9,6 @@ namespace DalvaNix
 {
     partial class EditSchedule
     {
-        internal System.Windows.Forms.CheckBox Hol8 { get; set; }
 
         private void Hol8_CheckedChanged(object sender, System.EventArgs e)
         {

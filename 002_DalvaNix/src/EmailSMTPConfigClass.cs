@@ -453,12 +453,12 @@ public class EmailSMTPConfigClass : Form
             {
                 ServDat.SaveSMTPServerInformation(ServerName.Text.Trim(), true, Username.Text.Trim(), Password.Text.Trim(), Port.Text.Trim(), Conversions.ToBoolean(EnableSSL.CheckState), EmailFrom.Text.Trim());
             }
-            // The recipient dialog reports its outcome through ButtonClicked as "OK" or "CANCEL".
+            // The recipient dialog reports its outcome through ButtonClicked as "OK" or "Cancel".
             EmailTestSendTo EmailSendTo = new();
             EmailSendTo.ShowDialog();
             string SendReturn;
             SendReturn = "";
-            if (EmailSendTo.ButtonClicked == "CANCEL")
+            if (EmailSendTo.ButtonClicked == "Cancel")
             {
                 return;
             }

@@ -11,7 +11,7 @@ namespace DalvaNix
         public static bool ClientTimeoutEnabled = false;
 
         // Auto timeout for Clients and Admins
-        public static int InactivityTimer = 0;
+        public static double InactivityTimer = 0;
 
         // Logged in?
         public static bool LoginValid = false;

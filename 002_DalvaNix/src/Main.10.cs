@@ -20,15 +20,9 @@ namespace DalvaNix
 	{
 		#region  Windows Controls 
 
-		internal System.Windows.Forms.MenuItem Enabled1 { get; set; }
 
-		internal System.Windows.Forms.MenuItem Enabled3 { get; set; }
 
-		internal System.Windows.Forms.MenuItem Enabled2 { get; set; }
-		internal System.Windows.Forms.StatusBar StatusBar1 { get; set; }
-		internal System.Windows.Forms.ToolBar MainToolBar { get; set; }
 
-		internal System.Windows.Forms.TextBox StatusCaption { get; set; }
 		/// <summary>
 		/// Every device row gets command 133 first. Command 103 follows only when that reply,
 		/// trimmed and upper-cased, is "TRUE", so any other or empty reply leaves the device alone.
@@ -51,22 +45,6 @@ namespace DalvaNix
 
 		#region  Global Data and objects 
 
-		private string TreeTag;
-		private int StatusViewMode = 0;
-		private string SelectedDoorID;
-		private MenuItem MenuItem30;
-		private MenuItem _MenuItem148;
-		private MenuItem _MenuItem175;
-		private DataGridView StatusView;
-		private ListView ActivityView;
-		private ColumnHeader UserName;
-		private StatusBarPanel StatusBarOperator;
-		private StatusBarPanel StatusBarTime;
-		private StatusBarPanel StatusBarDate;
-		private StatusBarPanel StatusBarInfo;
-		private string SelectedDeviceID;
-		private int CurrentStatusViewMode;
-		private readonly ServerCommunications s;
 		#endregion
 
 		#region  Device Panels and other link updates 
@@ -297,8 +275,6 @@ namespace DalvaNix
 		private void MenuItem203_Click(object sender, EventArgs e)
 		{
 			ReportForm_AwCards ReportForm = new ReportForm_AwCards();
-			// There is no case "0" here, so for that device type this handler sends nothing. The
-			// disable handler above does send for it.
 			ReportForm.ShowDialog();
 		}
 		#endregion
@@ -562,6 +538,13 @@ namespace DalvaNix
 			string t = DataAccess.LookupDeviceTypeByDeviceID(DeviceID);
 			switch (t ?? "")
 			{
+				case "0": //aph4
+					{
+						string DoorName = DataAccess.LookupDoorNameByDoorID(ThisDoorID);
+                        s.SendCommandToServer("102", DeviceID, "", "", "HIGH");
+                        s.SendCommandToServer("104", DeviceID, "FP1", "SUCCESS", "HIGH", "203", "First person in feature enabled.", DoorName, "A");
+						break;
+					}
 				case "8": //aph1200 or 1600
 					{
 						string DoorName = DataAccess.LookupDoorNameByDoorID(ThisDoorID);
@@ -907,10 +890,8 @@ namespace DalvaNix
                     newviewitem.DefaultCellStyle.ForeColor = Color.Gray;
 				}
 
-				// This test runs last and overrides the two above. A row ends green only when the
-				// door is Closed and Locked, and red in every other case, including the gray and
-				// closed-but-blank rows.
-				if (!(DPosition == "Closed" && DLock == "Locked"))
+				// An open door, or a closed one that is unlocked, shows red.
+				if (DPosition == "Open" | (DPosition == "Closed" & DLock == "Unlocked"))
 				{
                     newviewitem.DefaultCellStyle.ForeColor = Color.Red;
 				}

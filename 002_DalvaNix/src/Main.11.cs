@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
-using cDatabaseLinq;
 using System.Data;
 
 namespace DalvaNix
@@ -11,38 +10,14 @@ namespace DalvaNix
     {
         #region Other Variable Definition
 
-        private string TreeTag;
-        private string AccessLevelLastChange;
-        private string CardholdersLastChange;
-        private string HardwareLastChange;
-        private string EventHolidaysLastChange;
-        private string SchedulesLastChange;
-        private string RecurringHolidaysLastChange;
         
-        private DataGridView StatusView;
-        private string SelectedDeviceID;
 
-        public static string[] IPList;
-        private string PreviousAccessLevelLastChange;
-        private string PreviousCardholdersLastChange;
-        private string PreviousHardwareLastChange;
-        private string PreviousEventHolidaysLastChange;
-        private string PreviousSchedulesLastChange;
-        private string PreviousRecurringHolidaysLastChange;
-        private DateTime LastActivityCheckTime;
-        private readonly ServerCommunications s;
  
-        internal MenuItem Enabled4 { get; set; }
 
-        internal MenuItem Enabled1 { get; set; }
 
-        internal MenuItem Enabled3 { get; set; }
 
-        internal MenuItem Enabled2 { get; set; }
 
-        internal MenuItem MenuItem294 { get; set; }
 
-        internal MenuItem MenuItem306 { get; set; }
 
         #endregion
 
@@ -384,9 +359,9 @@ namespace DalvaNix
             //check if sever knows this device is connected to prevent potential hang on send
             var result = s.SendCommandToServer("133", DeviceID, "", "", "", "", "", "", "");
 
-            // Only an exact, case-sensitive "FALSE" blocks the sync. Any other reply lets command
-            // 106 go through.
-            if (result.ToString() == "FALSE")
+            // Only a "FALSE" reply, trimmed and upper-cased, blocks the sync. Any other reply lets
+            // command 106 go through.
+            if (result.ToString().Trim().ToUpper() == "FALSE")
             {
                 Interaction.MsgBox("This device is not connected.  Syncronization can only occur on connected devices.  Reconnect to the device manually before Sync.", MsgBoxStyle.Information, "Some Devices are Disconnected");
             }
@@ -513,7 +488,7 @@ namespace DalvaNix
             var fileDialog = new OpenFileDialog
             {
                 Title = "Specify Name of CSV File",
-                DefaultExt = ".xlsx",
+                DefaultExt = ".csv",
                 Filter = "Comma Separated Values File (*.csv)|*.csv",
                 ValidateNames = true,
                 AddExtension = true,
@@ -606,7 +581,7 @@ namespace DalvaNix
                             // kept, so it can end up longer than count + 1. Callers must use the
                             // returned count, not IPList.Length.
                             Array.Resize(ref IPList, ListMaxSize + 1 + 1);
-                            ip = ip + ad;
+                            ip = ad;
 
                             // Linear duplicate check against the entries kept so far, so an
                             // address reported by two adapters is listed once.
@@ -639,6 +614,10 @@ namespace DalvaNix
             catch(System.Management.ManagementException)
             {
                 // do nothing
+            }
+            catch(NotImplementedException)
+            {
+                // Where there is no WMI (Mono), no address is listed.
             }
             return 0;
         }

@@ -4,8 +4,6 @@ using System.Windows.Forms;
 using System.Threading;
 using System.Management;
 using Microsoft.Reporting.WinForms;
-using DalvaNix.TORRELIOService;
-using DalvaNix.Resources;
 using System.Data.SqlClient;
 using System.Runtime.CompilerServices;
 using System.Dynamic;

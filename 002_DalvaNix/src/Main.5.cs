@@ -358,7 +358,7 @@ public partial class Main : Form
         this._MenuItem279 = new MenuItem();
         this.MenuItem280 = new MenuItem();
         this._MenuItem281 = new MenuItem();
-        this._StatusPopupMelvezaOne = new ContextMenu();
+        this._StatusPopupHighpowerOne = new ContextMenu();
         this._MenuItem171 = new MenuItem();
         this.MenuItem283 = new MenuItem();
         this._MenuItem284 = new MenuItem();
@@ -373,7 +373,7 @@ public partial class Main : Form
         this._MenuItem296 = new MenuItem();
         this.MenuItem297 = new MenuItem();
         this._MenuItem298 = new MenuItem();
-        this._DeviceMenuMelvezaOne = new ContextMenu();
+        this._DeviceMenuHighpowerOne = new ContextMenu();
         this._MenuItem288 = new MenuItem();
         this.MenuItem289 = new MenuItem();
         this._MenuItem290 = new MenuItem();
@@ -686,7 +686,7 @@ public partial class Main : Form
         this.CSV_Data_Import.Click += new EventHandler(this.CSV_Data_Import_Click);
         this.menuItem3.Index = 3;
         this.menuItem3.Text = "MelvezaOne Import";
-        this.menuItem3.Click += new EventHandler(this.ToolBarMelvezaOneBackupClick);
+        this.menuItem3.Click += new EventHandler(this.ToolBarHighpowerOneBackupClick);
         this._MenuItemReports.Index = 7;
         this._MenuItemReports.MenuItems.AddRange(new MenuItem[] { this.MenuItem32, this.MenuItem12 });
         this._MenuItemReports.Text = "Reports";
@@ -1499,8 +1499,8 @@ public partial class Main : Form
         this._MenuItem281.Index = 5;
         this._MenuItem281.Text = "Grant Access";
         this._MenuItem281.Click += new EventHandler(this.MenuItem281_Click);
-        this._StatusPopupMelvezaOne.MenuItems.AddRange(new MenuItem[] { this._MenuItem171, this.MenuItem283, this._MenuItem284, this._MenuItem285, this.MenuItem286, this._MenuItem287, this.MenuItem301, this._MenuItem300, this.MenuItem293, this._MenuItem294, this.MenuItem295, this._MenuItem296, this.MenuItem297, this._MenuItem298 });
-        this._StatusPopupMelvezaOne.Popup += new EventHandler(this.StatusPopupMelvezaOne_Popup);
+        this._StatusPopupHighpowerOne.MenuItems.AddRange(new MenuItem[] { this._MenuItem171, this.MenuItem283, this._MenuItem284, this._MenuItem285, this.MenuItem286, this._MenuItem287, this.MenuItem301, this._MenuItem300, this.MenuItem293, this._MenuItem294, this.MenuItem295, this._MenuItem296, this.MenuItem297, this._MenuItem298 });
+        this._StatusPopupHighpowerOne.Popup += new EventHandler(this.StatusPopupHighpowerOne_Popup);
         this._MenuItem171.Index = 0;
         this._MenuItem171.Text = "Get Version";
         this._MenuItem171.Click += new EventHandler(this.MenuItem171_Click);
@@ -1537,8 +1537,8 @@ public partial class Main : Form
         this._MenuItem298.Index = 13;
         this._MenuItem298.Text = "Properties";
         this._MenuItem298.Click += new EventHandler(this.MenuItem298_Click);
-        this._DeviceMenuMelvezaOne.MenuItems.AddRange(new MenuItem[] { this._MenuItem288, this.MenuItem289, this._MenuItem290, this._MenuItem291, this.MenuItem292, this.MenuItem312, this.MenuItem313, this.MenuItem314, this._MenuItem299, this.MenuItem303, this._MenuItem302, this.MenuItem305, this._MenuItem306, this.MenuItem307, this._MenuItem308, this.MenuItem309, this._MenuItem310, this.MenuItem311 });
-        this._DeviceMenuMelvezaOne.Popup += new EventHandler(this.DeviceMenu9000_Popup);
+        this._DeviceMenuHighpowerOne.MenuItems.AddRange(new MenuItem[] { this._MenuItem288, this.MenuItem289, this._MenuItem290, this._MenuItem291, this.MenuItem292, this.MenuItem312, this.MenuItem313, this.MenuItem314, this._MenuItem299, this.MenuItem303, this._MenuItem302, this.MenuItem305, this._MenuItem306, this.MenuItem307, this._MenuItem308, this.MenuItem309, this._MenuItem310, this.MenuItem311 });
+        this._DeviceMenuHighpowerOne.Popup += new EventHandler(this.DeviceMenu9000_Popup);
         this._MenuItem288.Index = 0;
         this._MenuItem288.Text = "Get Version";
         this._MenuItem288.Click += new EventHandler(this.MenuItem288_Click);
@@ -1583,7 +1583,7 @@ public partial class Main : Form
         this.MenuItem309.Text = "-";
         this._MenuItem310.Index = 0x10;
         this._MenuItem310.Text = "Properties";
-        this._MenuItem310.Click += new EventHandler(this.DevicePropertiesMelvezaOne_Click);
+        this._MenuItem310.Click += new EventHandler(this.DevicePropertiesHighpowerOne_Click);
         this.MenuItem311.Index = 0x11;
         this.MenuItem311.Text = "-";
         this.MenuItem311.Visible = false;

@@ -21,6 +21,7 @@ namespace DalvaNix
             if (!Global.LoginValid)
             {
                 Application.Exit();
+                return;
             }
 
             // Check to see if Card Orders are enabled
@@ -219,8 +220,11 @@ namespace DalvaNix
         }
         private void Main_FormClosing(object sender, System.Windows.Forms.FormClosingEventArgs e)
         {
-            // The operator is logged out before the timers stop, while the form is still closing.
-            LogOut();
+            // A logged-in operator is logged out before the timers stop, while the form is still closing.
+            if (OperatorLoggedIn == true)
+            {
+                LogOut();
+            }
 
             // Disable all timers
             TimeDisplayUpdate.Enabled = false;

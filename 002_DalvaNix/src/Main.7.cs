@@ -4,11 +4,9 @@ using System.Drawing;
 using System.Management;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using DalvaNix.BusinessLogic;
 using DalvaNix.My;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
-using ReportViewerForm;
 
 namespace DalvaNix;
 
@@ -65,6 +63,87 @@ public partial class Main : Form
 				holidayNode.Nodes.Add(endText);
 				holidayNode.Nodes[1].ImageIndex = 23;
 				holidayNode.Nodes[1].SelectedImageIndex = 23;
+			}
+		}
+	}
+
+	private void PopulateRecurringHolidaysTree()
+	{
+		ServerDataAccess serverDataAccess = new ServerDataAccess();
+		DataSet holidaysDataset = serverDataAccess.RetrieveCustomDataset("SELECT * FROM RecurringHolidays;", "RecurringHolidays");
+		PopulateRecurringHolidaysTreeHandler(holidaysDataset);
+	}
+
+	private void PopulateEventHolidaysTree()
+	{
+		ServerDataAccess serverDataAccess = new ServerDataAccess();
+		DataSet holidaysDataset = serverDataAccess.RetrieveCustomDataset("SELECT * FROM EventHolidays;", "EventHolidays");
+		PopulateEventHolidaysTreeHandler(holidaysDataset);
+	}
+
+	private void PopulateEventHolidaysTreeHandler(DataSet HolidaysDataset)
+	{
+		if (ItemTree.InvokeRequired)
+		{
+			PopulateEventHolidaysCallback populateEventHolidaysCallback = PopulateEventHolidaysTreeHandler;
+			try
+			{
+				Invoke(populateEventHolidaysCallback, new object[1] { HolidaysDataset });
+			}
+			catch (ObjectDisposedException)
+			{
+			}
+		}
+		else
+		{
+			TreeNode holidaysRoot = ItemTree.Nodes[3];
+			holidaysRoot.Nodes.Clear();
+			int lastRow = HolidaysDataset.Tables["EventHolidays"].Rows.Count - 1;
+			for (int i = 0; i <= lastRow; i++)
+			{
+				string holidayName = Strings.RTrim(Convert.ToString(HolidaysDataset.Tables["EventHolidays"].Rows[i]["Name"]));
+				string holidayID = Strings.RTrim(Convert.ToString(HolidaysDataset.Tables["EventHolidays"].Rows[i]["HolidayID"]));
+				TreeNode holidayNode = new TreeNode(holidayName);
+				holidaysRoot.Nodes.Add(holidayNode);
+				holidaysRoot.Nodes[i].ImageIndex = 21;
+				holidaysRoot.Nodes[i].SelectedImageIndex = 21;
+				holidaysRoot.Nodes[i].Tag = "EventHoliday/" + holidayID;
+				holidayNode.Nodes.Add(Convert.ToString(HolidaysDataset.Tables["EventHolidays"].Rows[i]["StartDate"]));
+				holidayNode.Nodes[0].ImageIndex = 22;
+				holidayNode.Nodes[0].SelectedImageIndex = 22;
+				holidayNode.Nodes.Add(Convert.ToString(HolidaysDataset.Tables["EventHolidays"].Rows[i]["EndDate"]));
+				holidayNode.Nodes[1].ImageIndex = 23;
+				holidayNode.Nodes[1].SelectedImageIndex = 23;
+			}
+		}
+	}
+
+	private void PopulateSchedulesTreeHandler(DataSet SchedulesDataset)
+	{
+		if (ItemTree.InvokeRequired)
+		{
+			PopulateSchedulesTreeCallback populateSchedulesTreeCallback = PopulateSchedulesTreeHandler;
+			try
+			{
+				Invoke(populateSchedulesTreeCallback, new object[1] { SchedulesDataset });
+			}
+			catch (ObjectDisposedException)
+			{
+			}
+		}
+		else
+		{
+			TreeNode schedulesRoot = ItemTree.Nodes[5];
+			schedulesRoot.Nodes.Clear();
+			int lastRow = SchedulesDataset.Tables["Schedules"].Rows.Count - 1;
+			for (int i = 0; i <= lastRow; i++)
+			{
+				string scheduleName = Strings.RTrim(Convert.ToString(SchedulesDataset.Tables["Schedules"].Rows[i]["ScheduleName"]));
+				string scheduleID = Strings.RTrim(Convert.ToString(SchedulesDataset.Tables["Schedules"].Rows[i]["ScheduleID"]));
+				schedulesRoot.Nodes.Add(new TreeNode(scheduleName));
+				schedulesRoot.Nodes[i].ImageIndex = 20;
+				schedulesRoot.Nodes[i].SelectedImageIndex = 20;
+				schedulesRoot.Nodes[i].Tag = "Schedule/" + scheduleID;
 			}
 		}
 	}
@@ -381,8 +460,8 @@ public partial class Main : Form
 			if (MessageBox.Show("Are you sure you want to delete " + TreeText.TrimEnd() + " ?", "Verify Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) == DialogResult.Yes)
 			{
 				serverDataAccess.DeleteAdminByID(adminID, TreeText, Global.AdminID);
+				s.SendCommandToServer("138", "", "", "", "HIGH", "", "", "", "");
 			}
-			s.SendCommandToServer("138", "", "", "", "HIGH", "", "", "", "");
 		}
 		else
 		{
@@ -479,7 +558,7 @@ public partial class Main : Form
 	private void LogOut()
 	{
 		ServerDataAccess serverDataAccess = new ServerDataAccess();
-		serverDataAccess.Log("Client logged out.", "MESSAGE", 2000.0, "", "", "", Environment.MachineName, "", "", Global.AdminName, "", Global.AdminName, Environment.MachineName, "", "", Global.AdminID);
+		serverDataAccess.Log("Client logged out.", "MESSAGE", 2000, "", "", "", Environment.MachineName, "", "", Global.AdminName, "", Global.AdminName, Environment.MachineName, "", "", Global.AdminID);
 		MainToolBar.Buttons[15].Text = "Log In";
 		OperatorLoggedIn = false;
 		LockControls();
@@ -703,7 +782,7 @@ public partial class Main : Form
 		// 13 is the length of "EventHoliday/".
 		string holidayid = TreeTag.Trim().Substring(13);
 		serverDataAccess.DeleteEventHoliday(holidayid);
-		serverDataAccess.Log("Event Holiday Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 10.0, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
+		serverDataAccess.Log("Event Holiday Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 10, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
 		if (Global.SyncableDevicesPresent())
 		{
 			serverDataAccess.SetClientStatus("System requires full synchronization.");
@@ -717,7 +796,7 @@ public partial class Main : Form
 		string holidayid = TreeTag.Trim().Substring(17);
 		ServerDataAccess serverDataAccess = new ServerDataAccess();
 		serverDataAccess.DeleteRecurringHoliday(holidayid);
-		serverDataAccess.Log("Recurring Holiday Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 13.0, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
+		serverDataAccess.Log("Recurring Holiday Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 13, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
 		if (Global.SyncableDevicesPresent())
 		{
 			serverDataAccess.SetClientStatus("System requires full synchronization.");
@@ -731,7 +810,7 @@ public partial class Main : Form
 		string scheduleid = TreeTag.Trim().Substring(9);
 		ServerDataAccess serverDataAccess = new ServerDataAccess();
 		serverDataAccess.DeleteSchedule(scheduleid);
-		serverDataAccess.Log("Schedule Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 16.0, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
+		serverDataAccess.Log("Schedule Deleted: " + Strings.RTrim(TreeText), "MESSAGE", 16, "", "", "", "", "", "", "", "", Global.AdminName, "", "", "", Global.AdminID);
 		PopulateSchedulesTree();
 		if (Global.SyncableDevicesPresent())
 		{

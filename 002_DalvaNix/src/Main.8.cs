@@ -549,9 +549,8 @@ namespace DalvaNix
         {
             try
             {
-                // The relative path resolves against the process's current directory, so the file
-                // is found only if that directory holds it.
-                System.Diagnostics.Process.Start(@"TORRELIOHelp.htm");
+                // The file is opened from the program's folder, as the toolbar Help does.
+                System.Diagnostics.Process.Start(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm"));
             }
             catch (Win32Exception)
             {
@@ -845,7 +844,7 @@ namespace DalvaNix
             // The version and machine name are appended to the fixed title in that order, each
             // after " - ".
             this.Text = this.Text + " - Version " + Application.ProductVersion.TrimEnd();
-            this.Text = this.Text + " - " + this.BuildClientIPAddressString() + " - " +
+            this.Text = this.Text + " - " + BuildClientIPAddressString() + " - " +
                         Environment.MachineName.ToString();
         }
 

@@ -4,7 +4,6 @@ using System.Drawing;
 using System.Management;
 using System.Windows.Forms;
 using DalvaNix.My;
-using DalvaNix.My.Resources;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.Win32;
@@ -241,7 +240,7 @@ namespace DalvaNix
             if (SelectedReaderType == 0 & SelectedReaderConnection != "FAIL")
             {
                 s.SendCommandToServer("102", SelectedDeviceID, "", "", "HIGH");
-                s.SendCommandToServer("104", SelectedDeviceID, "V", "POST", "HIGH", "201");
+                s.SendCommandToServer("104", SelectedDeviceID, "F000", "POST", "HIGH", "201");
             }
 
         }
@@ -251,9 +250,9 @@ namespace DalvaNix
             // Sync Device Context Call
 
             var DeviceID = TreeTag.Substring(7).TrimEnd();
-            // This reply is compared as sent, with no trimming or upper-casing. Only an exact
-            // "FALSE" blocks the sync; any other reply, including "", lets 106 go out.
-            if (Operators.CompareString(Conversions.ToString(s.SendCommandToServer("133", DeviceID)), "FALSE", false) == 0)
+            // Only a "FALSE" reply, trimmed and upper-cased, blocks the sync; any other reply,
+            // including "", lets 106 go out.
+            if (Operators.CompareString(Conversions.ToString(s.SendCommandToServer("133", DeviceID)).Trim().ToUpper(), "FALSE", false) == 0)
             {
                 Interaction.MsgBox("This device is not connected.  Syncronization can only occur on connected devices.  Reconnect to the device manually before Sync.", MsgBoxStyle.Information, "Some Devices are Disconnected");
                 return;

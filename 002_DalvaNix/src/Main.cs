@@ -707,32 +707,15 @@ namespace DalvaNix
         private MenuItem _MenuItem126;
         private MenuItem _MenuItem127;
         private ContextMenu AccessLevelMatrixMenu;
-        private ContextMenu _StatusPopupSyncronous;
-        private MenuItem _MenuItem135;
-        private MenuItem _MenuItem137;
-        private MenuItem _MenuItem138;
-        private MenuItem _MenuItem144;
-        private MenuItem _MenuItem145;
         private MenuItem MenuItem146;
-        private MenuItem _MenuItem147;
-        private MenuItem _MenuItem150;
-        private MenuItem _MenuItem151;
-        private MenuItem _MenuItem153;
-        private MenuItem _MenuItem155;
-        private MenuItem _MenuItem156;
-        private MenuItem _MenuItem164;
-        private MenuItem _MenuItem160;
-        private MenuItem _MenuItem161;
         private MenuItem MenuItem162;
         private MenuItem MenuItem168;
         private MenuItem MenuItem169;
-        private MenuItem _MenuItem172;
         private MenuItem MenuItem120;
         private MenuItem ForcedDoorModes;
         private MenuItem UnlockScheduleModes;
         private MenuItem DoorSeparator;
         private ToolBarButton GetHistory;
-        private MenuItem _MenuItem1;
         #endregion
     }
 }

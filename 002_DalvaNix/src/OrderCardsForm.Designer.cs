@@ -481,13 +481,13 @@ namespace DalvaNix
         {
             var urlstring = new StringBuilder();
 
-            urlstring.AppendLine("Starting ID:%20" + Uri.EscapeDataString(StartingCardID.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Quantity:%20" + Uri.EscapeDataString(CardQuantity.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Organization:%20" + Uri.EscapeDataString(Organization.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Name:%20" + Uri.EscapeDataString(ContactName.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Phone:%20" + Uri.EscapeDataString(Phone.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Email:%20" + Uri.EscapeDataString(Email.Text.Trim()) + "%0D%0A");
-            urlstring.AppendLine("Notes:%20" + Uri.EscapeDataString(Notes.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Starting ID:%20" + Uri.EscapeDataString(StartingCardID.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Quantity:%20" + Uri.EscapeDataString(CardQuantity.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Organization:%20" + Uri.EscapeDataString(Organization.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Name:%20" + Uri.EscapeDataString(ContactName.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Phone:%20" + Uri.EscapeDataString(Phone.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Email:%20" + Uri.EscapeDataString(Email.Text.Trim()) + "%0D%0A");
+            urlstring.Append("Notes:%20" + Uri.EscapeDataString(Notes.Text.Trim()) + "%0D%0A");
 
             try
             {

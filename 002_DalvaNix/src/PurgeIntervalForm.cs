@@ -321,6 +321,7 @@ namespace DalvaNix
             else
             {
                 this.AutoPurgeEnabledCheckBox.Checked = true;
+                this.DaysText.Text = sda.PurgeInterval().ToString();
             }
 
             Global.InactivityTimer = 0;
@@ -340,22 +341,18 @@ namespace DalvaNix
                 this.DaysText.Enabled = false;
                 this.PurgeTime.Enabled = false;
             }
-
-            // This replaces the "365" written above, so the box ends up showing
-            // Global.PurgeIntervalDays.
-            this.DaysText.Text = Global.PurgeIntervalDays.ToString();
         }
 
         private void OKButton_Click(object sender, EventArgs e)
         {
             var sda = new ServerDataAccess();
             // Conversion.Val reads the leading number and gives 0 for text it cannot read. The
-            // check below rejects 0.
+            // check below rejects 0 while automatic purge is ticked.
             int days = Conversions.ToInteger(Conversion.Val(this.DaysText.Text));
             Global.PurgeIntervalDays = int.Parse(this.DaysText.Text);
             ParameterHandler.SaveCurrentValues();
 
-            if (days <= 0)
+            if (days <= 0 & this.AutoPurgeEnabledCheckBox.Checked)
             {
                 Interaction.MsgBox("Automatic purge can not be set for less than one day.  Please adjust your input.", MsgBoxStyle.Critical, "Invalid Days Input");
                 return;

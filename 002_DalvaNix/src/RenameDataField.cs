@@ -217,9 +217,7 @@ namespace DalvaNix
 		private void AddCard_Activated(object sender, EventArgs e)
 		{
 			// Activated fires after Load and again each time the dialog regains focus. Each time
-			// it empties the box and disables OK, including any text that ExternalFieldName filled
-			// in.
-			this.NewFieldName.Text = "";
+			// it puts the focus back in the box, keeping the name that ExternalFieldName filled in.
 			this.NewFieldName.Focus();
 		}
 

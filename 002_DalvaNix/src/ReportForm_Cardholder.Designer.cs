@@ -1,6 +1,5 @@
 using Microsoft.VisualBasic.CompilerServices;
 using DalvaNix.My;
-using DalvaNix.My.Resources;
 using System;
 using System.ComponentModel;
 using System.Data;

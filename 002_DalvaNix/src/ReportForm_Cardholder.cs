@@ -1,6 +1,5 @@
 using Microsoft.VisualBasic.CompilerServices;
 using DalvaNix.My;
-using DalvaNix.My.Resources;
 using System;
 using System.Data;
 using System.Windows.Forms;
@@ -8,7 +7,6 @@ using Microsoft.Reporting.WinForms;
 
 namespace DalvaNix
 {
-    [DesignerGenerated()]
     public partial class ReportForm_Cardholder
     {
         private DataSet DS;

@@ -997,12 +997,9 @@ namespace DalvaNix
 							var loopTo20 = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
 							for (I = 0; I <= loopTo20; I++)
 							{
-								// The match is textual. The card's CreationDate must convert to
-								// exactly the string the picker's date gives from
-								// ToShortDateString under the current culture. A stored value that
-								// converts with a time part or another date format never matches.
-								// Only the date part of the picker value takes part.
-								if ((Convert.ToString(DSearch.Tables["Cards"].Rows[I]["CreationDate"]).TrimEnd() ?? "") == (this.SearchDateTime.Value.ToShortDateString().TrimEnd() ?? ""))
+								// The date part of the card's CreationDate is matched with the
+								// picker's date, both as ToShortDateString under the current culture.
+								if ((Convert.ToDateTime(DSearch.Tables["Cards"].Rows[I]["CreationDate"]).ToShortDateString().TrimEnd() ?? "") == (this.SearchDateTime.Value.ToShortDateString().TrimEnd() ?? ""))
 								{
 									string RecordFound;
 									// Several cards of one cardholder can share a creation date,
@@ -1535,15 +1532,15 @@ namespace DalvaNix
 					case 17:
 						{
 							// Cell
-							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Cell FROM Cardholders", "Cardholders");
+							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,PhoneCell FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
 								var loopTo44 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
 								for (I = 0; I <= loopTo44; I++)
 								{
-									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Cell"] != System.Convert.DBNull)
+									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"] != System.Convert.DBNull)
 									{
-										if ((Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Cell"]).ToUpper().TrimEnd() ?? "") == (this.SearchSpec.Text.ToUpper().TrimEnd() ?? ""))
+										if ((Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"]).ToUpper().TrimEnd() ?? "") == (this.SearchSpec.Text.ToUpper().TrimEnd() ?? ""))
 										{
 											string RecordFound;
 											string IDField = Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["ID"]).TrimEnd();
@@ -1564,9 +1561,9 @@ namespace DalvaNix
 								var loopTo45 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
 								for (I = 0; I <= loopTo45; I++)
 								{
-									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Cell"] != System.Convert.DBNull)
+									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"] != System.Convert.DBNull)
 									{
-										if (Strings.InStr(Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Cell"]).ToUpper().TrimEnd(), this.SearchSpec.Text.ToUpper().TrimEnd(), Microsoft.VisualBasic.CompareMethod.Binary) > 0)
+										if (Strings.InStr(Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"]).ToUpper().TrimEnd(), this.SearchSpec.Text.ToUpper().TrimEnd(), Microsoft.VisualBasic.CompareMethod.Binary) > 0)
 										{
 											string RecordFound;
 											string IDField = Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["ID"]).TrimEnd();
@@ -2663,6 +2660,53 @@ namespace DalvaNix
 						}
 					case 39:
 						{
+							// PIN
+							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,PIN FROM Cardholders", "Cardholders");
+							if (ExactMatch.Checked == true)
+							{
+								var loopTo87 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								for (I = 0; I <= loopTo87; I++)
+								{
+									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"] != System.Convert.DBNull)
+									{
+										if ((Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"]).ToUpper().TrimEnd() ?? "") == (this.SearchSpec.Text.ToUpper().TrimEnd() ?? ""))
+										{
+											string RecordFound;
+											string IDField = Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["ID"]).TrimEnd();
+											RecordFound = IDField;
+											RecordFound = RecordFound + " - ";
+											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
+											RecordFound = RecordFound + ", ";
+											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
+											this.Results.Items.Add((object)(RecordFound));
+											this.Results.SelectedIndex = 0;
+										}
+									}
+								}
+							}
+
+							if (ExactMatch.Checked == false)
+							{
+								var loopTo88 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								for (I = 0; I <= loopTo88; I++)
+								{
+									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"] != System.Convert.DBNull)
+									{
+										if (Strings.InStr(Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"]).ToUpper().TrimEnd(), this.SearchSpec.Text.ToUpper().TrimEnd(), Microsoft.VisualBasic.CompareMethod.Binary) > 0)
+										{
+											string RecordFound;
+											string IDField = Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["ID"]).TrimEnd();
+											RecordFound = IDField;
+											RecordFound = RecordFound + " - ";
+											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
+											RecordFound = RecordFound + ", ";
+											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
+											this.Results.Items.Add((object)(RecordFound));
+											this.Results.SelectedIndex = 0;
+										}
+									}
+								}
+							}
 							break;
 						}
 				}

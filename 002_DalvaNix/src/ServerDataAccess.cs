@@ -2,7 +2,7 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.IO;
-using System.Windows;
+using System.Windows.Forms;
 using System.Net.Mail;
 using System.Globalization;
 

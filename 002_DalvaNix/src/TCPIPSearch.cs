@@ -295,6 +295,7 @@ namespace DalvaNix
             this.FoundDevices.TabIndex = 239;
             this.FoundDevices.UseCompatibleStateImageBehavior = false;
             this.FoundDevices.View = View.Details;
+            this.FoundDevices.SelectedIndexChanged += FoundDevices_SelectedIndexChanged;
             //
             // IP
             //

@@ -366,6 +366,7 @@ namespace DalvaNix
 			string l_IP = l_ServerData.LookupIPByDeviceID(DeviceIDExternal);
 			
 			IPName.Text = l_IP;
+			Port.Text = l_ServerData.LookupPortByDeviceID(DeviceIDExternal);
 			// Only device types "150" and "160" show and load the encryption fields.
 			if (l_DeviceType == "150" | l_DeviceType == "160")
 			{
@@ -399,7 +400,7 @@ namespace DalvaNix
 				// Changing Checked here raises UseEncrypted_CheckedChanged, which rewrites
 				// Port.Text and CommLabel.Enabled. Because the designer starts the box checked, an
 				// empty stored password flips the port from 3001 to 3000, and a non-empty one
-				// leaves it at 3001. The port is never read from the database.
+				// leaves it at 3001, so for these two types the port follows the encryption setting.
 				if (string.IsNullOrEmpty(l_Encrypted))
 				{
 					UseEncrypted.Checked = false;
@@ -438,13 +439,14 @@ namespace DalvaNix
 				return;
 			}
 			
-			if (DeviceName.Text == "HighpowerOne 8 Door" & string.IsNullOrEmpty(EncryptionPassword.Text.Trim()) & UseEncrypted.Checked == true)
+			string l_DeviceType = new ServerDataAccess().LookupDeviceTypeByDeviceID(DeviceIDExternal);
+			if (l_DeviceType == "150" & string.IsNullOrEmpty(EncryptionPassword.Text.Trim()) & UseEncrypted.Checked == true)
 			{
 				Interaction.MsgBox("Please do not leave the encryption password blank.", MsgBoxStyle.Critical, "Password is Blank");
 				return;
 			}
 			
-			if (DeviceName.Text == "HighpowerOne 4 Door" & string.IsNullOrEmpty(EncryptionPassword.Text.Trim()) & UseEncrypted.Checked == true)
+			if (l_DeviceType == "160" & string.IsNullOrEmpty(EncryptionPassword.Text.Trim()) & UseEncrypted.Checked == true)
 			{
 				Interaction.MsgBox("Please do not leave the encryption password blank.", MsgBoxStyle.Critical, "Password is Blank");
 				return;

@@ -130,6 +130,7 @@ namespace Server_Manager
 				//Disconnect
 				dbServerConn.Disconnect();
 				MessageBox.Show("Database deleted.","Action Completed");
+				return true;
 			}
 			catch (Exception ex)
 			{
@@ -203,7 +204,7 @@ namespace Server_Manager
 			try
 			{
 				RegistryKey regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", true);
-					regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(@"SOFTWARE\HMSSERVER", true);
+					regKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER");
 					regKey.SetValue("ConnectionString", ConnectionString, RegistryValueKind.String);
 					regKey.Close();
 			}
@@ -260,7 +261,7 @@ namespace Server_Manager
 				dbServerConn.CommitTransaction();
 					
 				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddAccessLevel (@AccessLevelName char(35),@ID bigint OUTPUT) AS INSERT INTO AccessLevels (AccessLevelName) VALUES(@AccessLevelName) SELECT @ID = @@Identity RETURN;");
-				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddCardholder (@FirstName char(50),@Lastname char(50),@Initial char(2),@Address1 char(40),@Address2 char(40),@City char(30),@State char(30),@Country char(50),@Zip char(20),@Phone1 Char(20),@Phone2 Char(20),@PhoneCell Char(20),@Company char(60),@Position char(40),@Department char(40),@Fax char(20),@Email char(40),@Web char(40),@Data1 char(40),@Data2 char(40),@Data3 char(40),@Data4 char(40),@Data5 char(40),@Data6 char(40),@Data7 char(40),@Data8 char(40),@Data9 char(40),@Data10 char(40),@Data11 char(40),@Data12 char(40),@Data13 char(40),@Data14 char(40),@Notes char(6000),@AdminLogin char(20),@AdminPassword BINARY(24),@AdminBoolean bit,@PhotoBoolean bit,@ID bigint OUTPUT) AS INSERT INTO Cardholders(FirstName,Lastname,Initial,Address1,Address2,City,State,Country,Zip,Phone1,Phone2,PhoneCell,Company,Position,Department,Fax,Email,Web,Data1,Data2,Data3,Data4,Data5,Data6,Data7,Data8,Data9,Data10,Data11,Data12,Data13,Data14,Notes,AdminLogin,AdminPassword,AdminBoolean,PhotoBoolean) VALUES(@FirstName,@Lastname,@Initial,@Address1,@Address2,@City,@State,@Country,@Zip,@Phone1,@Phone2,@PhoneCell,@Company,@Position,@Department,@Fax,@Email,@Web,@Data1,@Data2,@Data3,@Data4,@Data5,@Data6,@Data7,@Data8,@Data9,@Data10,@Data11,@Data12,@Data13,@Data14,@Notes,@AdminLogin,@AdminPassword,@AdminBoolean,@PhotoBoolean) SELECT @ID = @@Identity RETURN;");
+				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddCardholder (@FirstName char(50),@Lastname char(50),@Initial char(2),@Address1 char(40),@Address2 char(40),@City char(30),@State char(30),@Country char(50),@Zip char(20),@Phone1 Char(20),@Phone2 Char(20),@PhoneCell Char(20),@Company char(60),@Position char(40),@Department char(40),@Fax char(20),@Email char(40),@Web char(40),@Data1 char(40),@Data2 char(40),@Data3 char(40),@Data4 char(40),@Data5 char(40),@Data6 char(40),@Data7 char(40),@Data8 char(40),@Data9 char(40),@Data10 char(40),@Data11 char(40),@Data12 char(40),@Data13 char(40),@Data14 char(40),@Notes char(6000),@AdminLogin char(20),@AdminPassword BINARY(36),@AdminBoolean bit,@PhotoBoolean bit,@ID bigint OUTPUT) AS INSERT INTO Cardholders(FirstName,Lastname,Initial,Address1,Address2,City,State,Country,Zip,Phone1,Phone2,PhoneCell,Company,Position,Department,Fax,Email,Web,Data1,Data2,Data3,Data4,Data5,Data6,Data7,Data8,Data9,Data10,Data11,Data12,Data13,Data14,Notes,AdminLogin,AdminPassword,AdminBoolean,PhotoBoolean) VALUES(@FirstName,@Lastname,@Initial,@Address1,@Address2,@City,@State,@Country,@Zip,@Phone1,@Phone2,@PhoneCell,@Company,@Position,@Department,@Fax,@Email,@Web,@Data1,@Data2,@Data3,@Data4,@Data5,@Data6,@Data7,@Data8,@Data9,@Data10,@Data11,@Data12,@Data13,@Data14,@Notes,@AdminLogin,@AdminPassword,@AdminBoolean,@PhotoBoolean) SELECT @ID = @@Identity RETURN;");
 				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddDoor (@MediaType char(20),@DoorName char(40),@Property1 CHAR(40),@Property2 CHAR(40),@Property3 CHAR(40),@Property4 CHAR(40),@DoorNumber CHAR(10),@UnlockDelay CHAR(10),@DeviceID bigint,@DoorID bigint output) AS INSERT INTO Doors(MediaType,DoorName,Property1,Property2,Property3,Property4,DoorNumber,UnlockDelay,DeviceID) VALUES(@MediaType,@DoorName,@Property1,@Property2,@Property3,@Property4,@DoorNumber,@UnlockDelay,@DeviceID) SELECT @DoorID = @@Identity RETURN;");
 				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddDevice (@DeviceName char(40),@DeviceType char(40),@NetworkID char(10),@Property1 char(40),@Property2 char(40),@Property3 char(40),@Property4 char(40),@DeviceID BIGINT OUTPUT) AS INSERT INTO Devices(DeviceName,DeviceType,NetworkID,Property1,Property2,Property3,Property4) VALUES (@DeviceName,@DeviceType,@NetworkID,@Property1,@Property2,@Property3,@Property4) SELECT @DeviceID = @@Identity RETURN;");
 				dbServerConn.ExecuteNonQuery("CREATE PROCEDURE AddNetwork (@Name CHAR(40),@Type CHAR(10),@IP CHAR(40),@Port CHAR(40),@Property1 CHAR(40),@Property2 CHAR(40),@Property3 CHAR(40),@Property4 CHAR(40),@NetworkID BIGINT OUTPUT) AS INSERT INTO Networks(Name,Type,IP,Port,Property1,Property2,Property3,Property4) VALUES (@Name,@Type,@IP,@Port,@Property1,@Property2,@Property3,@Property4) SELECT @NetworkID = @@Identity RETURN;");
@@ -274,7 +275,7 @@ namespace Server_Manager
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('DatabaseLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('AccessLevelLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('CardholdersLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
-						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('HardwareLastChange','" + System.DateTime.Now.ToString("MM/dd/yyyy h:mm:ss t") + "M');");
+						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('HardwareLastChange','" + System.DateTime.Now.ToString("MM/dd/yyyy h:mm:ss t", System.Globalization.CultureInfo.InvariantCulture) + "M');");
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('EventHolidaysLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('RecurringLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
 						dbServerConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('SchedulesLastChange','" + System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
@@ -325,7 +326,7 @@ namespace Server_Manager
 
 			if (!SQLServerAuthentication.Checked)
 			{
-				ConnectionString = "Integrated Security=True;Data Source=" + this.ServerName.Text.Trim() + ";Initial Catalog=" + DatabaseName.Text.TrimEnd() + ";Encrypt=False;";
+				ConnectionString = "Integrated Security=True;Data Source=" + this.ServerName.Text.Trim() + (IncludeInitialCatalog ? ";Initial Catalog=" + DatabaseName.Text.TrimEnd() : "") + ";Encrypt=False;";
 			}
 			else
 			{
@@ -900,7 +901,7 @@ namespace Server_Manager
 							WindowsAuthentication.Checked = true;
 					}
     
-					if (strArray[0].ToUpper() == "SERVER")
+					if (strArray[0].ToUpper() == "SERVER" || strArray[0].ToUpper() == "DATA SOURCE")
 						ServerName.Text = strArray[1].Trim();
 					if (strArray[0].ToUpper() == "INITIAL CATALOG")
 						DatabaseName.Text = strArray[1].Trim();

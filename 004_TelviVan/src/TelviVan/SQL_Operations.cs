@@ -129,9 +129,8 @@ namespace TelviVan
                 serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('AccessLevelLastChange','" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
                 serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('CardholdersLastChange','" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
                 // This format yields a one-letter AM/PM designator followed by the literal M, for
-                // example 03/14/2024 2:05:09 PM. Unlike the rows around it, its output depends on
-                // the current culture's separators and designators.
-                serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('HardwareLastChange','" + DateTime.Now.ToString("MM/dd/yyyy h:mm:ss t") + "M');");
+                // example 03/14/2024 2:05:09 PM, written in the invariant culture.
+                serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('HardwareLastChange','" + DateTime.Now.ToString("MM/dd/yyyy h:mm:ss t", System.Globalization.CultureInfo.InvariantCulture) + "M');");
                 serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('EventHolidaysLastChange','" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
                 serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('RecurringLastChange','" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
                 serverConn.ExecuteNonQuery("INSERT INTO DatabaseParameters (Parameter,Timestamp) VALUES('SchedulesLastChange','" + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") + "');");
@@ -205,7 +204,7 @@ namespace TelviVan
                 using (Microsoft.Win32.RegistryKey localMachineKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64))
                 {
                     // Open the product key if it exists, else create a new one
-                    using (Microsoft.Win32.RegistryKey companyKey = localMachineKey.CreateSubKey(@"SOFTWARE\TORRELIOServer", true))
+                    using (Microsoft.Win32.RegistryKey companyKey = localMachineKey.CreateSubKey(@"SOFTWARE\HMSSERVER", true))
                     {
                         // Set connection string value in the product key
                         companyKey.SetValue("ConnectionString", ConnectionString, Microsoft.Win32.RegistryValueKind.String);

@@ -1,0 +1,71 @@
+using Microsoft.VisualBasic.CompilerServices;
+
+namespace DalvaNix
+{
+    [DesignerGenerated]
+    public partial class ReportForm_Visits : global::System.Windows.Forms.Form
+    {
+        private global::System.ComponentModel.IContainer components;
+        private global::System.Windows.Forms.BindingSource VisitsBindingSource;
+        private global::Microsoft.Reporting.WinForms.ReportViewer ReportViewer1;
+        private global::System.Data.DataSet DS;
+
+        [global::System.Diagnostics.DebuggerNonUserCode]
+        protected override void Dispose(bool disposing)
+        {
+            try
+            {
+                if (disposing && components != null)
+                {
+                    components.Dispose();
+                }
+            }
+            finally
+            {
+                base.Dispose(disposing);
+            }
+        }
+
+        [global::System.Diagnostics.DebuggerStepThrough]
+        private void InitializeComponent()
+        {
+            components = new global::System.ComponentModel.Container();
+            global::Microsoft.Reporting.WinForms.ReportDataSource reportDataSource1 = new global::Microsoft.Reporting.WinForms.ReportDataSource();
+            global::System.ComponentModel.ComponentResourceManager resources = new global::System.ComponentModel.ComponentResourceManager(typeof(ReportForm_Visits));
+            ReportViewer1 = new global::Microsoft.Reporting.WinForms.ReportViewer();
+            VisitsBindingSource = new global::System.Windows.Forms.BindingSource(components);
+            ((global::System.ComponentModel.ISupportInitialize)VisitsBindingSource).BeginInit();
+            SuspendLayout();
+            // 
+            // ReportViewer1
+            // 
+            ReportViewer1.Dock = global::System.Windows.Forms.DockStyle.Fill;
+            reportDataSource1.Name = "DataSet_Visits_Visits";
+            reportDataSource1.Value = VisitsBindingSource;
+            ReportViewer1.LocalReport.DataSources.Add(reportDataSource1);
+            ReportViewer1.LocalReport.ReportEmbeddedResource = "DalvaNix.Report_Visits.rdlc";
+            ReportViewer1.Location = new global::System.Drawing.Point(0, 0);
+            ReportViewer1.Name = "ReportViewer1";
+            ReportViewer1.Size = new global::System.Drawing.Size(744, 542);
+            ReportViewer1.TabIndex = 0;
+            // 
+            // VisitsBindingSource
+            // 
+            VisitsBindingSource.DataMember = "Visits";
+            // 
+            // ReportForm_Visits
+            // 
+            AutoScaleDimensions = new global::System.Drawing.SizeF(6.0f, 13.0f);
+            AutoScaleMode = global::System.Windows.Forms.AutoScaleMode.Font;
+            ClientSize = new global::System.Drawing.Size(744, 542);
+            Controls.Add(ReportViewer1);
+            Icon = (global::System.Drawing.Icon)resources.GetObject("$this.Icon");
+            Name = "ReportForm_Visits";
+            StartPosition = global::System.Windows.Forms.FormStartPosition.CenterScreen;
+            Text = "Visit Count Report";
+            ((global::System.ComponentModel.ISupportInitialize)VisitsBindingSource).EndInit();
+            Load += new global::System.EventHandler(ActivityReportForm_Load);
+            ResumeLayout(false);
+        }
+    }
+}

@@ -1,0 +1,31 @@
+using System;
+using System.Data;
+using System.Windows.Forms;
+
+namespace DalvaNix
+{
+    public partial class ReportForm_Visits
+    {
+        public ReportForm_Visits()
+        {
+            InitializeComponent();
+        }
+        /// <summary>
+        /// Call before the form is shown: Load binds whatever DS holds then, and this form never
+        /// queries the database itself. The dataset needs a table named "Visits".
+        /// </summary>
+        public void SetDataset(DataSet dsData)
+        {
+            DS = dsData;
+        }
+        public void SetTitle(string title)
+        {
+            Text = title;
+        }
+        private void ActivityReportForm_Load(object sender, EventArgs e)
+        {
+            VisitsBindingSource.DataSource = DS;
+            ReportViewer1.RefreshReport();
+        }
+    }
+}

@@ -1,0 +1,193 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SqlClient;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using Microsoft.Reporting.WinForms;
+using Microsoft.Win32;
+using TORRELIOServer;
+using Xunit;
+
+namespace DalvaNix.Tests
+{
+    // The report jobs as the client runs them: a generator or report form asks over the client's wire, the
+    // service's own command handler answers from a database in the SQL Server stand-in, and the rows the
+    // report's viewer is bound to are read back.
+    [Collection("Desktop")]
+    public class ReportTests : IDisposable
+    {
+        readonly string folder = Path.Combine(Path.GetTempPath(), "dalvanix-reports-" + Guid.NewGuid().ToString("N"));
+        readonly SqlServerStandIn.TdsServer sql;
+        readonly WireServer service = new WireServer(AsynchronousSocketListener.AnswerCommand);
+        readonly string cs;
+        readonly string ray, ada, staff;
+
+        public ReportTests(Desktop desktop)
+        {
+            // A registry of this process's own (Mono keeps it in files), so the connection string set here
+            // meets no other test run.
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
+            sql = new SqlServerStandIn.TdsServer(Path.Combine(folder, "data"), "REPORTS", "Pw12345!", 0);
+            sql.Start();
+            string master = "Data Source=127.0.0.1," + sql.Port + ";User ID=sa;Password=Pw12345!;Encrypt=False";
+            Execute(master, "CREATE DATABASE Reports");
+            cs = master + ";Initial Catalog=Reports";
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
+                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
+            string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
+            foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE TABLE [^\"]+)\"\\)"))
+                Execute(cs, m.Groups[1].Value);
+            Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER").SetValue("ConnectionString", cs);
+            Global.ServerLocation = "127.0.0.1";
+            Global.CommandPort = service.Port;
+
+            Execute(cs, "INSERT INTO AccessLevels (AccessLevelName) VALUES (@p0)", "Staff");
+            Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, Initial, AdminBoolean) VALUES (@p0, @p1, @p2, @p3)", "Ray", "Ortiz", "J", false);
+            Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, Initial, AdminBoolean) VALUES (@p0, @p1, @p2, @p3)", "Ada", "Lane", "", true);
+            ray = Scalar("SELECT ID FROM Cardholders WHERE FirstName = @p0", "Ray");
+            ada = Scalar("SELECT ID FROM Cardholders WHERE FirstName = @p0", "Ada");
+            staff = Scalar("SELECT ID FROM AccessLevels WHERE AccessLevelName = @p0", "Staff");
+        }
+
+        public void Dispose()
+        {
+            service.Dispose();
+            sql.Stop();
+            try { Directory.Delete(folder, true); } catch (IOException) { }
+        }
+
+        void Execute(string connection, string text, params object[] values)
+        {
+            using (SqlConnection c = new SqlConnection(connection))
+            using (SqlCommand cmd = new SqlCommand(text, c))
+            {
+                for (int i = 0; i < values.Length; i++)
+                    cmd.Parameters.AddWithValue("@p" + i, values[i]);
+                c.Open();
+                cmd.ExecuteNonQuery();
+            }
+        }
+
+        string Scalar(string text, object value)
+        {
+            DataTable table = new DataTable();
+            using (SqlDataAdapter adapter = new SqlDataAdapter(text, cs))
+            {
+                adapter.SelectCommand.Parameters.AddWithValue("@p0", value);
+                adapter.Fill(table);
+            }
+            return Convert.ToString(table.Rows[0][0]);
+        }
+
+        void History(DateTime when, string message, string logType, int actionID, string userID, string userName)
+        {
+            Execute(cs, "INSERT INTO History (Timestamp, HardwareTimestamp, Message, LogType, ActionID, UserID, UserName, DoorName, Location, AdminName) VALUES (@p0, @p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p7)", when, message, logType, actionID, userID, userName, "Front", "");
+        }
+
+        void Card(string cardID, string holderID, string status, object expires)
+        {
+            Execute(cs, "INSERT INTO Cards (CardID, CardholderID, AccessLevel, CreationDate, Status, CardExpires, ExpirationDate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)", cardID, holderID, staff, DateTime.Now, status, expires != DBNull.Value, expires);
+        }
+
+        static void Pick(Form generator, DateTime start, DateTime end)
+        {
+            Field<DateTimePicker>(generator, "_DateTimePicker1").Value = start;
+            Field<DateTimePicker>(generator, "DateTimePicker2").Value = end;
+        }
+
+        static T Field<T>(object form, string name)
+        {
+            return (T)form.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+        }
+
+        // Runs what opens a report modally and returns the rows its viewer shows, then closes it.
+        static List<DataRow> Report(Form form, string handler)
+        {
+            List<DataRow> rows = null;
+            using (Timer timer = new Timer { Interval = 50 })
+            {
+                timer.Tick += delegate
+                {
+                    foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                    {
+                        ReportViewer viewer = open.Controls.OfType<ReportViewer>().FirstOrDefault();
+                        if (viewer != null && rows == null)
+                            rows = ((BindingSource)viewer.LocalReport.DataSources[0].Value).List.Cast<DataRowView>().Select(v => v.Row).ToList();
+                        open.DialogResult = DialogResult.Cancel;
+                    }
+                };
+                timer.Start();
+                if (handler == null)
+                    form.ShowDialog();
+                else
+                    form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+            }
+            return rows;
+        }
+
+        [Fact]
+        public void CustomActivityReportShowsTheEventsOfTheDateRange()
+        {
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", "Success", 400, ray, "Ortiz, Ray");
+            History(DateTime.Now.AddDays(-30), "Access denied, invalid ID: 9", "Fail", 401, "", "");
+            using (Generator_CustomActivityReport generator = new Generator_CustomActivityReport())
+            {
+                Pick(generator, DateTime.Now.AddDays(-7), DateTime.Now);
+                List<DataRow> rows = Report(generator, "OKButton_Click");
+                Assert.Equal("Access granted, ID: 100", rows.Single()["Message"]);
+                Assert.Equal("Ortiz, Ray", rows.Single()["UserName"]);
+            }
+        }
+
+        [Fact]
+        public void VisitCountReportCountsGrantedAccessesPerUserInTheRange()
+        {
+            History(DateTime.Now.AddDays(-2), "Access granted, ID: 100", "Success", 400, ray, "Ortiz, Ray");
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", "Success", 400, ray, "Ortiz, Ray");
+            History(DateTime.Now.AddDays(-1), "Access denied by schedule, ID: 100", "Fail", 402, ray, "Ortiz, Ray");
+            History(DateTime.Now.AddDays(-20), "Access granted, ID: 300", "Success", 400, ada, "Lane, Ada");
+            using (Generator_VisitsReport generator = new Generator_VisitsReport())
+            {
+                Pick(generator, DateTime.Now.AddDays(-7), DateTime.Now);
+                DataRow visits = Report(generator, "OKButton_Click").Single();
+                Assert.Equal("Ortiz, Ray", visits["UserName"]);
+                Assert.Equal(2, visits["Visits"]);
+            }
+        }
+
+        [Fact]
+        public void CardsByExpirationDateShowsTheCardsExpiringInTheRangeWithNamesAndLevels()
+        {
+            Card("100", ray, "Active", DateTime.Now.AddDays(10));
+            Card("200", ray, "Active", DateTime.Now.AddDays(90));
+            Card("300", ada, "Active", DBNull.Value);
+            using (Generator_CardsExpirationReport generator = new Generator_CardsExpirationReport())
+            {
+                Pick(generator, DateTime.Now, DateTime.Now.AddMonths(1));
+                DataRow card = Report(generator, "OKButton_Click").Single();
+                Assert.Equal("100", card["CardID"]);
+                Assert.Equal("Ortiz, Ray", card["CardholderID"]);
+                Assert.Equal("Staff", card["AccessLevel"]);
+            }
+        }
+
+        [Fact]
+        public void UsersWithCardsListsEachUserWithItsCards()
+        {
+            Card("100", ray, "Active", DBNull.Value);
+            Card("200", ray, "Lost", DBNull.Value);
+            Card("300", ada, "Active", DBNull.Value);
+            using (ReportForm_CHwCards report = new ReportForm_CHwCards())
+            {
+                DataRow user = Report(report, null).Single();
+                Assert.Equal("Ortiz", user["LastName"].ToString().Trim());
+                Assert.Equal("100 - Active - Staff, 200 - Lost", user["Cards"]);
+            }
+        }
+    }
+}
