@@ -155,7 +155,7 @@ Partial Public Class DataAccess
                     Return ""
             End Select
         Catch ex As Exception
-            Log("Data command " & code & " failed: " & ex.Message, "ERROR", 9500, "", "", "", "", "", "", "", "", "", Environment.MachineName, "", "", "")
+            Log("Data command " & code & " failed: " & ex.Message, "FAIL", 0, "", "", "", "", "", "", "", "", "", Environment.MachineName, "", "", "")
             Return ""
         End Try
     End Function
@@ -289,9 +289,12 @@ Partial Public Class DataAccess
             If row.Table.Columns.Contains("DateCulture") AndAlso Convert.ToString(row("DateCulture")).Trim <> "" Then
                 culture = New CultureInfo(Convert.ToString(row("DateCulture")).Trim)
             End If
+            ' Rows the client loaded from 533 hold the date in its invariant table format instead.
             Dim expiration As Object = DBNull.Value
-            If Convert.ToString(row("ExpirationDate")).Trim <> "" Then
-                expiration = DateTime.Parse(Convert.ToString(row("ExpirationDate")).Trim, culture)
+            Dim expirationDate As DateTime
+            If DateTime.TryParse(Convert.ToString(row("ExpirationDate")).Trim, culture, DateTimeStyles.None, expirationDate) OrElse
+               DateTime.TryParse(Convert.ToString(row("ExpirationDate")).Trim, CultureInfo.InvariantCulture, DateTimeStyles.None, expirationDate) Then
+                expiration = expirationDate
             End If
             CmdExecute("INSERT INTO Cards (CardID, CardholderID, AccessLevel, CreationDate, Status, CardExpires, ExpirationDate, PanicModeSetCard, PanicModeResetCard) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
                        Convert.ToString(row("CardID")).Trim, cardholderID, Convert.ToString(row("AccessLevel")).Trim, DateTime.Now, Convert.ToString(row("Status")).Trim,
@@ -341,7 +344,7 @@ Partial Public Class DataAccess
         CmdExecute("DELETE FROM Cards WHERE CardholderID = @p0", id)
         CmdExecute("DELETE FROM EmailAlertsCardholders WHERE CardholderID = @p0", id)
         CmdExecute("DELETE FROM Cardholders WHERE ID = @p0", CmdID(id))
-        Log("Cardholder deleted: " & name, "MESSAGE", 21, "", "", "", "", "", "", name, "", "", Environment.MachineName, id, "", adminID)
+        Log("Cardholder deleted: " & name, "MESSAGE", 0, "", "", "", "", "", "", name, "", "", Environment.MachineName, id, "", adminID)
         CmdStamp("CardholdersLastChange")
     End Sub
 
@@ -528,13 +531,13 @@ Partial Public Class DataAccess
     '569
     Public Sub AddCardholderEmailTrigger(cardholderID As String, email As String, comments As String, adminID As String)
         CmdExecute("INSERT INTO EmailAlertsCardholders (CardholderID, Email, Comments) VALUES (@p0, @p1, @p2)", cardholderID, email, comments)
-        Log("E-mail alert added for cardholder " & cardholderID & ": " & email, "MESSAGE", 23, "", "", "", "", "", "", "", "", "", Environment.MachineName, cardholderID, "", adminID)
+        Log("E-mail alert added for cardholder " & cardholderID & ": " & email, "MESSAGE", 0, "", "", "", "", "", "", "", "", "", Environment.MachineName, cardholderID, "", adminID)
     End Sub
 
     '570
     Public Sub AddCardIDEmailTrigger(cardID As String, email As String, comments As String, adminID As String)
         CmdExecute("INSERT INTO EmailAlertsCards (CardID, Email, Comments) VALUES (@p0, @p1, @p2)", cardID, email, comments)
-        Log("E-mail alert added for card " & cardID & ": " & email, "MESSAGE", 24, "", "", "", "", "", cardID, "", "", "", Environment.MachineName, "", "", adminID)
+        Log("E-mail alert added for card " & cardID & ": " & email, "MESSAGE", 0, "", "", "", "", "", cardID, "", "", "", Environment.MachineName, "", "", adminID)
     End Sub
 
     '571
@@ -573,7 +576,7 @@ Partial Public Class DataAccess
     Public Sub ManualPurgeHistory(cutOffDate As String, adminID As String)
         Dim cutOff As DateTime = DateTime.Parse(cutOffDate)
         CmdExecute("DELETE FROM History WHERE Timestamp < @p0", cutOff)
-        Log("History purged before " & cutOffDate, "MESSAGE", 25, "", "", "", "", "", "", "", "", "", Environment.MachineName, "", "", adminID)
+        Log("History purged before " & cutOffDate, "MESSAGE", 0, "", "", "", "", "", "", "", "", "", Environment.MachineName, "", "", adminID)
     End Sub
 
     '581
@@ -628,7 +631,7 @@ Partial Public Class DataAccess
     '594
     Public Sub DeleteAdminByID(id As String, name As String, adminID As String)
         CmdExecute("DELETE FROM Cardholders WHERE ID = @p0", CmdID(id))
-        Log("Administrator deleted: " & name, "MESSAGE", 22, "", "", "", "", "", "", name, "", "", Environment.MachineName, id, "", adminID)
+        Log("Administrator deleted: " & name, "MESSAGE", 0, "", "", "", "", "", "", name, "", "", Environment.MachineName, id, "", adminID)
         CmdStamp("CardholdersLastChange")
     End Sub
 
@@ -664,7 +667,7 @@ Partial Public Class DataAccess
     Public Sub DeleteAccessLevel(accessLevelID As String, name As String, adminID As String, machineName As String)
         CmdExecute("DELETE FROM AccessLevelMatrix WHERE AccessLevelID = @p0", accessLevelID)
         CmdExecute("DELETE FROM AccessLevels WHERE ID = @p0", CmdID(accessLevelID))
-        Log("Access level deleted: " & name, "MESSAGE", 19, "", "", "", "", "", "", "", "", "", machineName, "", "", adminID)
+        Log("Access level deleted: " & name, "MESSAGE", 0, "", "", "", "", "", "", "", "", "", machineName, "", "", adminID)
         CmdStamp("AccessLevelLastChange")
     End Sub
 

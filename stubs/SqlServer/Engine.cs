@@ -150,7 +150,7 @@ namespace SqlServerStandIn
             return s;
         }
 
-        static string Quote(string n) { return "\"" + n.Replace("\"", "\"\"") + "\""; }
+        static string Quote(string n) { return "`" + n.Replace("`", "``") + "`"; }
         static string Lit(string s) { return "'" + s.Replace("'", "''") + "'"; }
 
         void Exec(string sql)
@@ -209,9 +209,16 @@ namespace SqlServerStandIn
                     RunList(stmts);
                 }
                 catch (ReturnSignal) { }
-                catch (SqlServerError ex) { w.Error(ex.Number, 1, ex.Class, ex.Message); w.Done(TdsWriter.DoneError, 0, false); }
+                catch (SqlServerError ex) { LogError(ex, sql); w.Error(ex.Number, 1, ex.Class, ex.Message); w.Done(TdsWriter.DoneError, 0, false); }
                 finally { w = null; }
             }
+        }
+
+        static readonly bool logErrors = Environment.GetEnvironmentVariable("SQLSTANDIN_LOG") != null;
+
+        static void LogError(SqlServerError ex, string sql)
+        {
+            if (logErrors) TdsServer.Log("error " + ex.Number + ": " + ex.Message + " <- " + sql);
         }
 
         public void ExecuteRpc(string proc, List<RpcParam> ps, TdsWriter writer)
@@ -233,7 +240,7 @@ namespace SqlServerStandIn
                     w.InProc = true;
                     status = CallProcedure(proc, args);
                 }
-                catch (SqlServerError ex) { w.Error(ex.Number, 1, ex.Class, ex.Message); error = true; status = -6; }
+                catch (SqlServerError ex) { LogError(ex, proc + " " + (ps.Count > 0 ? Convert.ToString(ps[0].Value) : "")); w.Error(ex.Number, 1, ex.Class, ex.Message); error = true; status = -6; }
                 finally { w.InProc = false; }
                 w.ReturnStatus(status);
                 if (!error)

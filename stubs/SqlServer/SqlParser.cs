@@ -169,6 +169,7 @@ namespace SqlServerStandIn
                 if (kw == "ALTER") return false;
             }
             if (u == "ROLLBACK" && prev != null && prev.Is("WITH")) return false;
+            if (kw == "ALTER" && (u == "DROP" || u == "ALTER" || u == "SET")) return false;
             if ((u == "DELETE" || u == "UPDATE") && prev != null && (prev.Is("ON") || prev.Is("FOR"))) return false;
             if (u == "IF" && st.T.Count > j + 1 && st.T[j + 1].Is("EXISTS") && prev != null && prev.IsName && !Starts.Contains(prev.T)) return false;
             if (u == "EXEC" || u == "EXECUTE") { if (kw == "INSERT" && !seenValues) return false; }

@@ -114,7 +114,7 @@ namespace SqlServerStandIn
             return 0;
         }
 
-        static string Quote(string name) { return "\"" + name.Replace("\"", "\"\"") + "\""; }
+        static string Quote(string name) { return "`" + name.Replace("`", "``") + "`"; }
         static string Lit(string s) { return "'" + s.Replace("'", "''") + "'"; }
 
         void Run()

@@ -75,9 +75,13 @@ namespace SqlServerStandIn
             acceptThread?.Join(2000);
         }
 
+        static readonly string logFile = Environment.GetEnvironmentVariable("SQLSTANDIN_LOG");
+
         internal static void Log(string text)
         {
-            Console.Error.WriteLine(DateTime.Now.ToString("HH:mm:ss.fff") + " [SqlServer] " + text);
+            string line = DateTime.Now.ToString("HH:mm:ss.fff") + " [SqlServer] " + text;
+            if (string.IsNullOrEmpty(logFile)) { Console.Error.WriteLine(line); return; }
+            lock (typeof(TdsServer)) File.AppendAllText(logFile, line + Environment.NewLine);
         }
 
         void AcceptLoop()

@@ -171,8 +171,8 @@ namespace SqlServerStandIn
             B(0x01);
             I32(0);
             U16(0x09);
-            TypeInfo(type, null);
-            Value(type, value);
+            TypeInfo(type, null, true);
+            Value(type, value, true);
         }
 
         public void ColMetadata(List<ColumnInfo> cols)
@@ -187,7 +187,7 @@ namespace SqlServerStandIn
                 if (c.Nullable) flags |= 0x01;
                 if (c.Identity) flags |= 0x10; else if (c.BaseTable != null) flags |= 0x08;
                 U16(flags);
-                TypeInfo(c.Type, c.BaseTable ?? "");
+                TypeInfo(c.Type, c.BaseTable ?? "", c.Nullable);
                 BVarChar(c.Name);
             }
         }
@@ -224,7 +224,7 @@ namespace SqlServerStandIn
         {
             Flush();
             B(0xD1);
-            for (int i = 0; i < cols.Count; i++) Value(cols[i].Type, values[i]);
+            for (int i = 0; i < cols.Count; i++) Value(cols[i].Type, values[i], cols[i].Nullable);
         }
 
         // ---------- types ----------
@@ -258,9 +258,25 @@ namespace SqlServerStandIn
             return t.Name == "BIGINT" ? 8 : t.Name == "INT" ? 4 : t.Name == "SMALLINT" ? 2 : 1;
         }
 
-        void TypeInfo(SqlType t, string table)
+        /// <summary>NOT NULL columns of fixed-size types go out with the fixed TDS type (no length byte).</summary>
+        static byte FixedType(SqlType t)
+        {
+            switch (t.Name)
+            {
+                case "INT": return 0x38;
+                case "BIGINT": return 0x7F;
+                case "SMALLINT": return 0x34;
+                case "TINYINT": return 0x30;
+                case "BIT": return 0x32;
+                case "FLOAT": case "REAL": return 0x3E;
+                default: return t.IsDate ? (byte)0x3D : (byte)0;
+            }
+        }
+
+        void TypeInfo(SqlType t, string table, bool nullable)
         {
             byte tt = TdsType(t);
+            if (!nullable && FixedType(t) != 0) { B(FixedType(t)); return; }
             B(tt);
             switch (tt)
             {
@@ -286,10 +302,31 @@ namespace SqlServerStandIn
 
         static readonly byte[] TextPtr = new byte[16];
 
-        void Value(SqlType t, object v)
+        void Value(SqlType t, object v, bool nullable)
         {
             byte tt = TdsType(t);
             if (v is DBNull) v = null;
+            byte ft = nullable ? (byte)0 : FixedType(t);
+            if (ft != 0)
+            {
+                switch (ft)
+                {
+                    case 0x32: B(v != null && Convert.ToBoolean(v) ? 1 : 0); return;
+                    case 0x3E: Raw(BitConverter.GetBytes(v == null ? 0.0 : Convert.ToDouble(v))); return;
+                    case 0x3D:
+                        {
+                            var d = v == null ? new DateTime(1900, 1, 1) : (DateTime)v;
+                            int days = (int)(d.Date - new DateTime(1900, 1, 1)).TotalDays;
+                            uint ticks = (uint)Math.Round(d.TimeOfDay.Ticks * 300.0 / 10000000.0);
+                            if (ticks >= 25920000) { ticks = 0; days++; }
+                            I32(days); I32((int)ticks);
+                            return;
+                        }
+                    default:
+                        ms.Write(BitConverter.GetBytes(v == null ? 0L : Convert.ToInt64(v)), 0, IntLen(t));
+                        return;
+                }
+            }
             switch (tt)
             {
                 case 0x26:

@@ -11,41 +11,67 @@ using Microsoft.Reporting.WinForms;
 using Microsoft.Win32;
 using TORRELIOServer;
 using Xunit;
+using static DalvaNix.Tests.Desktop;
 
 namespace DalvaNix.Tests
 {
     // The report jobs as the client runs them: a generator or report form asks over the client's wire, the
     // service's own command handler answers from a database in the SQL Server stand-in, and the rows the
     // report's viewer is bound to are read back.
-    [Collection("Desktop")]
-    public class ReportTests : IDisposable
+    // One SQL Server stand-in for the report tests, and a registry of this process's own (Mono keeps it in
+    // files) so that the connection string the service reads meets no other test run.
+    public sealed class ReportDatabase : IDisposable
     {
         readonly string folder = Path.Combine(Path.GetTempPath(), "dalvanix-reports-" + Guid.NewGuid().ToString("N"));
         readonly SqlServerStandIn.TdsServer sql;
-        readonly WireServer service = new WireServer(AsynchronousSocketListener.AnswerCommand);
-        readonly string cs;
-        readonly string ray, ada, staff;
+        int count;
 
-        public ReportTests(Desktop desktop)
+        public ReportDatabase()
         {
-            // A registry of this process's own (Mono keeps it in files), so the connection string set here
-            // meets no other test run.
             Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
             sql = new SqlServerStandIn.TdsServer(Path.Combine(folder, "data"), "REPORTS", "Pw12345!", 0);
             sql.Start();
+        }
+
+        // A new database with the installer's tables, which the service is pointed at.
+        public string Create()
+        {
             string master = "Data Source=127.0.0.1," + sql.Port + ";User ID=sa;Password=Pw12345!;Encrypt=False";
-            Execute(master, "CREATE DATABASE Reports");
-            cs = master + ";Initial Catalog=Reports";
+            string name = "Reports" + ++count;
+            ReportTests.Execute(master, "CREATE DATABASE " + name);
+            string cs = master + ";Initial Catalog=" + name;
             string root = AppDomain.CurrentDomain.BaseDirectory;
             while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
                 root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
             string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
             foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE TABLE [^\"]+)\"\\)"))
-                Execute(cs, m.Groups[1].Value);
+                ReportTests.Execute(cs, m.Groups[1].Value);
             Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER").SetValue("ConnectionString", cs);
+            return cs;
+        }
+
+        public void Dispose()
+        {
+            sql.Stop();
+            try { Directory.Delete(folder, true); } catch (IOException) { }
+        }
+    }
+
+    // The report jobs as the client runs them: a generator or report form asks over the client's wire, the
+    // service's own command handler answers from a database in the SQL Server stand-in, and the rows the
+    // report's viewer is bound to are read back.
+    [Collection("Desktop")]
+    public class ReportTests : IClassFixture<ReportDatabase>, IDisposable
+    {
+        readonly WireServer service = new WireServer(AsynchronousSocketListener.AnswerCommand);
+        readonly string cs;
+        readonly string ray, ada, staff;
+
+        public ReportTests(Desktop desktop, ReportDatabase database)
+        {
+            cs = database.Create();
             Global.ServerLocation = "127.0.0.1";
             Global.CommandPort = service.Port;
-
             Execute(cs, "INSERT INTO AccessLevels (AccessLevelName) VALUES (@p0)", "Staff");
             Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, Initial, AdminBoolean) VALUES (@p0, @p1, @p2, @p3)", "Ray", "Ortiz", "J", false);
             Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, Initial, AdminBoolean) VALUES (@p0, @p1, @p2, @p3)", "Ada", "Lane", "", true);
@@ -57,11 +83,9 @@ namespace DalvaNix.Tests
         public void Dispose()
         {
             service.Dispose();
-            sql.Stop();
-            try { Directory.Delete(folder, true); } catch (IOException) { }
         }
 
-        void Execute(string connection, string text, params object[] values)
+        internal static void Execute(string connection, string text, params object[] values)
         {
             using (SqlConnection c = new SqlConnection(connection))
             using (SqlCommand cmd = new SqlCommand(text, c))
@@ -98,11 +122,6 @@ namespace DalvaNix.Tests
         {
             Field<DateTimePicker>(generator, "_DateTimePicker1").Value = start;
             Field<DateTimePicker>(generator, "DateTimePicker2").Value = end;
-        }
-
-        static T Field<T>(object form, string name)
-        {
-            return (T)form.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
         }
 
         // Runs what opens a report modally and returns the rows its viewer shows, then closes it.

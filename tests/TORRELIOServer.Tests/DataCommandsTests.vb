@@ -202,6 +202,7 @@ Public Class DataCommandsTests
         Send("584", "Data3", "Badge")
         Assert.Equal({"30", "0130", "07:30", "Badge"}, {Send("539"), Send("582"), Send("516"), Send("518", "Data3")})
         Send("504", "old entry", "MESSAGE", "1", "", "", "", "", "", "", "", "", "", "", "", "", "")
+        Assert.Equal("1", ServiceDatabase.Scalar("SELECT COUNT(*) FROM History WHERE Message = 'old entry'"))
         Send("580", Date.Now.AddDays(1).ToShortDateString, "1")
         Assert.Equal("0", ServiceDatabase.Scalar("SELECT COUNT(*) FROM History WHERE Message = 'old entry'"))
     End Sub

@@ -28,10 +28,10 @@ Public Class DeviceFixture
         Sql = New SqlServerStandIn.TdsServer(Path.Combine(Folder, "sql"), "TEST", "Test_pw1", 0)
         Sql.Start()
         Dim master As String = "Data Source=127.0.0.1," & Sql.Port & ";User ID=sa;Password=Test_pw1;Encrypt=False"
-        Execute(master, "CREATE DATABASE [Devices] COLLATE SQL_Latin1_General_CP1_CI_AS;")
+        ExecuteOn(master, "CREATE DATABASE [Devices] COLLATE SQL_Latin1_General_CP1_CI_AS;")
         ConnectionString = master & ";Initial Catalog=Devices"
         For Each statement As String In InstallerScript()
-            Execute(ConnectionString, statement)
+            ExecuteOn(ConnectionString, statement)
         Next
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\HMSSERVER")
             SavedConnectionString = key.GetValue("ConnectionString")
@@ -62,7 +62,7 @@ Public Class DeviceFixture
         l.Stop()
     End Function
 
-    Private Shared Sub Execute(ByVal cs As String, ByVal sql As String, ByVal ParamArray values() As Object)
+    Private Shared Sub ExecuteOn(ByVal cs As String, ByVal sql As String, ByVal ParamArray values() As Object)
         Using c As New SqlConnection(cs), cmd As New SqlCommand(sql, c)
             For i As Integer = 0 To values.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, values(i))
@@ -73,7 +73,7 @@ Public Class DeviceFixture
     End Sub
 
     Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
-        Execute(ConnectionString, sql, values)
+        ExecuteOn(ConnectionString, sql, values)
     End Sub
 
     Public Function Rows(ByVal sql As String, ByVal ParamArray values() As Object) As DataRow()
@@ -153,7 +153,7 @@ Public Class DeviceFixture
         Dim device = AddDevice(type, c.Port, password)
         device.Controller = c
         Send("102|" & device.ID & "|||HIGH")
-        Assert.True(WaitFor(Function() Send("133|" & device.ID) = "TRUE"), "device " & type & " connects")
+        Assert.True(WaitFor(Function() Send("133|" & device.ID) = "TRUE"), "device " & type & " connects" & String.Join(" / ", Rows("SELECT * FROM History").Select(Function(r) r("ActionID").ToString & ":" & r("Message").ToString.Trim)) & " RX " & String.Join(",", c.ReceivedSoFar()) & " DEV " & String.Join(",", Rows("SELECT * FROM Devices").Select(Function(r) String.Join(";", r.ItemArray))))
         Return device
     End Function
 
