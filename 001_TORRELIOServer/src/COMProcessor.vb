@@ -134,9 +134,9 @@ Class ComProcessor
                         ' The table entry and both sub-queues must exist before the worker
                         ' starts, because the worker receives only the slot index.
                         [Global].ConnectionThreadTable(deviceThreadPos) = deviceId
-                        [Global].SubQueueHigh(deviceThreadPos) = New Queue
+                        [Global].SubQueueHigh(deviceThreadPos) = Queue.Synchronized(New Queue)
                         [Global].SubQueueHigh(deviceThreadPos).Clear()
-                        [Global].SubQueueLow(deviceThreadPos) = New Queue
+                        [Global].SubQueueLow(deviceThreadPos) = Queue.Synchronized(New Queue)
                         [Global].SubQueueLow(deviceThreadPos).Clear()
 
                         tmpMessage(9) = ""

@@ -250,9 +250,9 @@ Partial Public Class DataAccess
         Return CmdParameterValue("SyncInterval")
     End Function
 
-    '517
+    '517: with the FullName ("Last, First") the client's name box shows.
     Public Function RetrieveEntireCardholdersDataset() As String
-        Return CmdDatasetReply(CmdFill("SELECT * FROM Cardholders", "Cardholders"))
+        Return CmdDatasetReply(CmdFill("SELECT *, RTRIM(LastName) + ', ' + RTRIM(FirstName) AS FullName FROM Cardholders", "Cardholders"))
     End Function
 
     '518

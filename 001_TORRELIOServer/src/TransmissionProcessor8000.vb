@@ -165,9 +165,9 @@ Public Class TransmissionProcessor8000
                 If item(5) = "210" Then DoorName = remote.RetrieveDoorName(deviceID, 0)
                 If item(5) = "211" Then DoorName = remote.RetrieveDoorName(deviceID, 1)
                 If line.Contains(If(item(9), "")) Then
-                    remote.Log(item(7), item(3), 0, "", "", "", "", "", "", "", "", DoorName, "", DoorName, "", "", "")
+                    remote.Log(item(7), item(3), 0, "", "", "", "", "", "", "", DoorName, "", DoorName, "", "", "")
                 Else
-                    remote.Log("Command not confirmed by the device: " & item(2), "FAIL", 0, "", "", "", "", "", "", "", "", DoorName, "", DoorName, "", "", "")
+                    remote.Log("Command not confirmed by the device: " & item(2), "FAIL", 0, "", "", "", "", "", "", "", DoorName, "", DoorName, "", "", "")
                 End If
         End Select
     End Sub

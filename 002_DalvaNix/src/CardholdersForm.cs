@@ -4030,6 +4030,7 @@ namespace DalvaNix
 
         private void CardExpires_CheckedChanged(object sender, EventArgs e)
         {
+            if (CardListBox.SelectedIndex == -1) return; // no card selected: only the display is being cleared
             int CurrentIndex;
             var CurrentCard = CardNumber.Text;
             CurrentIndex = FindCardNumberIndex(CurrentCard.Trim());
@@ -4063,6 +4064,7 @@ namespace DalvaNix
 
         private void ExpirationDatePicker_ValueChanged(object sender, EventArgs e)
         {
+            if (CardListBox.SelectedIndex == -1) return; // no card selected: only the display is being cleared
             int CurrentIndex;
             var CurrentCard = CardNumber.Text;
             CurrentIndex = FindCardNumberIndex(CurrentCard.Trim());
@@ -4274,6 +4276,7 @@ namespace DalvaNix
 
         private void LockdownChkBox_CheckedChanged(object sender, EventArgs e)
         {
+            if (CardListBox.SelectedIndex == -1) return; // no card selected: only the display is being cleared
             try
             {
                 int CurrentIndex;
@@ -4302,6 +4305,7 @@ namespace DalvaNix
 
         private void normalModeCardchkbox_CheckedChanged(object sender, EventArgs e)
         {
+            if (CardListBox.SelectedIndex == -1) return; // no card selected: only the display is being cleared
             try
             {
                 int CurrentIndex;

@@ -22,6 +22,11 @@ namespace SqlServerStandIn
         public ReturnSignal(int v) { Value = v; }
     }
 
+    internal class LoopSignal : Exception
+    {
+        public bool Break;
+    }
+
     internal class ProcArg
     {
         public string Name;
@@ -107,9 +112,19 @@ namespace SqlServerStandIn
         }
 
         // ---------- schema ----------
+        int schemaVersion = -1;
+
+        void SchemaChanged()
+        {
+            schemas.Clear();
+            storage.SchemaChanged(Database);
+        }
+
         internal TableSchema GetTable(string name)
         {
             TableSchema s;
+            int version = storage.SchemaVersion(Database);
+            if (version != schemaVersion) { schemas.Clear(); schemaVersion = version; }
             if (schemas.TryGetValue(name, out s)) return s;
             string canonical;
             using (var k = conn.CreateCommand())
@@ -209,6 +224,7 @@ namespace SqlServerStandIn
                     RunList(stmts);
                 }
                 catch (ReturnSignal) { }
+                catch (LoopSignal) { }
                 catch (SqlServerError ex) { LogError(ex, sql); w.Error(ex.Number, 1, ex.Class, ex.Message); w.Done(TdsWriter.DoneError, 0, false); }
                 finally { w = null; }
             }
@@ -292,6 +308,7 @@ namespace SqlServerStandIn
             if (TranCount == 0)
             {
                 Exec("COMMIT");
+                storage.SchemaChanged(Database);
                 w.EnvChangeBytes(9, new byte[0], Descriptor);
             }
         }
@@ -301,7 +318,7 @@ namespace SqlServerStandIn
             if (TranCount == 0) throw new SqlServerError(3903, 16, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.");
             Exec("ROLLBACK");
             TranCount = 0;
-            schemas.Clear();
+            SchemaChanged();
             w.EnvChangeBytes(10, new byte[0], Descriptor);
         }
 
@@ -325,7 +342,11 @@ namespace SqlServerStandIn
             {
                 var wh = (WhileStmt)s;
                 int guard = 0;
-                while (Condition(wh.Cond) && guard++ < 1000000) Run(wh.Body);
+                while (Condition(wh.Cond) && guard++ < 1000000)
+                {
+                    try { Run(wh.Body); }
+                    catch (LoopSignal l) { if (l.Break) break; }
+                }
                 return;
             }
             var st = (SimpleStmt)s;
@@ -483,7 +504,9 @@ namespace SqlServerStandIn
                         if (t.Count > 1) { object r = Eval(t.GetRange(1, t.Count - 1)); if (r != null) v = Convert.ToInt32(r); }
                         throw new ReturnSignal(v);
                     }
-                case "GRANT": case "WAITFOR": case "BREAK": case "CONTINUE":
+                case "BREAK": throw new LoopSignal { Break = true };
+                case "CONTINUE": throw new LoopSignal();
+                case "GRANT": case "WAITFOR":
                     return;
             }
             throw new SqlServerError(156, 15, "Incorrect syntax near the keyword '" + st.Toks[0].T + "'.");
@@ -645,7 +668,9 @@ namespace SqlServerStandIn
         {
             var tr = SqlTranslator.Translate(this, t);
             SqlFunctions.PendingError = null;
-            Exec("SAVEPOINT __stmt");
+            // one statement is atomic: its own write transaction, or a savepoint inside an open one
+            bool own = TranCount == 0;
+            Exec(own ? "BEGIN IMMEDIATE" : "SAVEPOINT __stmt");
             int n;
             try
             {
@@ -653,11 +678,11 @@ namespace SqlServerStandIn
                 CheckPending();
                 if (kw == "INSERT" && n > 0 && tr.Target != null && tr.Target.IdentityCol != null)
                     using (var k = conn.CreateCommand()) { k.CommandText = "SELECT last_insert_rowid()"; Identity = Convert.ToInt64(k.ExecuteScalar()); }
-                Exec("RELEASE __stmt");
+                Exec(own ? "COMMIT" : "RELEASE __stmt");
             }
             catch
             {
-                try { Exec("ROLLBACK TO __stmt"); Exec("RELEASE __stmt"); } catch { }
+                try { if (own) Exec("ROLLBACK"); else { Exec("ROLLBACK TO __stmt"); Exec("RELEASE __stmt"); } } catch { }
                 throw;
             }
             if (n < 0) n = 0;
@@ -846,6 +871,7 @@ namespace SqlServerStandIn
                 sb.Append(' ').Append(type.StorageType);
                 if (def.NotNull) sb.Append(" NOT NULL");
                 if (unique) sb.Append(" UNIQUE");
+                if (dflt != null) sb.Append(" DEFAULT (__cv(" + Lit(type.ToString()) + ", " + dflt + ", " + Lit(def.Name) + "))");
             }
             return new ParsedColumn { Def = def, Sql = sb.ToString() };
         }
@@ -923,7 +949,7 @@ namespace SqlServerStandIn
             Exec("CREATE TABLE " + Quote(name) + " (" + string.Join(", ", defs) + ")");
             int ord = 0;
             foreach (var c in cols) InsertMeta(name, c.Def, ++ord);
-            schemas.Remove(name);
+            SchemaChanged();
             Done(0, false);
         }
 
@@ -975,7 +1001,7 @@ namespace SqlServerStandIn
                             if (sch == null) { if (ifExists) break; throw new SqlServerError(3701, 11, "Cannot drop the table '" + name + "', because it does not exist or you do not have permission."); }
                             Exec("DROP " + what + " " + Quote(sch.Name));
                             Exec("DELETE FROM main.__columns WHERE tbl = " + Lit(sch.Name));
-                            schemas.Clear();
+                            SchemaChanged();
                             break;
                         }
                     case "PROC":
@@ -1076,7 +1102,7 @@ namespace SqlServerStandIn
                     if (pc.Def.Default != null) sql += " DEFAULT (" + pc.Def.Default + ")";
                     Exec("ALTER TABLE " + Quote(sch.Name) + " ADD COLUMN " + sql);
                     InsertMeta(sch.Name, pc.Def, ++ord);
-                    schemas.Clear();
+                    SchemaChanged();
                     sch = GetTable(sch.Name);
                 }
                 Done(0, false);
@@ -1095,7 +1121,7 @@ namespace SqlServerStandIn
                     if (c == null) throw new SqlServerError(4924, 16, "ALTER TABLE DROP COLUMN failed because column '" + col + "' does not exist in table '" + sch.Name + "'.");
                     Exec("ALTER TABLE " + Quote(sch.Name) + " DROP COLUMN " + Quote(c.Name));
                     Exec("DELETE FROM main.__columns WHERE tbl = " + Lit(sch.Name) + " AND col = " + Lit(c.Name));
-                    schemas.Clear();
+                    SchemaChanged();
                     sch = GetTable(sch.Name);
                     if (p < t.Count && t[p].K == TK.Comma) p++;
                     if (p < t.Count && t[p].Is("COLUMN")) p++;
@@ -1113,7 +1139,7 @@ namespace SqlServerStandIn
                 var type = ReadType(t, ref p);
                 bool notNull = p + 1 < t.Count && t[p].Is("NOT") && t[p + 1].Is("NULL");
                 Exec("UPDATE main.__columns SET type = " + Lit(type.ToString()) + ", nn = " + (notNull ? 1 : 0) + " WHERE tbl = " + Lit(sch.Name) + " AND col = " + Lit(c.Name));
-                schemas.Clear();
+                SchemaChanged();
                 Done(0, false);
                 return;
             }
@@ -1355,7 +1381,7 @@ namespace SqlServerStandIn
                 Exec("ALTER TABLE " + Quote(sch.Name) + " RENAME TO " + Quote(newName));
                 Exec("UPDATE main.__columns SET tbl = " + Lit(newName) + " WHERE tbl = " + Lit(sch.Name));
             }
-            schemas.Clear();
+            SchemaChanged();
             w.Info(15477, 1, 10, "Caution: Changing any part of an object name could break scripts and stored procedures.");
             return 0;
         }

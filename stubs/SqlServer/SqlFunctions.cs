@@ -303,6 +303,18 @@ namespace SqlServerStandIn
             return Convert.ToString(a, CultureInfo.InvariantCulture);
         }
 
+        [SqliteFunction(Name = "__pad", Arguments = 2, FuncType = FunctionType.Scalar)]
+        public class Pad : SqliteFunction
+        {
+            public override object Invoke(object[] args)
+            {
+                if (args[0] == null || args[0] is DBNull) return null;
+                string s = ToText(args[0]);
+                int n = Convert.ToInt32(args[1]);
+                return s.Length < n ? s.PadRight(n) : s;
+            }
+        }
+
         [SqliteFunction(Name = "__newid", Arguments = 0, FuncType = FunctionType.Scalar)]
         public class NewId : SqliteFunction
         {

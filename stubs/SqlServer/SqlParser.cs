@@ -261,7 +261,7 @@ namespace SqlServerStandIn
                 var t = st.Cur;
                 if (depth == 0 && t.K == TK.Semi) { if (!isCond) st.P++; break; }
                 if (depth == 0 && t.Is("GO")) break;
-                if (depth == 0 && (list.Count > 0 || isCond) && IsStartAt(st, st.P, kw, ref seenSet, seenValues, caseDepth)) break;
+                if (depth == 0 && IsStartAt(st, st.P, kw, ref seenSet, seenValues, caseDepth)) break;
                 if (t.K == TK.LParen) depth++;
                 else if (t.K == TK.RParen) { depth--; if (depth < 0) break; }
                 else if (t.Is("CASE")) caseDepth++;

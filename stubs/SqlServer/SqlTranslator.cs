@@ -126,7 +126,14 @@ namespace SqlServerStandIn
             string kw = t.Count > 0 ? t[0].Up : "";
             if (kw == "INSERT") Insert();
             else if (kw == "UPDATE") Update();
-            else if (kw == "DELETE") { var n = At(1); if (n != null && !n.Is("FROM")) pre[1] = "FROM " + pre[1]; }
+            else if (kw == "DELETE")
+            {
+                int f = 1;
+                while (f < t.Count && txt[f] == "") f++;
+                if (f < t.Count && !t[f].Is("FROM")) pre[f] = "FROM " + pre[f];
+                if (tables.Count > 0) result.Target = tables[0].Schema;
+                if (limitForDml != null && tables.Count > 0) LimitDml(tables[0]);
+            }
             else if (kw == "SELECT") result.Items = Items(0);
             Comparisons();
             Concats();
@@ -155,6 +162,12 @@ namespace SqlServerStandIn
                              || (u == "DELETE" && i == 0 && At(1) != null && !At(1).Is("FROM"));
                 if (!isRef) continue;
                 int p = i + 1;
+                if (i == 0 && (u == "UPDATE" || u == "DELETE") && At(p) != null && At(p).Is("TOP"))
+                {
+                    p += At(p + 1) != null && At(p + 1).K == TK.LParen ? Match(p + 1) - p + 1 : 2;
+                    if (At(p) != null && At(p).Is("PERCENT")) p++;
+                    if (u == "DELETE" && At(p) != null && At(p).Is("FROM")) continue;
+                }
                 while (true)
                 {
                     if (At(p) == null || !(At(p).IsName)) break;
@@ -212,19 +225,19 @@ namespace SqlServerStandIn
             string s = schema.ToUpperInvariant(), n = name.ToUpperInvariant();
             const string userTables = "type='table' AND name NOT LIKE '\\_\\_%' ESCAPE '\\' AND name NOT LIKE 'sqlite%'";
             if (s == "INFORMATION_SCHEMA" && n == "TABLES")
-                return "(SELECT " + Lit(e.Database) + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, 'BASE TABLE' AS TABLE_TYPE FROM main.sqlite_master WHERE " + userTables + ")";
+                return "(SELECT " + Lit(e.Database) + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE CIRT AS TABLE_NAME, 'BASE TABLE' AS TABLE_TYPE FROM main.sqlite_master WHERE " + userTables + ")";
             if (s == "INFORMATION_SCHEMA" && n == "COLUMNS")
-                return "(SELECT " + Lit(e.Database) + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, tbl AS TABLE_NAME, col AS COLUMN_NAME, ord AS ORDINAL_POSITION, " +
+                return "(SELECT " + Lit(e.Database) + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, tbl COLLATE CIRT AS TABLE_NAME, col COLLATE CIRT AS COLUMN_NAME, ord AS ORDINAL_POSITION, " +
                        "lower(substr(type, 1, instr(type || '(', '(') - 1)) AS DATA_TYPE, CASE WHEN instr(type, '(') > 0 THEN CAST(substr(type, instr(type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH, " +
                        "CASE nn WHEN 1 THEN 'NO' ELSE 'YES' END AS IS_NULLABLE FROM main.__columns)";
             if (s == "SYS" && (n == "TABLES" || n == "OBJECTS" || n == "PROCEDURES"))
             {
-                string tablesPart = "SELECT name, rowid AS object_id, 'U' AS type, 'USER_TABLE' AS type_desc FROM main.sqlite_master WHERE " + userTables;
-                string procsPart = "SELECT name, rowid + 1000000 AS object_id, 'P' AS type, 'SQL_STORED_PROCEDURE' AS type_desc FROM main.__procs";
+                string tablesPart = "SELECT name COLLATE CIRT AS name, rowid AS object_id, 'U' AS type, 'USER_TABLE' AS type_desc FROM main.sqlite_master WHERE " + userTables;
+                string procsPart = "SELECT name COLLATE CIRT AS name, rowid + 1000000 AS object_id, 'P' AS type, 'SQL_STORED_PROCEDURE' AS type_desc FROM main.__procs";
                 return "(" + (n == "TABLES" ? tablesPart : n == "PROCEDURES" ? procsPart : tablesPart + " UNION ALL " + procsPart) + ")";
             }
             if (s == "SYS" && n == "COLUMNS")
-                return "(SELECT c.col AS name, m.rowid AS object_id, c.ord AS column_id FROM main.__columns c JOIN main.sqlite_master m ON m.name = c.tbl COLLATE NOCASE)";
+                return "(SELECT c.col COLLATE CIRT AS name, m.rowid AS object_id, c.ord AS column_id FROM main.__columns c JOIN main.sqlite_master m ON m.name = c.tbl COLLATE NOCASE)";
             return null;
         }
 
@@ -684,15 +697,18 @@ namespace SqlServerStandIn
                     if (stop) break;
                 }
             }
-            if (limitForDml != null)
-            {
-                // UPDATE TOP (n): restrict to the first n rows
-                int where = -1;
-                for (int j = 0; j < t.Count; j++) if (t[j].Is("WHERE")) { where = j; break; }
-                string cond = "rowid IN (SELECT rowid FROM " + Quote(tr.Name) + (where >= 0 ? " WHERE " : "");
-                if (where >= 0) { txt[where] = "WHERE " + cond; suf[t.Count - 1] += " LIMIT " + limitForDml + ")"; }
-                else suf[t.Count - 1] += " WHERE " + cond + " LIMIT " + limitForDml + ")";
-            }
+            if (limitForDml != null) LimitDml(tr);
+        }
+
+        /// <summary>UPDATE/DELETE TOP (n): restricts the statement to the first n matching rows.</summary>
+        void LimitDml(TableRef tr)
+        {
+            int where = -1;
+            for (int j = 0; j < t.Count; j++) if (t[j].Is("WHERE")) { where = j; break; }
+            int last = t.Count - 1;
+            string cond = "rowid IN (SELECT rowid FROM " + Quote(tr.Name) + (where >= 0 ? " WHERE " : "");
+            if (where >= 0) { txt[where] = "WHERE " + cond; suf[last] += " LIMIT " + limitForDml + ")"; }
+            else suf[last] += " WHERE " + cond + " LIMIT " + limitForDml + ")";
         }
 
         // ---------- comparisons ----------
@@ -769,8 +785,26 @@ namespace SqlServerStandIn
 
         void Concats()
         {
+            var padded = new HashSet<int>();
             for (int i = 1; i < t.Count - 1; i++)
-                if (t[i].IsOp("+") && (TextAt(i - 1, true) || TextAt(i + 1, false))) txt[i] = "||";
+                if (t[i].IsOp("+") && (TextAt(i - 1, true) || TextAt(i + 1, false)))
+                {
+                    txt[i] = "||";
+                    // a CHAR(n) column keeps its trailing spaces in a concatenation
+                    Pad(i - 1, At(i - 2) != null && At(i - 2).K == TK.Dot ? i - 3 : i - 1, padded);
+                    int end = At(i + 2) != null && At(i + 2).K == TK.Dot ? i + 3 : i + 1;
+                    if (!(At(end + 1) != null && At(end + 1).K == TK.LParen)) Pad(end, i + 1, padded);
+                }
+        }
+
+        void Pad(int colTok, int start, HashSet<int> padded)
+        {
+            if (start < 0 || padded.Contains(colTok)) return;
+            var c = Column(colTok);
+            if (c == null || !c.Type.IsFixedString || c.Type.Length <= 0) return;
+            padded.Add(colTok);
+            pre[start] = "__pad(" + pre[start];
+            suf[colTok] += ", " + c.Type.Length + ")";
         }
     }
 }

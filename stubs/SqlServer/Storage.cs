@@ -68,6 +68,19 @@ namespace SqlServerStandIn
             return c;
         }
 
+        readonly Dictionary<string, int> schemaVersions = new Dictionary<string, int>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>Changes whenever a session changes the tables of a database, so others drop their cached schemas.</summary>
+        public int SchemaVersion(string database)
+        {
+            lock (schemaVersions) { int v; schemaVersions.TryGetValue(database, out v); return v; }
+        }
+
+        public void SchemaChanged(string database)
+        {
+            lock (schemaVersions) { int v; schemaVersions.TryGetValue(database, out v); schemaVersions[database] = v + 1; }
+        }
+
         public string FindDatabase(string name)
         {
             lock (sync)

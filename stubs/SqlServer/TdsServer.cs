@@ -50,25 +50,28 @@ namespace SqlServerStandIn
             acceptThread.Start();
             if (AnswerBrowser)
             {
+                // instances of all stand-ins on this machine, so that whichever holds UDP 1434 answers for each
                 try
                 {
-                    udp = new UdpClient(new IPEndPoint(IPAddress.Loopback, 1434));
-                    udpThread = new Thread(UdpLoop) { IsBackground = true, Name = "SSRP" };
-                    udpThread.Start();
+                    Directory.CreateDirectory(InstancesFolder);
+                    File.WriteAllText(InstanceFile, Port.ToString());
                 }
-                catch (Exception ex)
-                {
-                    Log("UDP 1434 not available (" + ex.Message + "); instance name resolution is off");
-                    udp = null;
-                }
+                catch (Exception ex) { Log("cannot register the instance: " + ex.Message); }
+                udpThread = new Thread(UdpLoop) { IsBackground = true, Name = "SSRP" };
+                udpThread.Start();
             }
         }
+
+        static string InstancesFolder { get { return Path.Combine(Path.GetTempPath(), "sqlserver-standin-instances"); } }
+        string InstanceFile { get { return Path.Combine(InstancesFolder, instanceName.ToUpperInvariant()); } }
 
         public void Stop()
         {
             running = false;
             try { listener?.Stop(); } catch { }
             try { udp?.Close(); } catch { }
+            if (AnswerBrowser)
+                try { if (File.Exists(InstanceFile) && File.ReadAllText(InstanceFile).Trim() == Port.ToString()) File.Delete(InstanceFile); } catch { }
             TdsSession[] all;
             lock (sessions) all = sessions.ToArray();
             foreach (var s in all) s.Close();
@@ -109,10 +112,30 @@ namespace SqlServerStandIn
             lock (sessions) return sessions.ToArray();
         }
 
+        /// <summary>
+        /// SQL Server Browser: holds UDP 127.0.0.1:1434 when it is free (retrying while another stand-in
+        /// holds it) and answers CLNT_UCAST_INST with the TCP port of the instance asked for.
+        /// </summary>
         void UdpLoop()
         {
+            bool logged = false;
             while (running)
             {
+                if (udp == null)
+                {
+                    try
+                    {
+                        udp = new UdpClient(new IPEndPoint(IPAddress.Loopback, 1434));
+                        udp.Client.ReceiveTimeout = 500;
+                    }
+                    catch (Exception ex)
+                    {
+                        if (!logged) { Log("UDP 1434 is taken (" + ex.Message + "); the stand-in holding it answers for " + instanceName); logged = true; }
+                        udp = null;
+                        Thread.Sleep(250);
+                        continue;
+                    }
+                }
                 try
                 {
                     var from = new IPEndPoint(IPAddress.Any, 0);
@@ -121,9 +144,16 @@ namespace SqlServerStandIn
                     string asked = null;
                     if (req[0] == 0x04 && req.Length > 1) asked = Encoding.ASCII.GetString(req, 1, req.Length - 1).TrimEnd('\0');
                     else if (req[0] != 0x02 && req[0] != 0x03) continue;
-                    if (asked != null && !string.Equals(asked, instanceName, StringComparison.OrdinalIgnoreCase)) continue;
-                    string text = "ServerName;" + Environment.MachineName + ";InstanceName;" + instanceName.ToUpperInvariant() +
-                                  ";IsClustered;No;Version;10.50.1600.1;tcp;" + Port + ";;";
+                    string name = instanceName;
+                    int port = Port;
+                    if (asked != null && !string.Equals(asked, instanceName, StringComparison.OrdinalIgnoreCase))
+                    {
+                        string file = Path.Combine(InstancesFolder, asked.ToUpperInvariant());
+                        if (asked.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 || !File.Exists(file) || !int.TryParse(File.ReadAllText(file).Trim(), out port)) continue;
+                        name = asked;
+                    }
+                    string text = "ServerName;" + Environment.MachineName + ";InstanceName;" + name.ToUpperInvariant() +
+                                  ";IsClustered;No;Version;10.50.1600.1;tcp;" + port + ";;";
                     byte[] body = Encoding.ASCII.GetBytes(text);
                     var resp = new byte[3 + body.Length];
                     resp[0] = 0x05;
@@ -132,11 +162,15 @@ namespace SqlServerStandIn
                     Buffer.BlockCopy(body, 0, resp, 3, body.Length);
                     udp.Send(resp, resp.Length, from);
                 }
+                catch (SocketException ex) when (ex.SocketErrorCode == SocketError.TimedOut || ex.SocketErrorCode == SocketError.WouldBlock)
+                {
+                }
                 catch (Exception)
                 {
                     if (!running) return;
                 }
             }
+            try { udp?.Close(); } catch { }
         }
     }
 }

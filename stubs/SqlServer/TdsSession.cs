@@ -123,6 +123,7 @@ namespace SqlServerStandIn
                         if (Engine == null) return;
                         if ((status & 0x08) != 0 || (status & 0x10) != 0) Engine.ResetConnection((status & 0x10) != 0);
                         var w = new TdsWriter(this);
+                        var started = DateTime.UtcNow;
                         try
                         {
                             if (type == 0x01) HandleBatch(payload, w);
@@ -136,6 +137,8 @@ namespace SqlServerStandIn
                             w.Done(TdsWriter.DoneError, 0, false);
                         }
                         Send(0x04, w.Finish());
+                        if ((DateTime.UtcNow - started).TotalMilliseconds > 1000)
+                            TdsServer.Log("slow request (" + (int)(DateTime.UtcNow - started).TotalMilliseconds + " ms), type " + type + ": " + (type == 0x01 ? Encoding.Unicode.GetString(payload, SkipAllHeaders(payload), Math.Min(400, payload.Length - SkipAllHeaders(payload))) : ""));
                         break;
                     case 0x06:
                         {

@@ -39,7 +39,8 @@ namespace DalvaNix.Tests
         static extern IntPtr XOpenDisplay(IntPtr name);
 
         // Runs a form's event handler; each window it opens modally is answered and its text returned in order.
-        public static List<string> Click(Form form, string handler, DialogResult answer = DialogResult.OK)
+        // A dialog of the program's own (not a message box) goes to fill, when given, which drives it.
+        public static List<string> Click(Form form, string handler, DialogResult answer = DialogResult.OK, EventArgs args = null, Action<Form> fill = null)
         {
             List<string> said = new List<string>();
             HashSet<Form> answered = new HashSet<Form>();
@@ -51,11 +52,14 @@ namespace DalvaNix.Tests
                     {
                         FieldInfo text = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
                         said.Add(text != null ? (string)text.GetValue(open) : open.Text);
-                        open.DialogResult = answer;
+                        if (text == null && fill != null)
+                            fill(open);
+                        else
+                            open.DialogResult = answer;
                     }
                 };
                 timer.Start();
-                form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, args ?? EventArgs.Empty });
             }
             Application.DoEvents(); // takes the quit message a handler's Application.Exit leaves, so later windows still run
             return said;

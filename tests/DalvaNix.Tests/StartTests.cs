@@ -68,6 +68,16 @@ namespace DalvaNix.Tests
         }
 
         [Fact]
+        public void TitleShowsWhereNoAddressesCanBeListed()
+        {
+            using (Main main = new Main())
+            {
+                main.PostMainTitleInfo();
+                Assert.Equal("Melveza Management System (TORRELIO) Client - Version " + Application.ProductVersion + " -  - " + Environment.MachineName, main.Text);
+            }
+        }
+
+        [Fact]
         public void SendsCommandAndFieldsToServerNamedAtCallTime()
         {
             ServerCommunications s = new ServerCommunications();

@@ -6,7 +6,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using Microsoft.Win32;
 using SqlServerStandIn;
 using Xunit;
 
@@ -15,13 +14,12 @@ using Xunit;
 namespace ServerManager.Tests
 {
     // What every test here needs: an X display for Mono's Windows Forms (a private Xvfb when none is set,
-    // ending with this process), the SQL Server stand-in in-process, and the registry value put back afterwards.
+    // ending with this process), the SQL Server stand-in in-process, and a private registry (Mono's file store).
     public sealed class Desktop : IDisposable
     {
         public const string SaPassword = "Sm-Test-1";
         public readonly TdsServer Sql;
         readonly string folder = Path.Combine(Path.GetTempPath(), "sm-tests-" + Guid.NewGuid().ToString("N"));
-        readonly object savedConnectionString;
 
         public Desktop()
         {
@@ -31,17 +29,13 @@ namespace ServerManager.Tests
                 Environment.SetEnvironmentVariable("DISPLAY", ":" + Process.Start(x).StandardOutput.ReadLine());
             }
             Directory.CreateDirectory(folder);
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
             Sql = new TdsServer(folder, "SMTEST", SaPassword, 0);
             Sql.Start();
-            using (RegistryKey key = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\HMSSERVER"))
-                savedConnectionString = key == null ? null : key.GetValue("ConnectionString");
         }
 
         public void Dispose()
         {
-            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER"))
-                if (savedConnectionString == null) key.DeleteValue("ConnectionString", false);
-                else key.SetValue("ConnectionString", savedConnectionString);
             Sql.Stop();
             Directory.Delete(folder, true);
         }

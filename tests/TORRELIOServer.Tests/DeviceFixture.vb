@@ -25,6 +25,9 @@ Public Class DeviceFixture
     Private Shared Serial As Integer
 
     Public Sub New()
+        ' A registry of this process's own (Mono keeps it in files), so that test runs in other
+        ' processes cannot point this service at their database; works if nothing read it yet.
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "torrelio-registry-" & Diagnostics.Process.GetCurrentProcess().Id))
         Sql = New SqlServerStandIn.TdsServer(Path.Combine(Folder, "sql"), "TEST", "Test_pw1", 0)
         Sql.Start()
         Dim master As String = "Data Source=127.0.0.1," & Sql.Port & ";User ID=sa;Password=Test_pw1;Encrypt=False"
@@ -153,7 +156,7 @@ Public Class DeviceFixture
         Dim device = AddDevice(type, c.Port, password)
         device.Controller = c
         Send("102|" & device.ID & "|||HIGH")
-        Assert.True(WaitFor(Function() Send("133|" & device.ID) = "TRUE"), "device " & type & " connects" & String.Join(" / ", Rows("SELECT * FROM History").Select(Function(r) r("ActionID").ToString & ":" & r("Message").ToString.Trim)) & " RX " & String.Join(",", c.ReceivedSoFar()) & " DEV " & String.Join(",", Rows("SELECT * FROM Devices").Select(Function(r) String.Join(";", r.ItemArray))))
+        Assert.True(WaitFor(Function() Send("133|" & device.ID) = "TRUE"), "device " & type & " connects")
         Return device
     End Function
 
@@ -197,6 +200,8 @@ Public Class DeviceFixture
         TORRELIOServer.[Global].SQLDBCommandProcessorTimer.Stop()
         Service.Finish()
         Threading.Thread.Sleep(1500)
+        TORRELIOServer.[Global].ReconnectTimer.Stop()
+        TORRELIOServer.[Global].MainQueueEvent = New Threading.AutoResetEvent(False)
         Controllers.Dispose()
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\HMSSERVER")
             If SavedConnectionString Is Nothing Then key.DeleteValue("ConnectionString", False) Else key.SetValue("ConnectionString", SavedConnectionString)

@@ -55,7 +55,7 @@ Public Class DeviceWorkerTests
         For m As Integer = 0 To 2
             F.Send(codes(m))
             For Each d In devices
-                Assert.True(WaitFor(Function() d.Controller.Doors.All(Function(x) x.Mode = modes(m))), codes(m) & " type " & d.Controller.Type)
+                Assert.True(WaitFor(Function() d.Controller.Doors.All(Function(x) x.Mode = modes(m))), codes(m) & " type " & d.Controller.Type & String.Join(",", d.Controller.ReceivedSoFar()))
             Next
         Next
         Dim one = devices(0), pico = devices(1), j = devices(2), t8 = devices(3)
@@ -130,18 +130,18 @@ Public Class DeviceWorkerTests
     Public Sub ReconnectAfterRestartAndMonitorUnlock()
         Dim d = F.Connect("8")
         d.Controller.Stop()
-        Assert.True(WaitFor(Function() F.Send("133|" & d.ID) = "FALSE"))
+        Assert.True(WaitFor(Function() F.Send("133|" & d.ID) = "FALSE"), "dropped")
         d.Controller = F.Controllers.Add("8", d.Port)
         TORRELIOServer.[Global].ReconnectTimer.Interval = 1000
         Try
-            Assert.True(WaitFor(Function() F.Send("133|" & d.ID) = "TRUE"))
+            Assert.True(WaitFor(Function() F.Send("133|" & d.ID) = "TRUE"), "reconnected")
         Finally
             TORRELIOServer.[Global].ReconnectTimer.Interval = TORRELIOServer.[Global].ReconnectInterval
         End Try
         F.Retire(d)
         Dim one = F.Connect("150")
         F.Execute("INSERT INTO CommandQueue (Command, Parameter1) VALUES ('RTE', @p0)", one.Doors(3))
-        Assert.True(WaitFor(Function() one.Controller.ReceivedSoFar().Contains("F01033")))
+        Assert.True(WaitFor(Function() one.Controller.ReceivedSoFar().Contains("F010303")), "RTE " & String.Join(",", one.Controller.ReceivedSoFar().Where(Function(x) x <> "F500")))
         Assert.True(WaitFor(Function() F.Logged(0, "Message", "Access Granted by Operator: SQL_DB_ADMIN")))
         Assert.Equal("", F.Value("SELECT Command FROM CommandQueue WHERE Parameter1 = @p0", one.Doors(3)))
         F.Retire(one)

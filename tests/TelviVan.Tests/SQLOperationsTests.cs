@@ -8,29 +8,24 @@ using Xunit;
 namespace TelviVan.Tests
 {
     // The SQL Server stand-in in-process as the instance .\TVTEST (SSRP on UDP 1434) with the sa password the
-    // installer uses; the registry value is put back afterwards.
+    // installer uses; with a private registry (Mono's file store).
     public sealed class Instance : IDisposable
     {
         public const string Name = "TVTEST";
         public const string SaPassword = "SA_PASSWORD_PLACEHOLDER";
         public readonly TdsServer Sql;
         readonly string folder = Path.Combine(Path.GetTempPath(), "tv-tests-" + Guid.NewGuid().ToString("N"));
-        readonly object savedConnectionString;
 
         public Instance()
         {
             Directory.CreateDirectory(folder);
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
             Sql = new TdsServer(folder, Name, SaPassword, 0) { AnswerBrowser = true };
             Sql.Start();
-            using (RegistryKey key = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\HMSSERVER"))
-                savedConnectionString = key == null ? null : key.GetValue("ConnectionString");
         }
 
         public void Dispose()
         {
-            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER"))
-                if (savedConnectionString == null) key.DeleteValue("ConnectionString", false);
-                else key.SetValue("ConnectionString", savedConnectionString);
             Sql.Stop();
             Directory.Delete(folder, true);
         }

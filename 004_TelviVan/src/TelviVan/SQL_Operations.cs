@@ -42,7 +42,7 @@ namespace TelviVan
             try
             {
                 ProcessStartInfo ssmsInstallerProcessInfo = new ProcessStartInfo();
-                ssmsInstallerProcessInfo.FileName = ".\\\\SQLServer\\vs_SSMS.exe";
+                ssmsInstallerProcessInfo.FileName = System.IO.Path.Combine(".", "SQLServer", "vs_SSMS.exe");
                 ssmsInstallerProcessInfo.UseShellExecute = false;
                 ssmsInstallerProcessInfo.Arguments = "";
                 // Standard output is redirected but never read; if the installer writes more than

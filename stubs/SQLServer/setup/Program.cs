@@ -33,7 +33,8 @@ namespace SQLServerSetup
                 return 0;
             }
 
-            string folder = AppDomain.CurrentDomain.BaseDirectory;
+            // TelviVan starts it as .\\SQLServer\setup.exe, so its own folder is found from that path with the separators turned round.
+            string folder = Path.GetDirectoryName(Path.GetFullPath(typeof(Program).Assembly.Location.Replace('\\', '/')));
             string data = Path.Combine(folder, "Data", instance);
             Directory.CreateDirectory(data);
             int port;

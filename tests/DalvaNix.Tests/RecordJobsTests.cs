@@ -1,0 +1,361 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SqlClient;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using TORRELIOServer;
+using Xunit;
+using static DalvaNix.Tests.Desktop;
+
+namespace DalvaNix.Tests
+{
+    // The client's record-keeping jobs (cardholders, cards, search, deletes, imports, access levels, schedules,
+    // holidays) through the forms' own handlers, answered by the service's command handler from a database made
+    // as the installer makes it and checked as the service checks it at start.
+    [Collection("Desktop")]
+    public class RecordJobsTests : IClassFixture<ReportDatabase>, IDisposable
+    {
+        readonly WireServer service = new WireServer(AsynchronousSocketListener.AnswerCommand);
+        readonly string cs;
+
+        public RecordJobsTests(Desktop desktop, ReportDatabase database)
+        {
+            cs = database.Create();
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
+                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
+            string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
+            foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE PROCEDURE [^\"]+)\"\\)"))
+                ReportTests.Execute(cs, m.Groups[1].Value);
+            ReportTests.Execute(cs, "INSERT INTO DatabaseParameters (Parameter, Value) VALUES ('Version', '7.0')");
+            Activator.CreateInstance(typeof(AsynchronousSocketListener).Assembly.GetType("TORRELIOServer.DatabaseChecker")).GetType().GetMethod("DatabaseIntegrityCheck")
+                .Invoke(Activator.CreateInstance(typeof(AsynchronousSocketListener).Assembly.GetType("TORRELIOServer.DatabaseChecker"), true), null);
+            ReportTests.Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, AdminBoolean, AdminLogin, AdminPassword) VALUES ('Default', 'Admin', 1, 'admin', @p0)", new Cryptography().CreateDBPassword("password"));
+            Global.ServerLocation = "127.0.0.1";
+            Global.CommandPort = service.Port;
+            Global.AdminID = Value("SELECT ID FROM Cardholders");
+            Global.AdminName = "Admin, Default";
+        }
+
+        public void Dispose()
+        {
+            service.Dispose();
+            File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"));
+        }
+
+        string Value(string sql, params object[] values)
+        {
+            return Table(sql, values).Rows.Cast<DataRow>().Select(r => Convert.ToString(r[0]).Trim()).FirstOrDefault();
+        }
+
+        DataTable Table(string sql, params object[] values)
+        {
+            DataTable table = new DataTable();
+            using (SqlDataAdapter adapter = new SqlDataAdapter(sql, cs))
+            {
+                for (int i = 0; i < values.Length; i++)
+                    adapter.SelectCommand.Parameters.AddWithValue("@p" + i, values[i]);
+                adapter.Fill(table);
+            }
+            return table;
+        }
+
+        static List<string> Tool(CardholdersForm form, int button, DialogResult answer = DialogResult.OK, Action<Form> fill = null)
+        {
+            ToolBar bar = Field<ToolBar>(form, "_ToolBar1");
+            return Click(form, "ToolBar1_ButtonClick", answer, new ToolBarButtonClickEventArgs(bar.Buttons[button]), fill);
+        }
+
+        static void Text(Form form, string field, string text)
+        {
+            Field<Control>(form, field).Text = text;
+        }
+
+        static void Call(object target, string method, params object[] args)
+        {
+            target.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).Invoke(target, args);
+        }
+
+        string Holder(string first, string last)
+        {
+            ReportTests.Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, AdminBoolean) VALUES (@p0, @p1, 0)", first, last);
+            return Value("SELECT ID FROM Cardholders WHERE LastName = @p0", last);
+        }
+
+        string Level(string name)
+        {
+            ReportTests.Execute(cs, "INSERT INTO AccessLevels (AccessLevelName) VALUES (@p0)", name);
+            return Value("SELECT ID FROM AccessLevels WHERE AccessLevelName = @p0", name);
+        }
+
+        void Card(string cardID, string holder, string level)
+        {
+            ReportTests.Execute(cs, "INSERT INTO Cards (CardID, CardholderID, AccessLevel, CreationDate, Status, CardExpires, PanicModeSetCard, PanicModeResetCard) VALUES (@p0, @p1, @p2, @p3, 'Active', 0, 0, 0)", cardID, holder, level, DateTime.Now);
+        }
+
+        // The Cardholders window opened on the given cardholder and put in edit mode.
+        static CardholdersForm Edit(string last)
+        {
+            CardholdersForm form = new CardholdersForm();
+            Click(form, "CardholdersForm_Load");
+            ComboBox names = Field<ComboBox>(form, "_LastNameBox");
+            names.SelectedIndex = names.Items.Cast<DataRowView>().ToList().FindIndex(v => v["LastName"].ToString().Trim() == last);
+            Click(form, "LastNameBox_SelectionChangeCommitted");
+            Tool(form, 0);
+            return form;
+        }
+
+        static void Dump(CardholdersForm form, string what)
+        {
+            File.AppendAllText("/tmp/rj/dump.txt", what + ": " + string.Join(" / ", Field<DataSet>(form, "CardLevels").Tables["Cards"].Rows.Cast<DataRow>().Where(r => r.RowState != DataRowState.Deleted).Select(r => string.Join(",", r.ItemArray))) + "\n");
+        }
+
+        static void AddCard(Form dialog, string cardID, bool pad, string digits)
+        {
+            ((AddCard)dialog).UniformIDLength.Checked = pad;
+            ((AddCard)dialog).DigitLength.Text = digits;
+            ((AddCard)dialog).CardID.Text = cardID;
+            Click(dialog, "AddCardOK_Click");
+        }
+
+        [Fact]
+        public void CardholderIsAddedEditedBrowsedMadeAdminRenamedAndDeleted()
+        {
+            using (CardholdersForm form = new CardholdersForm())
+            {
+                Assert.Empty(Click(form, "CardholdersForm_Load"));
+                Tool(form, 1);
+                Text(form, "FirstName", "Ray");
+                Text(form, "LastNameTextBox", "Ortiz");
+                Text(form, "Address1Text", "1 Main St");
+                Text(form, "Phone1Text", "555-0100");
+                Text(form, "CompanyText", "Acme");
+                Text(form, "Data1Text", "Blue");
+                Assert.Empty(Tool(form, 4));
+                DataRow ray = Table("SELECT * FROM Cardholders WHERE LastName = 'Ortiz'").Rows[0];
+                Assert.Equal(new[] { "Ray", "1 Main St", "555-0100", "Acme", "Blue" }, new[] { "FirstName", "Address1", "Phone1", "Company", "Data1" }.Select(c => ray[c].ToString().Trim()));
+                Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
+
+                // Edit: an administrator with a login and password, who can then log in.
+                Tool(form, 0);
+                Text(form, "CityText", "Springfield");
+                Field<CheckBox>(form, "_AdminCheck").Checked = true;
+                Text(form, "AdminLogin", "ray");
+                Text(form, "_AdminPassword", "secret1");
+                Text(form, "AdminPasswordVerification", "secret1");
+                Assert.Empty(Tool(form, 4));
+                Assert.Equal("Springfield", Value("SELECT City FROM Cardholders WHERE LastName = 'Ortiz'"));
+                Assert.Equal("True", new ServerDataAccess().LookupEncryptedLogin("ray", "secret1"));
+
+                // Browse back and forth, refresh.
+                Tool(form, 12);
+                Assert.Equal("Admin, Default", Field<ComboBox>(form, "_LastNameBox").Text);
+                Tool(form, 13);
+                Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
+                ReportTests.Execute(cs, "UPDATE Cardholders SET FirstName = 'Raymond' WHERE LastName = 'Ortiz'");
+                Tool(form, 17);
+                Assert.Contains("Raymond", Field<ComboBox>(form, "_LastNameBox").Items.Cast<DataRowView>().Select(v => v["FullName"].ToString()).Last());
+
+                // The Data1 field renamed, its label shown again.
+                Click(form, "Data1Label_Click", fill: d => { Field<TextBox>(d, "_NewFieldName").Text = "Badge colour"; Click(d, "AddCardOK_Click"); });
+                Assert.Equal("Badge colour", Field<Label>(form, "_Data1Label").Text);
+
+                // Delete, confirmed.
+                Tool(form, 13);
+                Assert.Equal("Are you sure you want to delete this user?", Tool(form, 6, DialogResult.Yes).Single());
+                Assert.Null(Value("SELECT ID FROM Cardholders WHERE LastName = 'Ortiz'"));
+            }
+        }
+    
+        [Fact]
+        public void CardsAreAddedSetRemovedMovedAndBulkAddedAndShownInTheTree()
+        {
+            string ray = Holder("Ray", "Ortiz"), ada = Holder("Ada", "Lane"), staff = Level("Staff");
+            Card("555", ada, staff);
+            using (CardholdersForm form = Edit("Ortiz"))
+            {
+                Assert.Single(Click(form, "AddButton_Click", fill: d => AddCard(d, "42", true, "6")));
+                Assert.Contains("already assigned to another Cardholder", Click(form, "AddButton_Click", fill: d => AddCard(d, "555", true, "3")).Last());
+                Field<ComboBox>(form, "_AccessLevelsCombo").SelectedItem = staff + " - Staff";
+                Field<ComboBox>(form, "_StatusCombo").SelectedItem = "Lost";
+                Field<CheckBox>(form, "_CardExpires").Checked = true;
+                Field<DateTimePicker>(form, "_ExpirationDatePicker").Value = new DateTime(2030, 5, 6);
+                Field<CheckBox>(form, "PanicSetCardChkBox").Checked = true;
+                Dump(form, "set");
+                Click(form, "AddButton_Click", fill: d =>
+                {
+                    Assert.True(((AddCard)d).UniformIDLength.Checked);
+                    Assert.Equal("3", ((AddCard)d).DigitLength.Text);
+                    AddCard(d, "7", false, "6");
+                });
+                Dump(form, "added7");
+                Click(form, "RemoveButton_Click");
+                Dump(form, "removed");
+                Click(form, "BulkEnrollButton_Click", fill: d =>
+                {
+                    Text(d, "_StartingCardID", "100");
+                    Text(d, "_EndingCardID", "102");
+                    Click(d, "OKButton_Click");
+                });
+                Assert.Empty(Tool(form, 4));
+            }
+            DataRow card = Table("SELECT * FROM Cards WHERE CardID = '000042'").Rows[0];
+            Assert.Equal(new object[] { ray, staff, "Lost", true, new DateTime(2030, 5, 6), true }, new[] { "CardholderID", "AccessLevel", "Status", "CardExpires", "ExpirationDate", "PanicModeSetCard" }.Select(c => c == "CardExpires" || c == "PanicModeSetCard" || c == "ExpirationDate" ? card[c] : card[c].ToString().Trim()));
+            Assert.Equal(new[] { "000042", "100", "101", "102" }, Table("SELECT CardID FROM Cards WHERE CardholderID = @p0 ORDER BY CardID", ray).Rows.Cast<DataRow>().Select(r => r[0].ToString().Trim()));
+
+            using (CardholdersForm form = Edit("Ortiz"))
+            {
+                ListBox cards = Field<ListBox>(form, "_CardListBox");
+                cards.SelectedIndex = cards.Items.Cast<object>().ToList().FindIndex(c => c.ToString().Trim() == "101");
+                Click(form, "MoveButton_Click", fill: d =>
+                {
+                    ComboBox names = Field<ComboBox>(d, "CardholderName");
+                    names.SelectedIndex = names.Items.IndexOf("Lane, Ada");
+                    Click(d, "OKButton_Click");
+                });
+                File.AppendAllText("/tmp/rj/dump.txt", string.Join(";", Table("SELECT ID, LastName FROM Cardholders").Rows.Cast<DataRow>().Select(r => r[0] + "=" + r[1])) + " cards " + string.Join(";", Table("SELECT CardID, CardholderID FROM Cards").Rows.Cast<DataRow>().Select(r => r[0] + "=" + r[1])) + "\n");
+                Assert.Equal(ray, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
+                Assert.Empty(Tool(form, 4));
+                Assert.Equal(ada, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
+            }
+
+            using (Main main = new Main())
+            {
+                Call(main, "InitiateTree");
+                Global.ShowCardsInCardholderTree = false;
+                Click(main, "CardholderShowCardDetail_Click");
+                TreeNode node = main.ItemTree.Nodes[1].Nodes.Cast<TreeNode>().Single(n => n.Text == "Ortiz, Ray");
+                Assert.Equal("Cardholder/" + ray, node.Tag);
+                Assert.Contains("000042 - Lost - Expires: " + new DateTime(2030, 5, 6).ToShortDateString(), node.Nodes.Cast<TreeNode>().Select(n => n.Text));
+            }
+        }
+    
+        static string[] Find(Form search, int field, Action<Form> spec)
+        {
+            Field<ComboBox>(search, "_SearchCombo").SelectedIndex = field;
+            spec(search);
+            Click(search, "SearchButton_Click");
+            return Field<ListBox>(search, "_Results").Items.Cast<string>().ToArray();
+        }
+
+        [Fact]
+        public void SearchFindsCardholdersByEachKindOfFieldAndSelectsOne()
+        {
+            string ray = Holder("Ray", "Ortiz"), ada = Holder("Ada", "Lane"), staff = Level("Staff");
+            ReportTests.Execute(cs, "UPDATE Cardholders SET Data1 = 'Blue', PIN = '4321' WHERE ID = @p0", ray);
+            Card("100", ray, staff);
+            Card("200", ada, "NA");
+            ReportTests.Execute(cs, "UPDATE Cards SET Status = 'Lost' WHERE CardID = '200'");
+            string[] both = { ray + " - Ortiz, Ray", ada + " - Lane, Ada" };
+            using (CardholdersForm form = new CardholdersForm())
+            {
+                Click(form, "CardholdersForm_Load");
+                Tool(form, 10, fill: d =>
+                {
+                    Assert.Equal(both.Take(1), Find(d, 1, f => Text(f, "_SearchSpec", "ra")));
+                    Assert.Equal(both.Skip(1), Find(d, 0, f => Text(f, "_SearchSpec", "200")));
+                    Assert.Equal(both.Take(1), Find(d, 6, f => Field<ComboBox>(f, "SearchSpecCombo").SelectedItem = staff + " - Staff"));
+                    Assert.Equal(both, Find(d, 7, f => Field<DateTimePicker>(f, "SearchDateTime").Value = DateTime.Today));
+                    Assert.Equal(both.Skip(1), Find(d, 8, f => Field<ComboBox>(f, "SearchSpecCombo").SelectedItem = "Lost"));
+                    Assert.Equal(both.Take(1), Find(d, 24, f => Text(f, "_SearchSpec", "Blue")));
+                    Assert.Equal(both.Take(1), Find(d, 39, f => Text(f, "_SearchSpec", "4321")));
+                    Field<ListBox>(d, "_Results").SelectedIndex = 0;
+                    Click(d, "OKButton_Click");
+                });
+                Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
+            }
+        }
+    
+        static List<string> TreeMenu(Main main, string handler, string tag, string text, DialogResult answer = DialogResult.Yes)
+        {
+            main.GetType().GetField("TreeTag", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(main, tag);
+            main.GetType().GetField("TreeText", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(main, text);
+            return Click(main, handler, answer);
+        }
+
+        [Fact]
+        public void CardholderAdministratorAndCardAreDeletedFromTheTreeButNotTheLastAdministrator()
+        {
+            string ray = Holder("Ray", "Ortiz"), ada = Holder("Ada", "Lane"), admin = Global.AdminID;
+            ReportTests.Execute(cs, "UPDATE Cardholders SET AdminBoolean = 1 WHERE ID = @p0", ada);
+            Card("100", ray, "NA");
+            Card("555", admin, "NA");
+            using (Main main = new Main())
+            {
+                Assert.Contains("Ortiz, Ray", TreeMenu(main, "MenuItem117_Click", "Cardholder/" + ray, "Ortiz, Ray").Single());
+                Assert.Contains("Lane, Ada", TreeMenu(main, "MenuItem114_Click", "Administrator/" + ada, "Lane, Ada").Single());
+                Assert.Contains("at least one Administrator", TreeMenu(main, "MenuItem114_Click", "Administrator/" + admin, "Admin, Default").Single());
+                Assert.Contains("555", TreeMenu(main, "MenuItem116_Click", "Card", "555 - Active").Single());
+            }
+            Assert.Equal(new[] { admin }, Table("SELECT ID FROM Cardholders").Rows.Cast<DataRow>().Select(r => r[0].ToString()));
+            Assert.Empty(Table("SELECT CardID FROM Cards").Rows);
+            Assert.Equal(3, service.Requests.Count(r => r.StartsWith("138|")));
+        }
+
+        [Fact]
+        public void CsvImportAddsCardholdersAndCardsAndOverwritesDuplicatesWhenAsked()
+        {
+            string ada = Holder("Ada", "Lane"), staff = Level("Staff");
+            Card("555", ada, "NA");
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".csv");
+            File.WriteAllText(file, "Surname,Given,Badge,Colour\nOrtiz,Ray,100,Blue\nKim,Bo,555,Red\n");
+            try
+            {
+                using (CSVMapping form = new CSVMapping())
+                {
+                    form.SetFilename(file);
+                    Click(form, "CSVImport_Load");
+                    DataGridView grid = Field<DataGridView>(form, "dataGridView1");
+                    string[] map = { "Last Name", "First Name", "ID 1", "Data 1" };
+                    for (int i = 0; i < map.Length; i++)
+                        grid.Rows[i].Cells[1].Value = map[i];
+                    Field<ComboBox>(form, "AccessLevelsCombo").SelectedItem = staff + " - Staff";
+                    Assert.Equal(new[] { "One or more cards has been found as a duplicate.  Would you like to overwrite current entries with these new ones?", "Data Import Complete." }, Click(form, "OKButton_Click", DialogResult.Yes));
+                }
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+            DataRow ray = Table("SELECT * FROM Cardholders WHERE LastName = 'Ortiz'").Rows[0];
+            Assert.Equal("Blue", ray["Data1"].ToString().Trim());
+            Assert.Equal(ray["ID"].ToString(), Value("SELECT CardholderID FROM Cards WHERE CardID = '100'"));
+            Assert.Equal(staff, Value("SELECT AccessLevel FROM Cards WHERE CardID = '100'"));
+            Assert.Equal(Value("SELECT ID FROM Cardholders WHERE LastName = 'Kim'"), Value("SELECT CardholderID FROM Cards WHERE CardID = '555'"));
+        }
+
+        [Fact]
+        public void ControllerBackupImportAddsTheCheckedUsersWithTheirCardsAndExpiry()
+        {
+            string ada = Holder("Ada", "Lane");
+            Card("555", ada, "NA");
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".dat");
+            File.WriteAllText(file, "Ortiz Ray|9001|0|12312030\n|9002|0|00000000\nLane Ada|555|0|00000000\n");
+            try
+            {
+                using (HP1BackupImport form = new HP1BackupImport())
+                {
+                    form.SetFilename(file);
+                    Click(form, "Hp1BackupImport_Load");
+                    Assert.Contains("Duplicates were found", Click(form, "_OKButton_Click", DialogResult.Yes).Single());
+                    Assert.Null(Value("SELECT CardID FROM Cards WHERE CardID = '9001'"));
+                    Assert.Equal("Import successful", Click(form, "_OKButton_Click").Single());
+                }
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+            DataRow card = Table("SELECT c.*, h.FirstName, h.LastName FROM Cards c JOIN Cardholders h ON c.CardholderID = h.ID WHERE CardID = '9001'").Rows[0];
+            Assert.Equal("Ray Ortiz", card["FirstName"].ToString().Trim() + " " + card["LastName"].ToString().Trim());
+            Assert.Equal(new DateTime(2030, 12, 31), card["ExpirationDate"]);
+            Assert.Equal(true, card["CardExpires"]);
+            Assert.Equal("Unknown", Value("SELECT LastName FROM Cardholders h JOIN Cards c ON c.CardholderID = h.ID WHERE CardID = '9002'"));
+            Assert.Equal(ada, Value("SELECT CardholderID FROM Cards WHERE CardID = '555'"));
+        }
+    }
+}
