@@ -274,7 +274,7 @@ namespace DalvaNix
 
                     // The cardholder is added first because the card is linked through the
                     // returned ID.
-                    var cardholderID = objDataAccess.AddCardholderToDatabase(CHLastName, CHFirstName, PHAddress, PHAddress2, PHCity, PHState, PHZip, PHPhoneMobile, PHPhoneHome, PHPhoneWork, PHEmail, Emp1Employer, Emp1Job, Emp1Sup, Emp1Address, Emp1City, Emp1State, Emp1Zip, Emp1Phone, Emp1Fax, Emp2Employer, Emp2Job, Emp2Sup, Emp2Address, Emp2City, Emp2State, Emp2Zip, Emp2Phone, Emp2Fax, UserField1, UserField2, UserField3, UserField4, false, "", new byte[0]);
+                    var cardholderID = objDataAccess.AddCardholderToDatabase(CHFirstName, CHLastName, PHAddress, PHAddress2, PHCity, PHState, PHZip, PHPhoneMobile, PHPhoneHome, PHPhoneWork, PHEmail, Emp1Employer, Emp1Job, Emp1Sup, Emp1Address, Emp1City, Emp1State, Emp1Zip, Emp1Phone, Emp1Fax, Emp2Employer, Emp2Job, Emp2Sup, Emp2Address, Emp2City, Emp2State, Emp2Zip, Emp2Phone, Emp2Fax, UserField1, UserField2, UserField3, UserField4, false, "", new byte[0]);
 
                     objDataAccess.AddCardWithExpiration(rowCardID, cardholderID.ToString(), rowAccessLevelsCombo, "Active", rowExp, cardStatus);
                 }

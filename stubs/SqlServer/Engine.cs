@@ -356,7 +356,9 @@ namespace SqlServerStandIn
             }
             catch (SqliteException ex)
             {
-                throw Map(ex, st);
+                var pending = SqlFunctions.PendingError;
+                SqlFunctions.PendingError = null;
+                throw pending ?? Map(ex, st);
             }
         }
 
@@ -509,6 +511,7 @@ namespace SqlServerStandIn
                 case "GRANT": case "WAITFOR":
                     return;
             }
+            if (st.Toks[0].K != TK.Ident) throw new SqlServerError(102, 15, "Incorrect syntax near '" + st.Toks[0].T + "'.");
             throw new SqlServerError(156, 15, "Incorrect syntax near the keyword '" + st.Toks[0].T + "'.");
         }
 

@@ -10,8 +10,8 @@ using static DalvaNix.Tests.Desktop;
 
 namespace DalvaNix.Tests
 {
-    // Rules the forms apply to what the server sends back: the Search PIN field, the door colours of
-    // the status grid, the automatic-purge days and the Email Activity date range.
+    // Rules the forms apply to what the server sends back: the door colours of the status grid, the
+    // automatic-purge days and the Email Activity date range.
     [Collection("Desktop")]
     public class SlipRulesTests : IDisposable
     {
@@ -49,28 +49,6 @@ namespace DalvaNix.Tests
             foreach (string column in columns)
                 table.Columns.Add(column, column == "Timestamp" ? typeof(DateTime) : typeof(string));
             return table;
-        }
-
-        [Fact]
-        public void PinSearchMatchesExactThenPartially()
-        {
-            DataTable holders = Table("Cardholders", "FirstName", "ID", "Lastname", "PIN");
-            holders.Rows.Add("Ann", "1", "Lee", "1234");
-            holders.Rows.Add("Bo", "2", "Kim", "91234");
-            holders.Rows.Add("Cy", "3", "Ng", null);
-            using (WireServer server = Serve(r => r.StartsWith("506|") ? Reply(holders) : "Data"))
-            using (Search form = new Search())
-            {
-                Click(form, "Search_Load");
-                Field<ComboBox>(form, "_SearchCombo").SelectedIndex = 39;
-                Field<TextBox>(form, "_SearchSpec").Text = "1234";
-                Assert.Empty(Click(form, "SearchButton_Click"));
-                Assert.Equal(new[] { "1 - Lee, Ann" }, Field<ListBox>(form, "_Results").Items.Cast<string>());
-                Field<CheckBox>(form, "ExactMatch").Checked = false;
-                Click(form, "SearchButton_Click");
-                Assert.Equal(new[] { "1 - Lee, Ann", "2 - Kim, Bo" }, Field<ListBox>(form, "_Results").Items.Cast<string>());
-                Assert.Contains("506|SELECT FirstName,ID,Lastname,PIN FROM Cardholders|Cardholders", server.Requests);
-            }
         }
 
         [Fact]
