@@ -716,9 +716,31 @@ namespace SqlServerStandIn
 
         void Coerce(int i, ColDef c)
         {
-            if (c == null || c.Type.IsString) return;
-            pre[i] = "__co(" + Lit(c.Type.Name == "BINARY" ? "VARBINARY(MAX)" : c.Type.ToString()) + ", " + pre[i];
+            if (c != null) Coerce(i, c.Type);
+        }
+
+        void Coerce(int i, SqlType type)
+        {
+            if (type == null || type.IsString) return;
+            pre[i] = "__co(" + Lit(type.Name == "BINARY" ? "VARBINARY(MAX)" : type.ToString()) + ", " + pre[i];
             suf[i] = ")" + suf[i];
+        }
+
+        /// <summary>The type of the operand ending (left) or starting (right) at i: a column or a typed function.</summary>
+        SqlType OperandType(int i, bool left)
+        {
+            var c = Column(i);
+            if (c != null) return c.Type;
+            var k = At(i);
+            if (k == null) return null;
+            if (left && k.K == TK.RParen)
+            {
+                int open = MatchBack(i);
+                if (At(open - 1) != null && At(open - 1).K == TK.Ident) return Hint(open - 1, i);
+            }
+            if (!left && k.K == TK.Ident && At(i + 1) != null && At(i + 1).K == TK.LParen) return Hint(i, Match(i + 1));
+            if (!left && At(i + 1) != null && At(i + 1).K == TK.Dot) { c = Column(i + 2); return c?.Type; }
+            return null;
         }
 
         void Comparisons()
@@ -729,8 +751,8 @@ namespace SqlServerStandIn
                 bool cmp = k.K == TK.Op && (k.T == "=" || k.T == "<>" || k.T == "!=" || k.T == "<" || k.T == ">" || k.T == "<=" || k.T == ">=" || k.T == "==" || k.T == "!<" || k.T == "!>");
                 if (cmp && !assign[i])
                 {
-                    if (Simple(At(i + 1))) Coerce(i + 1, Column(i - 1));
-                    else if (Simple(At(i - 1))) Coerce(i - 1, Column(i + 1));
+                    if (Simple(At(i + 1))) Coerce(i + 1, OperandType(i - 1, true));
+                    else if (Simple(At(i - 1))) Coerce(i - 1, OperandType(i + 1, false));
                     continue;
                 }
                 if (k.Is("IN") && At(i + 1) != null && At(i + 1).K == TK.LParen)

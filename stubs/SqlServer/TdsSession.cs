@@ -269,7 +269,7 @@ namespace SqlServerStandIn
                 if (nameLen == 0xFFFF)
                 {
                     int id = r.UShort();
-                    proc = id == 10 ? "sp_executesql" : id == 12 ? "sp_prepexec" : id == 13 ? "sp_unprepare" : "proc#" + id;
+                    proc = id == 10 ? "sp_executesql" : id == 11 ? "sp_prepare" : id == 12 ? "sp_execute" : id == 13 ? "sp_prepexec" : id == 15 ? "sp_unprepare" : "proc#" + id;
                 }
                 else proc = r.Ucs2(nameLen);
                 r.UShort(); // option flags

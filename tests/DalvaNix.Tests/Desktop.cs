@@ -43,11 +43,15 @@ namespace DalvaNix.Tests
         public static List<string> Click(Form form, string handler, DialogResult answer = DialogResult.OK, EventArgs args = null, Action<Form> fill = null)
         {
             List<string> said = new List<string>();
-            HashSet<Form> answered = new HashSet<Form>();
+            HashSet<Form> answered = new HashSet<Form>(Application.OpenForms.Cast<Form>().Where(f => f.Modal));
             using (System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 })
             {
+                bool busy = false; // a window opened while fill drives a dialog is for the Click inside fill
                 timer.Tick += delegate
                 {
+                    if (busy)
+                        return;
+                    busy = true;
                     foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f.Modal && answered.Add(f)).ToList())
                     {
                         FieldInfo text = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
@@ -57,6 +61,7 @@ namespace DalvaNix.Tests
                         else
                             open.DialogResult = answer;
                     }
+                    busy = false;
                 };
                 timer.Start();
                 form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, args ?? EventArgs.Empty });

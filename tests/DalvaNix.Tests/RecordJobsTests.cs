@@ -270,11 +270,11 @@ namespace DalvaNix.Tests
             }
         }
     
-        static List<string> TreeMenu(Main main, string handler, string tag, string text, DialogResult answer = DialogResult.Yes)
+        static List<string> TreeMenu(Main main, string handler, string tag, string text, DialogResult answer = DialogResult.Yes, Action<Form> fill = null)
         {
             main.GetType().GetField("TreeTag", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(main, tag);
             main.GetType().GetField("TreeText", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(main, text);
-            return Click(main, handler, answer);
+            return Click(main, handler, answer, null, fill);
         }
 
         [Fact]
@@ -356,6 +356,113 @@ namespace DalvaNix.Tests
             Assert.Equal(true, card["CardExpires"]);
             Assert.Equal("Unknown", Value("SELECT LastName FROM Cardholders h JOIN Cards c ON c.CardholderID = h.ID WHERE CardID = '9002'"));
             Assert.Equal(ada, Value("SELECT CardholderID FROM Cards WHERE CardID = '555'"));
+        }
+    
+        string Matrix(string level)
+        {
+            return string.Join("; ", Table("SELECT DoorName, ScheduleID, ScheduleName FROM AccessLevelMatrix WHERE AccessLevelID = @p0 ORDER BY DoorName", level).Rows.Cast<DataRow>().Select(r => string.Join(",", r.ItemArray.Select(v => v.ToString().Trim()))));
+        }
+
+        static string[] Tree(Main main, int root)
+        {
+            return main.ItemTree.Nodes[root].Nodes.Cast<TreeNode>().Select(n => n.Text).ToArray();
+        }
+
+        [Fact]
+        public void AccessLevelIsAddedCopiedEditedAndDeleted()
+        {
+            ReportTests.Execute(cs, "INSERT INTO Doors (DoorName, DoorNumber, DeviceID) VALUES ('Back', '0', 1)");
+            ReportTests.Execute(cs, "INSERT INTO Doors (DoorName, DoorNumber, DeviceID) VALUES ('Front', '1', 1)");
+            ReportTests.Execute(cs, "INSERT INTO Schedules (ScheduleName, Interval1Start, Interval1End) VALUES ('Night', '1800', '2359')");
+            string night = Value("SELECT ScheduleID FROM Schedules");
+            using (Main main = new Main())
+            {
+                Call(main, "InitiateTree");
+                Click(main, "MenuItem111_Click", fill: d =>
+                {
+                    Text(d, "_AccessLevelName", "Staff");
+                    DataGridView grid = Field<DataGridView>(d, "dataGridView1");
+                    grid.Rows[0].Cells[2].Value = "Always";
+                    grid.Rows[1].Cells[2].Value = night + " - Night";
+                    Click(d, "OKButton_Click");
+                });
+                string staff = Value("SELECT ID FROM AccessLevels WHERE AccessLevelName = 'Staff'");
+                Assert.Equal("Back,Always,Always; Front," + night + ",Night", Matrix(staff));
+                Assert.Equal(new[] { "Staff" }, Tree(main, 6));
+                Assert.Equal("Night", main.ItemTree.Nodes[6].Nodes[0].Nodes[1].Nodes[0].Text);
+
+                Click(main, "MenuItem111_Click", fill: d =>
+                {
+                    Text(d, "_AccessLevelName", "Guards");
+                    Click(d, "CopySettingsButton_Click", fill: c => Click(c, "SelectionButton_Click"));
+                    Click(d, "OKButton_Click");
+                });
+                string guards = Value("SELECT ID FROM AccessLevels WHERE AccessLevelName = 'Guards'");
+                Assert.Equal(Matrix(staff), Matrix(guards));
+
+                TreeMenu(main, "EditAccessLevel_Click", "AccessLevelMatrix/" + guards, "Guards", fill: d =>
+                {
+                    Assert.Equal("Guards", Field<TextBox>(d, "_AccessLevelName").Text);
+                    Assert.Equal(night + " - Night", Field<DataGridView>(d, "dataGridView1").Rows[1].Cells[2].Value);
+                    Text(d, "_AccessLevelName", "Night guards");
+                    Field<DataGridView>(d, "dataGridView1").Rows[0].Cells[2].Value = "Never";
+                    Click(d, "OKButton_Click");
+                });
+                Assert.Equal("Back,Never,Never; Front," + night + ",Night", Matrix(guards));
+                Assert.Equal("Night guards", Value("SELECT AccessLevelName FROM AccessLevels WHERE ID = @p0", guards));
+
+                TreeMenu(main, "DeleteAccessLevel_click", "AccessLevelMatrix/" + staff, "Staff");
+                Assert.Equal("", Matrix(staff));
+                Assert.Equal(new[] { "Night guards" }, Tree(main, 6));
+                Assert.Equal(4, service.Requests.Count(r => r.StartsWith("138|")));
+            }
+        }
+
+        static void Interval(Form schedule, int n, string start, string end, params string[] days)
+        {
+            Text(schedule, "_Start" + n, start);
+            Text(schedule, "_End" + n, end);
+            foreach (string day in days)
+                Field<CheckBox>(schedule, "_" + day + n).Checked = true;
+        }
+
+        [Fact]
+        public void ScheduleIsAddedEditedWithItsNameFollowedInTheMatrixAndDeleted()
+        {
+            using (Main main = new Main())
+            {
+                Call(main, "InitiateTree");
+                Click(main, "MenuItem53_Click", fill: d =>
+                {
+                    Text(d, "_ScheduleName", "Day");
+                    Interval(d, 1, "0800", "1700", "Mon", "Fri");
+                    Interval(d, 8, "2000", "2359", "Hol");
+                    Click(d, "OKButton_Click");
+                });
+                DataRow day = Table("SELECT * FROM Schedules").Rows[0];
+                string id = day["ScheduleID"].ToString();
+                Assert.Equal(new object[] { "Day", "0800", "1700", true, false, true, "2000", "2359", true, false }, new[] { "ScheduleName", "Interval1Start", "Interval1End", "Mon1", "Tue1", "Fri1", "Interval8Start", "Interval8End", "Hol8", "Sun8" }.Select(c => day[c] is string ? ((string)day[c]).Trim() : day[c]));
+                Assert.Equal(new[] { "Day" }, Tree(main, 5));
+
+                ReportTests.Execute(cs, "INSERT INTO AccessLevelMatrix (AccessLevelID, DoorID, DoorName, ScheduleID, ScheduleName) VALUES ('1', '1', 'Front', @p0, 'Day')", id);
+                TreeMenu(main, "MenuItem19_Click", "Schedule/" + id, "Day", fill: d =>
+                {
+                    Assert.Equal("1700", Field<TextBox>(d, "_End1").Text);
+                    Assert.True(Field<CheckBox>(d, "_Hol8").Checked);
+                    Text(d, "_ScheduleName", "Office");
+                    Text(d, "_End1", "1800");
+                    Field<CheckBox>(d, "_Hol8").Checked = false;
+                    Click(d, "OKButton_Click");
+                });
+                Assert.Equal(new object[] { "Office", "1800", false }, new[] { "ScheduleName", "Interval1End", "Hol8" }.Select(c => Table("SELECT * FROM Schedules").Rows[0][c] is string v ? v.Trim() : Table("SELECT * FROM Schedules").Rows[0][c]));
+                Assert.Equal("Office", Value("SELECT ScheduleName FROM AccessLevelMatrix"));
+                Assert.Equal(new[] { "Office" }, Tree(main, 5));
+
+                TreeMenu(main, "MenuItem14_Click_1", "Schedule/" + id, "Office");
+                Assert.Empty(Table("SELECT * FROM Schedules").Rows);
+                Assert.Empty(Tree(main, 5));
+                Assert.Equal(3, service.Requests.Count(r => r.StartsWith("138|")));
+            }
         }
     }
 }

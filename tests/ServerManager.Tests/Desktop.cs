@@ -13,20 +13,21 @@ using Xunit;
 
 namespace ServerManager.Tests
 {
-    // What every test here needs: an X display for Mono's Windows Forms (a private Xvfb when none is set,
-    // ending with this process), the SQL Server stand-in in-process, and a private registry (Mono's file store).
+    // What every test here needs: an X display for Mono's Windows Forms (a private Xvfb when none is set),
+    // the SQL Server stand-in in-process, and a private registry (Mono's file store).
     public sealed class Desktop : IDisposable
     {
         public const string SaPassword = "Sm-Test-1";
         public readonly TdsServer Sql;
+        readonly Process xvfb;
         readonly string folder = Path.Combine(Path.GetTempPath(), "sm-tests-" + Guid.NewGuid().ToString("N"));
 
         public Desktop()
         {
             if (string.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")))
             {
-                ProcessStartInfo x = new ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp -terminate") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
-                Environment.SetEnvironmentVariable("DISPLAY", ":" + Process.Start(x).StandardOutput.ReadLine());
+                xvfb = Process.Start(new ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
+                Environment.SetEnvironmentVariable("DISPLAY", ":" + xvfb.StandardOutput.ReadLine());
             }
             Directory.CreateDirectory(folder);
             Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
@@ -38,6 +39,8 @@ namespace ServerManager.Tests
         {
             Sql.Stop();
             Directory.Delete(folder, true);
+            if (xvfb != null)
+                xvfb.Kill();
         }
 
         public object Scalar(string database, string sql)

@@ -85,6 +85,7 @@ Public Class DeviceWorkerTests
             Sync(d, request)
         Next
         Dim bank = CType(d.Controller, OneController).Active
+        Assert.True(bank.Cards(0).ContainsKey("5001"), String.Join(" ", d.Controller.ReceivedSoFar().Where(Function(x) x.StartsWith("F565") OrElse x.StartsWith("F200") OrElse x.StartsWith("F905"))))
         Assert.True(CType(d.Controller, OneController).InSchedule(0, bank.Cards(0)("5001").Schedule))
         Assert.Equal(0, bank.Cards(1)("5001").Schedule)
         Assert.False(bank.Cards(2).ContainsKey("5001"))
