@@ -146,7 +146,7 @@ namespace DalvaNix
 				// The old name must be captured before the row's ScheduleName is overwritten
 				// below. Both UpdateSchedule and the access-level rename use it to find the stored
 				// schedule under its previous name.
-				string oldScheduleName = this.ScheduleToEdit;				
+				string oldScheduleName = Convert.ToString(this.ScheduleDataset.Tables["Schedules"].Rows[0]["ScheduleName"]).Trim();
 				// TrimEnd with an empty char array trims trailing white space. The same trimmed
 				// form is written to the row below, so the rename target matches the saved name.
 				string newScheduleName = this.ScheduleName.Text.TrimEnd(new char[] {});				

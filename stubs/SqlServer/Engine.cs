@@ -681,6 +681,7 @@ namespace SqlServerStandIn
                 CheckPending();
                 if (kw == "INSERT" && n > 0 && tr.Target != null && tr.Target.IdentityCol != null)
                     using (var k = conn.CreateCommand()) { k.CommandText = "SELECT last_insert_rowid()"; Identity = Convert.ToInt64(k.ExecuteScalar()); }
+                else if (kw == "INSERT" && tr.Target != null && tr.Target.IdentityCol == null) Identity = null;
                 Exec(own ? "COMMIT" : "RELEASE __stmt");
             }
             catch

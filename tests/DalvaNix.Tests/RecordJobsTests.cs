@@ -403,7 +403,7 @@ namespace DalvaNix.Tests
                 TreeMenu(main, "EditAccessLevel_Click", "AccessLevelMatrix/" + guards, "Guards", fill: d =>
                 {
                     Assert.Equal("Guards", Field<TextBox>(d, "_AccessLevelName").Text);
-                    Assert.Equal(night + " - Night", Field<DataGridView>(d, "dataGridView1").Rows[1].Cells[2].Value);
+                    Assert.Equal(night + " - Night", Field<DataGridView>(d, "dataGridView1").Rows[1].Cells[2].Value.ToString().Trim());
                     Text(d, "_AccessLevelName", "Night guards");
                     Field<DataGridView>(d, "dataGridView1").Rows[0].Cells[2].Value = "Never";
                     Click(d, "OKButton_Click");
@@ -462,6 +462,48 @@ namespace DalvaNix.Tests
                 Assert.Empty(Table("SELECT * FROM Schedules").Rows);
                 Assert.Empty(Tree(main, 5));
                 Assert.Equal(3, service.Requests.Count(r => r.StartsWith("138|")));
+            }
+        }
+    
+        [Fact]
+        public void HolidaysAreAddedShownAndDeletedFromTheTree()
+        {
+            DateTime day = DateTime.Today.AddDays(3);
+            using (Main main = new Main())
+            {
+                Call(main, "InitiateTree");
+                Click(main, "MenuItem58_Click", fill: d =>
+                {
+                    Text(d, "HolidayName", "Fair");
+                    Field<DateTimePicker>(d, "DateTimePicker1").Value = day;
+                    Field<DateTimePicker>(d, "DateTimePicker2").Value = day.AddDays(1);
+                    ((AddEventHoliday)d).StartTime.Text = "0930";
+                    ((AddEventHoliday)d).EndTime.Text = "1715";
+                    Click(d, "OKButton_Click");
+                });
+                DataRow fair = Table("SELECT * FROM EventHolidays").Rows[0];
+                Assert.Equal(new object[] { "Fair", day.AddHours(9.5), day.AddDays(1).AddHours(17.25) }, new[] { fair["Name"].ToString().Trim(), fair["StartDate"], fair["EndDate"] });
+                Assert.Equal(new[] { "Fair" }, Tree(main, 3));
+
+                Click(main, "MenuItem59_Click", fill: d =>
+                {
+                    Text(d, "HolidayName", "Patrick");
+                    Field<ComboBox>(d, "_MonthCombo").SelectedItem = "March";
+                    Field<ComboBox>(d, "DateCombo").SelectedItem = "17";
+                    Field<ComboBox>(d, "_EndMonthCombo").SelectedItem = "March";
+                    Field<ComboBox>(d, "EndDateCombo").SelectedItem = "18";
+                    Text(d, "_StartTime", "0000");
+                    Text(d, "_EndTime", "2359");
+                    Click(d, "OKButton_Click");
+                });
+                Assert.Equal("Patrick,3,17,0000,3,18,2359", string.Join(",", Table("SELECT Name, StartMonth, StartDate, StartTime, EndMonth, EndDate, EndTime FROM RecurringHolidays").Rows[0].ItemArray.Select(v => v.ToString().Trim())));
+                Assert.Equal(new[] { "Patrick" }, Tree(main, 4));
+
+                TreeMenu(main, "MenuItem96_Click", "EventHoliday/" + fair["HolidayID"], "Fair");
+                TreeMenu(main, "MenuItem95_Click", "RecurringHoliday/" + Value("SELECT HolidayID FROM RecurringHolidays"), "Patrick");
+                Assert.Empty(Table("SELECT * FROM EventHolidays").Rows);
+                Assert.Empty(Table("SELECT * FROM RecurringHolidays").Rows);
+                Assert.Equal(4, service.Requests.Count(r => r.StartsWith("138|")));
             }
         }
     }
