@@ -489,9 +489,9 @@ namespace DalvaNix.Tests
                 {
                     Text(d, "HolidayName", "Patrick");
                     Field<ComboBox>(d, "_MonthCombo").SelectedItem = "March";
-                    Field<ComboBox>(d, "DateCombo").SelectedItem = "17";
+                    Field<ComboBox>(d, "DateCombo").SelectedItem = 17;
                     Field<ComboBox>(d, "_EndMonthCombo").SelectedItem = "March";
-                    Field<ComboBox>(d, "EndDateCombo").SelectedItem = "18";
+                    Field<ComboBox>(d, "EndDateCombo").SelectedItem = 18;
                     Text(d, "_StartTime", "0000");
                     Text(d, "_EndTime", "2359");
                     Click(d, "OKButton_Click");
