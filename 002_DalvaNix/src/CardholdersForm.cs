@@ -2166,9 +2166,10 @@ namespace DalvaNix
                             // Save any new/changed data in the dataset...
                     ChangesMade = true;
                     Text = "User Data (Browse)";
-                    if (CheckInputBeforeSaving() != "OK")
+                    string InputCheck; // checked once: the check itself re-ticks the last administrator
+                    if ((InputCheck = CheckInputBeforeSaving()) != "OK")
                     {
-                        Interaction.MsgBox(CheckInputBeforeSaving(), MsgBoxStyle.OkOnly);
+                        Interaction.MsgBox(InputCheck, MsgBoxStyle.OkOnly);
                     }
                     else
                     {

@@ -675,9 +675,24 @@ namespace SqlServerStandIn
             bool own = TranCount == 0;
             Exec(own ? "BEGIN IMMEDIATE" : "SAVEPOINT __stmt");
             int n;
+            List<object[]> returned = null;
             try
             {
-                using (var k = Command(tr)) n = k.ExecuteNonQuery();
+                if (tr.Returning != null)
+                {
+                    returned = new List<object[]>();
+                    using (var k = Command(tr))
+                    using (var r = k.ExecuteReader())
+                        while (r.Read())
+                        {
+                            var row = new object[r.FieldCount];
+                            for (int i = 0; i < row.Length; i++) row[i] = r.IsDBNull(i) ? null : r.GetValue(i);
+                            returned.Add(row);
+                        }
+                    n = returned.Count;
+                }
+                else
+                    using (var k = Command(tr)) n = k.ExecuteNonQuery();
                 CheckPending();
                 if (kw == "INSERT" && n > 0 && tr.Target != null && tr.Target.IdentityCol != null)
                     using (var k = conn.CreateCommand()) { k.CommandText = "SELECT last_insert_rowid()"; Identity = Convert.ToInt64(k.ExecuteScalar()); }
@@ -691,6 +706,16 @@ namespace SqlServerStandIn
             }
             if (n < 0) n = 0;
             RowCount = n;
+            if (returned != null)
+            {
+                var cols = tr.Returning.Select(c => new ColumnInfo { Name = c.Name, Type = c.Type, Nullable = !c.NotNull && !c.Identity, Identity = c.Identity }).ToList();
+                w.ColMetadata(cols);
+                foreach (var row in returned)
+                {
+                    for (int i = 0; i < cols.Count; i++) row[i] = cols[i].Type.ToClient(row[i]);
+                    w.Row(cols, row);
+                }
+            }
             Done(n, true, kw == "INSERT" ? 0xC3 : kw == "DELETE" ? 0xC4 : 0xC5);
         }
 

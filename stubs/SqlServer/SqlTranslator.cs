@@ -47,6 +47,7 @@ namespace SqlServerStandIn
         public List<TableRef> Tables;
         public TableSchema Target;
         public int AssignCount;
+        public List<ColDef> Returning;
     }
 
     internal class SqlTranslator
@@ -624,6 +625,32 @@ namespace SqlServerStandIn
                 cols = tr.Schema.Cols.Where(c => !c.Identity).ToList();
                 if (At(p) != null && !At(p).Is("DEFAULT"))
                     suf[tr.Tok] += " (" + string.Join(", ", cols.Select(c => Quote(c.Name))) + ")";
+            }
+            if (At(p) != null && At(p).Is("OUTPUT"))
+            {
+                // OUTPUT INSERTED.col [AS alias], ... becomes SQLite's RETURNING
+                result.Returning = new List<ColDef>();
+                var parts = new List<string>();
+                int q = p;
+                for (; q < t.Count && !(t[q].Is("VALUES") || t[q].Is("SELECT") || t[q].Is("DEFAULT")); q++)
+                {
+                    if (t[q].IsOp("*") || (t[q].IsName && q > 0 && t[q - 1].K == TK.Dot))
+                    {
+                        var cs = t[q].IsOp("*") ? tr.Schema.Cols : new List<ColDef> { tr.Schema.Find(t[q].T) };
+                        foreach (var c in cs)
+                        {
+                            if (c == null) throw new SqlServerError(207, 16, "Invalid column name '" + t[q].T + "'.");
+                            string alias = At(q + 1) != null && At(q + 1).Is("AS") && At(q + 2) != null ? At(q + 2).T : c.Name;
+                            result.Returning.Add(new ColDef { Name = alias, Type = c.Type, Identity = c.Identity, PK = c.PK, NotNull = c.NotNull });
+                            parts.Add(Quote(c.Name) + " AS " + Quote(alias));
+                        }
+                    }
+                    txt[q] = "";
+                }
+                int last = t.Count - 1;
+                while (last > 0 && t[last].K == TK.Semi) last--;
+                suf[last] += " RETURNING " + string.Join(", ", parts);
+                p = q;
             }
             if (At(p) != null && At(p).Is("VALUES"))
             {

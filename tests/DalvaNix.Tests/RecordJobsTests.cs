@@ -109,11 +109,6 @@ namespace DalvaNix.Tests
             return form;
         }
 
-        static void Dump(CardholdersForm form, string what)
-        {
-            File.AppendAllText("/tmp/rj/dump.txt", what + ": " + string.Join(" / ", Field<DataSet>(form, "CardLevels").Tables["Cards"].Rows.Cast<DataRow>().Where(r => r.RowState != DataRowState.Deleted).Select(r => string.Join(",", r.ItemArray))) + "\n");
-        }
-
         static void AddCard(Form dialog, string cardID, bool pad, string digits)
         {
             ((AddCard)dialog).UniformIDLength.Checked = pad;
@@ -185,16 +180,13 @@ namespace DalvaNix.Tests
                 Field<CheckBox>(form, "_CardExpires").Checked = true;
                 Field<DateTimePicker>(form, "_ExpirationDatePicker").Value = new DateTime(2030, 5, 6);
                 Field<CheckBox>(form, "PanicSetCardChkBox").Checked = true;
-                Dump(form, "set");
                 Click(form, "AddButton_Click", fill: d =>
                 {
                     Assert.True(((AddCard)d).UniformIDLength.Checked);
                     Assert.Equal("3", ((AddCard)d).DigitLength.Text);
                     AddCard(d, "7", false, "6");
                 });
-                Dump(form, "added7");
                 Click(form, "RemoveButton_Click");
-                Dump(form, "removed");
                 Click(form, "BulkEnrollButton_Click", fill: d =>
                 {
                     Text(d, "_StartingCardID", "100");
@@ -217,7 +209,6 @@ namespace DalvaNix.Tests
                     names.SelectedIndex = names.Items.IndexOf("Lane, Ada");
                     Click(d, "OKButton_Click");
                 });
-                File.AppendAllText("/tmp/rj/dump.txt", string.Join(";", Table("SELECT ID, LastName FROM Cardholders").Rows.Cast<DataRow>().Select(r => r[0] + "=" + r[1])) + " cards " + string.Join(";", Table("SELECT CardID, CardholderID FROM Cards").Rows.Cast<DataRow>().Select(r => r[0] + "=" + r[1])) + "\n");
                 Assert.Equal(ray, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
                 Assert.Empty(Tool(form, 4));
                 Assert.Equal(ada, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
@@ -505,6 +496,58 @@ namespace DalvaNix.Tests
                 Assert.Empty(Table("SELECT * FROM RecurringHolidays").Rows);
                 Assert.Equal(4, service.Requests.Count(r => r.StartsWith("138|")));
             }
+        }
+    
+        [Fact]
+        public void ScheduleWithABadTimeOrAStartAfterItsEndIsRefused()
+        {
+            using (Main main = new Main())
+            {
+                Call(main, "InitiateTree");
+                Click(main, "MenuItem53_Click", fill: d =>
+                {
+                    Interval(d, 1, "0860", "1700");
+                    Assert.Contains("first start time is invalid", Click(d, "OKButton_Click").Single());
+                    Interval(d, 1, "1800", "0800");
+                    Assert.Contains("error in the first interval", Click(d, "OKButton_Click").Single());
+                    Click(d, "CancelButton_Click");
+                });
+            }
+            Assert.Empty(Table("SELECT * FROM Schedules").Rows);
+        }
+
+        [Fact]
+        public void EventHolidayEndingBeforeItStartsIsRefused()
+        {
+            using (AddEventHoliday form = new AddEventHoliday())
+            {
+                Field<DateTimePicker>(form, "DateTimePicker1").Value = DateTime.Today.AddDays(2);
+                Field<DateTimePicker>(form, "DateTimePicker2").Value = DateTime.Today.AddDays(1);
+                form.StartTime.Text = "0900";
+                form.EndTime.Text = "1000";
+                Assert.Contains("starting date must be on or before your ending date", Click(form, "OKButton_Click").Single());
+                Field<DateTimePicker>(form, "DateTimePicker2").Value = DateTime.Today.AddDays(2);
+                form.EndTime.Text = "0800";
+                Assert.Contains("end time must occur after your start time", Click(form, "OKButton_Click").Single());
+                form.EndTime.Text = "2400";
+                Assert.Contains("end time is invalid", Click(form, "OKButton_Click").Single());
+            }
+            Assert.Empty(Table("SELECT * FROM EventHolidays").Rows);
+        }
+
+        [Fact]
+        public void TheLastAdministratorCanNeitherBeDeletedNorUnticked()
+        {
+            using (CardholdersForm form = new CardholdersForm())
+            {
+                Click(form, "CardholdersForm_Load");
+                Assert.Contains("at least one administrator", Tool(form, 6, DialogResult.Yes).Last());
+                Tool(form, 0);
+                Field<CheckBox>(form, "_AdminCheck").Checked = false;
+                Assert.Contains("at least one administrator", Tool(form, 4).Single());
+                Assert.True(Field<CheckBox>(form, "_AdminCheck").Checked);
+            }
+            Assert.Equal("1", Value("SELECT COUNT(*) FROM Cardholders WHERE AdminBoolean = 1"));
         }
     }
 }

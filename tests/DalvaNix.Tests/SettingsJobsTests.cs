@@ -1,0 +1,219 @@
+using System;
+using System.Collections.Generic;
+using System.Data;
+using System.Data.SqlClient;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Microsoft.Reporting.WinForms;
+using TORRELIOServer;
+using Xunit;
+using static DalvaNix.Tests.Desktop;
+
+namespace DalvaNix.Tests
+{
+    // The other report jobs and the settings jobs as the client runs them: the form's own handlers ask over the
+    // client's wire, the service's command handler answers from a database in the SQL Server stand-in, and the
+    // rows a report is bound to, or the settings the database then holds, are read back.
+    [Collection("Desktop")]
+    public class SettingsJobsTests : IClassFixture<ReportDatabase>, IDisposable
+    {
+        readonly WireServer service = new WireServer(AsynchronousSocketListener.AnswerCommand);
+        readonly string cs;
+        readonly string ray, ada, staff, front;
+
+        public SettingsJobsTests(Desktop desktop, ReportDatabase database)
+        {
+            cs = database.Create();
+            Global.ServerLocation = "127.0.0.1";
+            Global.CommandPort = service.Port;
+            Sql("INSERT INTO AccessLevels (AccessLevelName) VALUES (@p0)", "Staff");
+            Sql("INSERT INTO Cardholders (FirstName, LastName, Initial, Phone1, Email, AdminBoolean, AdminLogin) VALUES ('Ray', 'Ortiz', 'J', '555-1', 'ray@example.com', 0, '')");
+            Sql("INSERT INTO Cardholders (FirstName, LastName, Initial, Phone1, Email, AdminBoolean, AdminLogin) VALUES ('Ada', 'Lane', '', '555-2', 'ada@example.com', 1, 'ada')");
+            Sql("INSERT INTO Networks (Name, Type, IP, Port) VALUES ('Net', '1', '127.0.0.1', '1')");
+            Sql("INSERT INTO Devices (DeviceName, DeviceType, NetworkID, Enabled) VALUES ('Lobby', '100', '1', 1)");
+            Sql("INSERT INTO Doors (DoorName, DoorNumber, UnlockDelay, DeviceID, MediaType) VALUES ('Front', '0', '5', 1, 'CARD')");
+            ray = Value("SELECT ID FROM Cardholders WHERE FirstName = 'Ray'");
+            ada = Value("SELECT ID FROM Cardholders WHERE FirstName = 'Ada'");
+            staff = Value("SELECT ID FROM AccessLevels");
+            front = Value("SELECT DoorID FROM Doors");
+            Global.AdminID = ada;
+        }
+
+        public void Dispose()
+        {
+            service.Dispose();
+        }
+
+        void Sql(string text, params object[] values)
+        {
+            ReportTests.Execute(cs, text, values);
+        }
+
+        string Value(string sql)
+        {
+            DataTable table = new DataTable();
+            using (SqlDataAdapter adapter = new SqlDataAdapter(sql, cs))
+                adapter.Fill(table);
+            return table.Rows.Count == 0 ? null : Convert.ToString(table.Rows[0][0]).Trim();
+        }
+
+        void History(DateTime when, string message, int actionID, string userID, string adminID)
+        {
+            Sql("INSERT INTO History (Timestamp, HardwareTimestamp, Message, LogType, ActionID, UserID, UserName, DoorID, DoorName, AdminID, AdminName, Location) VALUES (@p0, @p0, @p1, 'MESSAGE', @p2, @p3, @p4, @p5, 'Front', @p6, '', '')",
+                when, message, actionID, userID, userID == ray ? "Ortiz, Ray" : "", userID == ray ? front : "", adminID);
+        }
+
+        void Card(string cardID, string holderID, object expires)
+        {
+            Sql("INSERT INTO Cards (CardID, CardholderID, AccessLevel, CreationDate, Status, CardExpires, ExpirationDate) VALUES (@p0, @p1, @p2, @p3, 'Active', @p4, @p5)", cardID, holderID, staff, DateTime.Now, expires != DBNull.Value, expires);
+        }
+
+        // Runs what opens a report modally (a handler, or the report form itself when handler is null) and returns
+        // the rows its viewer shows; every window is closed again.
+        static List<DataRow> Report(Form form, string handler, Action<Form> before = null)
+        {
+            List<DataRow> rows = null;
+            using (Timer timer = new Timer { Interval = 50 })
+            {
+                timer.Tick += delegate
+                {
+                    foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
+                    {
+                        ReportViewer viewer = open.Controls.OfType<ReportViewer>().FirstOrDefault();
+                        if (viewer != null && rows == null)
+                            rows = ((BindingSource)viewer.LocalReport.DataSources[0].Value).List.Cast<DataRowView>().Select(v => v.Row).ToList();
+                        open.DialogResult = DialogResult.Cancel;
+                    }
+                };
+                timer.Start();
+                if (handler == null)
+                    form.ShowDialog();
+                else
+                {
+                    if (before != null)
+                        before(form);
+                    form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                }
+            }
+            return rows;
+        }
+
+        // A generator whose Load lists what can be ticked: the item with the given text is ticked, the range set
+        // to the last week, and Generate pressed.
+        static List<DataRow> Generate(Form generator, string item)
+        {
+            return Report(generator, "OKButton_Click", g =>
+            {
+                Click(g, "CustomActivityReport_Load");
+                CheckedListBox list = Field<CheckedListBox>(g, "_CardHoldersSelection");
+                list.SetItemChecked(list.Items.IndexOf(item), true);
+                Field<DateTimePicker>(g, "DateTimePicker2").Value = DateTime.Now;
+            });
+        }
+
+        [Fact]
+        public void QuickActivityReportShowsTheHistoryNewestFirst()
+        {
+            History(DateTime.Now.AddDays(-3), "Client logged in. ", 1000, "", ada);
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            using (Main main = new Main())
+                Assert.Equal(new[] { "Access granted, ID: 100", "Client logged in." }, Report(main, "MenuItem121_Click_1").Select(r => r["Message"]));
+        }
+
+        [Fact]
+        public void AdministratorActivityShowsTheTickedAdministratorsEventsOfTheRange()
+        {
+            History(DateTime.Now.AddDays(-1), "Client logged in. ", 1000, "", ada);
+            History(DateTime.Now.AddDays(-30), "Client logged out.", 2000, "", ada);
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            using (Generator_CustomActivityReportByAdmin generator = new Generator_CustomActivityReportByAdmin())
+                Assert.Equal("Client logged in.", Generate(generator, "Lane, Ada ").Single()["Message"]);
+        }
+
+        [Fact]
+        public void CredentialActivityByUserShowsTheTickedUsersEventsOfTheRange()
+        {
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            History(DateTime.Now.AddDays(-1), "Client logged in. ", 1000, "", ada);
+            using (Generator_CustomActivityReportByCardholder generator = new Generator_CustomActivityReportByCardholder())
+            {
+                DataRow row = Generate(generator, "Ortiz, Ray J").Single();
+                Assert.Equal("Access granted, ID: 100", row["Message"]);
+                Assert.Equal("Ortiz, Ray", row["UserName"]);
+            }
+        }
+
+        [Fact]
+        public void CredentialActivityByDoorShowsTheTickedDoorsEventsOfTheRange()
+        {
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            History(DateTime.Now.AddDays(-1), "Client logged in. ", 1000, "", ada);
+            using (Generator_CustomActivityReportByDoor generator = new Generator_CustomActivityReportByDoor())
+                Assert.Equal("Access granted, ID: 100", Generate(generator, "Front").Single()["Message"]);
+        }
+
+        [Fact]
+        public void EmailActivityShowsTheEmailEvents()
+        {
+            History(DateTime.Now.AddDays(-1), "Email alert sent to ops@example.com", 1044, ray, "");
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            using (Generator_CustomActivityReportEmail generator = new Generator_CustomActivityReportEmail())
+                Assert.Equal("Email alert sent to ops@example.com", Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single()["Message"]);
+        }
+
+        [Fact]
+        public void UserReportsListTheUsersCondensedAndCompleteWithResolvedNames()
+        {
+            Assert.Equal(new[] { "Lane", "Ortiz" }, Report(new ReportForm_Cardholder(), null).Select(r => r["LastName"].ToString().Trim()));
+            DataRow ortiz = Report(new ReportForm_CHComplete(), null).Single(r => r["FirstName"].ToString().Trim() == "Ray");
+            Assert.Equal("Ortiz, Ray", ortiz["LastName"]);
+            Assert.Equal("555-1", ortiz["Phone1"].ToString().Trim());
+        }
+
+        [Fact]
+        public void AdministratorReportsListOnlyTheAdministrators()
+        {
+            Card("300", ada, DBNull.Value);
+            Card("100", ray, DBNull.Value);
+            Assert.Equal("Lane", Report(new ReportForm_AdminCondensed(), null).Single()["LastName"].ToString().Trim());
+            Assert.Equal("300 - Active - Staff", Report(new ReportForm_AwCards(), null).Single()["Cards"]);
+            Assert.Equal("Lane, Ada", Report(new ReportForm_AdminComplete(), null).Single()["LastName"]);
+        }
+
+        [Fact]
+        public void CardReportsShowNamesLevelsAndContactsOfTheCards()
+        {
+            Card("100", ray, DateTime.Now.AddDays(10));
+            Card("300", ada, DBNull.Value);
+            using (Main main = new Main())
+            {
+                List<DataRow> all = Report(main, "CardsReportComplete_Click");
+                Assert.Equal(new[] { "100 Ortiz, Ray Staff", "300 Lane, Ada Staff" }, all.Select(r => r["CardID"] + " " + r["CardholderID"] + " " + r["AccessLevel"]).OrderBy(t => t));
+            }
+            using (Generator_CardsExpirationReportExtended generator = new Generator_CardsExpirationReportExtended())
+            {
+                DataRow card = Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single();
+                Assert.Equal("100 Ortiz, Ray Staff 555-1 ray@example.com", string.Join(" ", card["CardID"], card["CardholderID"], card["AccessLevel"], card["Phone1"], card["Email"]));
+            }
+        }
+
+        [Fact]
+        public void HolidayReportsShowTheHolidaysWithRecurringDatesAndTimesWritten()
+        {
+            Sql("INSERT INTO EventHolidays (Name, StartDate, EndDate) VALUES ('Closure', @p0, @p1)", new DateTime(2026, 12, 24), new DateTime(2026, 12, 27));
+            Sql("INSERT INTO RecurringHolidays (Name, StartMonth, StartDate, StartTime, EndMonth, EndDate, EndTime) VALUES ('New Year', '1', '1', '0000', '1', '2', '0930')");
+            Assert.Equal("Closure", Report(new ReportForm_EventHolidays(), null).Single()["Name"].ToString().Trim());
+            DataRow recurring = Report(new ReportForm_RecurringHolidays(), null).Single();
+            Assert.Equal("01/01 00:00 01/02 09:30", string.Join(" ", recurring["StartDate"], recurring["StartTime"], recurring["EndDate"], recurring["EndTime"]));
+        }
+
+        [Fact]
+        public void DeviceAndDoorReportsShowTheDoorsWithTheirController()
+        {
+            Assert.Equal("Lobby Front", string.Join(" ", Report(new ReportForm_Devices(), null).Single().ItemArray.Take(2).Select(v => v.ToString().Trim())));
+            using (Main main = new Main())
+                Assert.Equal("Front", Report(main, "DoorsReport_Click_1").Single()["DoorName"]);
+        }
+    }
+}
