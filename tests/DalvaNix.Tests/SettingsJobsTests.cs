@@ -2,6 +2,9 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
+using System.Diagnostics;
+using System.Net;
+using System.Net.Sockets;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -194,7 +197,7 @@ namespace DalvaNix.Tests
             using (Generator_CardsExpirationReportExtended generator = new Generator_CardsExpirationReportExtended())
             {
                 DataRow card = Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single();
-                Assert.Equal("100 Ortiz, Ray Staff 555-1 ray@example.com", string.Join(" ", card["CardID"], card["CardholderID"], card["AccessLevel"], card["Phone1"], card["Email"]));
+                Assert.Equal("100 Ortiz, Ray Staff 555-1 ray@example.com", string.Join(" ", card["CardID"].ToString().Trim(), card["CardholderID"], card["AccessLevel"], card["Phone1"], card["Email"]));
             }
         }
 
@@ -214,6 +217,202 @@ namespace DalvaNix.Tests
             Assert.Equal("Lobby Front", string.Join(" ", Report(new ReportForm_Devices(), null).Single().ItemArray.Take(2).Select(v => v.ToString().Trim())));
             using (Main main = new Main())
                 Assert.Equal("Front", Report(main, "DoorsReport_Click_1").Single()["DoorName"]);
+        }
+
+        // The rows the installer and the service's start-up check give a new database for these settings.
+        void Settings()
+        {
+            foreach (string p in new[] { "('SyncInterval', '0')", "('PurgeInterval', '0')", "('PurgeTime', '12:00')" })
+                Sql("INSERT INTO DatabaseParameters (Parameter, Value) VALUES " + p);
+            Sql("ALTER TABLE SMTPServerConfig ADD EmailFrom CHAR(500)");
+            Sql("INSERT INTO SMTPServerConfig (ServerName, Port, RequiresAuthentication, EnableSSL) VALUES ('', '587', 'True', 'False')");
+        }
+
+        string Parameter(string name)
+        {
+            return Value("SELECT Value FROM DatabaseParameters WHERE Parameter = '" + name + "'");
+        }
+
+        [Fact]
+        public void SmtpSettingsAreLoadedSavedAndATestEmailArrives()
+        {
+            Settings();
+            TcpListener free = new TcpListener(IPAddress.Loopback, 0);
+            free.Start();
+            string port = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
+            free.Stop();
+            using (Process smtp = Process.Start(new ProcessStartInfo("/usr/bin/python3", "-u -m aiosmtpd -n -l 127.0.0.1:" + port) { UseShellExecute = false, RedirectStandardOutput = true }))
+            using (EmailSMTPConfigClass form = new EmailSMTPConfigClass())
+            {
+                try
+                {
+                    Click(form, "EmailSMTPConfigClass_Load");
+                    Assert.Equal("587", Field<TextBox>(form, "Port").Text);
+                    Assert.True(Field<CheckBox>(form, "_RequiresAuthentication").Checked);
+                    Field<CheckBox>(form, "_RequiresAuthentication").Checked = false;
+                    Field<TextBox>(form, "ServerName").Text = "127.0.0.1";
+                    Field<TextBox>(form, "Port").Text = port;
+                    Field<TextBox>(form, "EmailFrom").Text = "doors@example.com";
+                    for (int i = 0; i < 100 && !Connects(int.Parse(port)); i++)
+                        System.Threading.Thread.Sleep(100);
+                    Assert.Equal(new[] { "Email sent successfully." }, Click(form, "SendTestEmail_Click", fill: f =>
+                    {
+                        Field<TextBox>(f, "_Email").Text = "ops@example.com";
+                        Click(f, "SendButton_Click");
+                    }).Skip(1));
+                    Assert.Equal("127.0.0.1 " + port + " False doors@example.com", string.Join(" ", new[] { "ServerName", "Port", "RequiresAuthentication", "EmailFrom" }.Select(c => Value("SELECT " + c + " FROM SMTPServerConfig"))));
+                    string mail = "";
+                    while (!mail.Contains("SMTP server settings are valid"))
+                        mail += smtp.StandardOutput.ReadLine() + "\n";
+                    Assert.Contains("To: ops@example.com", mail);
+                }
+                finally
+                {
+                    smtp.Kill();
+                }
+            }
+        }
+
+        static bool Connects(int port)
+        {
+            try
+            {
+                using (new TcpClient("127.0.0.1", port))
+                    return true;
+            }
+            catch (SocketException)
+            {
+                return false;
+            }
+        }
+
+        [Fact]
+        public void EmailAlertTriggersAreCreatedByUserAndByCardAndDeleted()
+        {
+            Card("100", ray, DBNull.Value);
+            using (EmailTriggerByCardholderClass form = new EmailTriggerByCardholderClass())
+            {
+                Click(form, "EmailTriggerByCardholderClass_Load");
+                Field<ComboBox>(form, "CardholderComboBox").SelectedItem = "Ortiz, Ray J";
+                form.RecipientsEmailAddress.Text = "ops@example.com";
+                Field<TextBox>(form, "EmailComments").Text = "night shift";
+                Click(form, "OKButton_Click");
+            }
+            using (EmailTriggerByIDClass form = new EmailTriggerByIDClass())
+            {
+                Click(form, "EmailTriggerByIDClass_Load");
+                form.RecipientsEmailAddress.Text = "desk@example.com";
+                Click(form, "OKButton_Click");
+            }
+            Assert.Equal(ray + " ops@example.com night shift", string.Join(" ", new[] { "CardholderID", "Email", "Comments" }.Select(c => Value("SELECT " + c + " FROM EmailAlertsCardholders"))));
+            Assert.Equal("100 desk@example.com", Value("SELECT CardID FROM EmailAlertsCards") + " " + Value("SELECT Email FROM EmailAlertsCards"));
+            using (EmailTriggerRemovalClass form = new EmailTriggerRemovalClass())
+            {
+                Click(form, "EmailTriggerRemovalClass_Load");
+                Assert.Equal("Ortiz, Ray - ops@example.com: night shift", Field<ComboBox>(form, "TriggerComboBox").Text);
+                Click(form, "OKButton_Click");
+                form.RadioButton2.Checked = true;
+                Assert.Equal("100 - desk@example.com: ", Field<ComboBox>(form, "TriggerComboBox").Text);
+                Click(form, "OKButton_Click");
+                Assert.False(form.OKButton.Enabled);
+            }
+            Assert.Null(Value("SELECT AlertID FROM EmailAlertsCardholders"));
+            Assert.Null(Value("SELECT AlertID FROM EmailAlertsCards"));
+        }
+
+        // Answers a Mono save-file dialog as a user would: the name typed into its box and Save pressed.
+        static Action<Form> Save(string file)
+        {
+            return form =>
+            {
+                object dialog = form.GetType().GetField("owner", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+                Type type = typeof(FileDialog);
+                ((ComboBox)type.GetField("fileNameComboBox", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(dialog)).Text = file;
+                type.GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(dialog, new object[] { null, EventArgs.Empty });
+            };
+        }
+
+        [Fact]
+        public void ManualPurgeDeletesTheHistoryBeforeTheDayAndBacksItUpWhenAsked()
+        {
+            History(DateTime.Today.AddDays(-20), "old", 1000, "", ada);
+            History(DateTime.Today.AddDays(-5), "recent", 1000, "", ada);
+            string file = System.IO.Path.GetTempFileName();
+            using (HistoryPurge form = new HistoryPurge())
+            {
+                Click(form, "HistoryPurge_Load");
+                Field<DateTimePicker>(form, "ClockDate").Value = DateTime.Today.AddDays(-10);
+                Field<CheckBox>(form, "BackupToXML").Checked = true;
+                Click(form, "OKButton_Click", DialogResult.Yes, fill: Save(file));
+            }
+            Assert.Equal("recent", Value("SELECT Message FROM History WHERE ActionID = 1000"));
+            DataSet saved = new DataSet();
+            saved.ReadXml(file);
+            System.IO.File.Delete(file);
+            Assert.Equal("old", saved.Tables["History"].Rows.Cast<DataRow>().Single()["Message"].ToString().Trim());
+        }
+
+        [Fact]
+        public void AutomaticPurgeDaysAndTimeAreSavedOnTheService()
+        {
+            Settings();
+            using (PurgeIntervalForm form = new PurgeIntervalForm())
+            {
+                Click(form, "SystemOptionsForm_Load");
+                Assert.False(form.AutoPurgeEnabledCheckBox.Checked);
+                Assert.Equal("1200", form.PurgeTime.Text);
+                form.AutoPurgeEnabledCheckBox.Checked = true;
+                form.DaysText.Text = "30";
+                form.PurgeTime.Text = "0230";
+                Assert.Empty(Click(form, "OKButton_Click"));
+            }
+            Assert.Equal("30 0230", Parameter("PurgeInterval") + " " + Parameter("PurgeTime"));
+        }
+
+        [Fact]
+        public void AutomaticSyncIsSavedOffEveryNMinutesOrDailyAndLoadedBack()
+        {
+            Settings();
+            foreach (string setting in new[] { "15", "07:30", "0" })
+                using (AutoSyncConfigForm form = new AutoSyncConfigForm())
+                {
+                    Click(form, "AutoSyncConfigForm_Load");
+                    form.EnableAutoSync.Checked = setting != "0";
+                    Field<RadioButton>(form, "SyncByTime").Checked = setting.Contains(":");
+                    Field<RadioButton>(form, "SyncByMinute").Checked = !setting.Contains(":");
+                    form.MinutesText.Text = setting.Contains(":") ? "3" : setting;
+                    Field<TextBox>(form, "HoursText").Text = setting.Replace(":", "");
+                    Assert.Empty(Click(form, "OKButton_Click"));
+                    Assert.Equal(setting, Parameter("SyncInterval"));
+                }
+            using (AutoSyncConfigForm form = new AutoSyncConfigForm())
+            {
+                Click(form, "AutoSyncConfigForm_Load");
+                Assert.False(form.EnableAutoSync.Checked);
+            }
+        }
+
+        [Fact]
+        public void SyncAndPurgeRefuseZeroAndTimesPastTheDay()
+        {
+            Settings();
+            using (AutoSyncConfigForm form = new AutoSyncConfigForm())
+            {
+                Click(form, "AutoSyncConfigForm_Load");
+                form.EnableAutoSync.Checked = true;
+                form.MinutesText.Text = "0";
+                Assert.Contains("less than 1 minute", Click(form, "OKButton_Click").Single());
+                Field<RadioButton>(form, "SyncByTime").Checked = true;
+                Field<TextBox>(form, "HoursText").Text = "2460";
+                Assert.Contains("Time is invalid", Click(form, "OKButton_Click").Single());
+            }
+            using (PurgeIntervalForm form = new PurgeIntervalForm())
+            {
+                Click(form, "SystemOptionsForm_Load");
+                form.PurgeTime.Text = "2400";
+                Assert.Contains("time is invalid", Click(form, "OKButton_Click").Single());
+            }
+            Assert.Equal("0 0 12:00", Parameter("SyncInterval") + " " + Parameter("PurgeInterval") + " " + Parameter("PurgeTime"));
         }
     }
 }

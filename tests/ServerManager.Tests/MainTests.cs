@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 using Microsoft.Win32;
@@ -92,7 +93,16 @@ namespace ServerManager.Tests
         {
             using (Main form = Form("SmCreate"))
             {
-                Assert.StartsWith("Database creation complete", Click(form, "CreateDatabase_Click").Single());
+                CultureInfo culture = CultureInfo.CurrentCulture;
+                CultureInfo.CurrentCulture = new CultureInfo("de-DE"); // the default rows must not depend on it
+                try
+                {
+                    Assert.StartsWith("Database creation complete", Click(form, "CreateDatabase_Click").Single());
+                }
+                finally
+                {
+                    CultureInfo.CurrentCulture = culture;
+                }
                 Assert.Equal(form.GenerateConnectionString(false, true), Saved());
                 Assert.Equal("6.2.0", ((string)desktop.Scalar("SmCreate", "SELECT Value FROM DatabaseParameters WHERE Parameter = 'Version'")).Trim());
                 Assert.True(new TORRELIOServer.Cryptography().ComparePasswords((byte[])desktop.Scalar("SmCreate", "SELECT AdminPassword FROM Cardholders WHERE AdminLogin = 'admin'"), "password"));

@@ -1,5 +1,6 @@
 using System;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.IO;
 using Microsoft.Win32;
 using SqlServerStandIn;
@@ -71,7 +72,16 @@ namespace TelviVan.Tests
         [Fact]
         public void CreateDatabaseBuildsItSavesTheConnectionStringAndAddsTheAdmin()
         {
-            Assert.StartsWith("Database creation complete", CreateDatabase("TvJob"));
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE"); // the default rows must not depend on it
+            try
+            {
+                Assert.StartsWith("Database creation complete", CreateDatabase("TvJob"));
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
             using (RegistryKey key = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\HMSSERVER"))
                 Assert.Equal(@"Integrated Security=False;Server=.\" + Instance.Name + ";User Id=sa;Password=" + Instance.SaPassword + ";Encrypt=False;Initial Catalog=TvJob;", key.GetValue("ConnectionString"));
             Assert.Equal("6.2.0", ((string)Scalar("TvJob", "SELECT Value FROM DatabaseParameters WHERE Parameter = 'Version'")).Trim());
