@@ -308,7 +308,7 @@ Class TransmissionProcessor3500
         ' Complete sending the data to the remote device.
         Try
             Sock.EndSend(ar)
-        Catch ex As ObjectDisposedException
+        Catch ex As Exception When TypeOf ex Is ObjectDisposedException OrElse TypeOf ex Is SocketException
             OKToTerminate = True
             ConnectionThreadTable(ConnectionNumber) = "NULL"
             ConnectionState(ConnectionNumber) = False

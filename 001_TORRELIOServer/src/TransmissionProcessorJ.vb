@@ -444,7 +444,7 @@ Public Class TransmissionProcessorJ
 
             ' Complete sending the data to the remote device.
             Dim bytesSent As Integer = client.EndSend(ar)
-        Catch obdex As ObjectDisposedException
+        Catch obdex As Exception When TypeOf obdex Is ObjectDisposedException OrElse TypeOf obdex Is SocketException
             OKToTerminate = True
             ConnectionThreadTable(ConnectionNumber) = "NULL"
             ConnectionState(ConnectionNumber) = False

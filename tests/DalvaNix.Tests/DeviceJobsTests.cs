@@ -152,7 +152,7 @@ namespace DalvaNix.Tests
         {
             Added d = Add(type, password);
             Assert.Equal(new[] { d.Controller.VersionLine }, d.Said);
-            TreeNode node = Field<TreeView>(main, "ItemTree").Nodes["Devices"].Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "Device/" + d.ID);
+            TreeNode node = Field<TreeView>(main, "_ItemTree").Nodes["Devices"].Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "Device/" + d.ID);
             Assert.Equal(d.Controller.Doors.Length, node.Nodes.Count);
             Assert.True(WaitFor(() => new ServerCommunications().SendCommandToServer("133", d.ID) == "TRUE"));
         }

@@ -53,6 +53,8 @@ namespace DalvaNix.Tests
         public void Dispose()
         {
             sql.Stop();
+            // Mono keeps the registry it first opened and caches its keys: dropping the key lets the next fixture make it again.
+            Registry.LocalMachine.DeleteSubKeyTree(@"SOFTWARE\HMSSERVER", false);
             try { Directory.Delete(folder, true); } catch (IOException) { }
         }
     }

@@ -46,6 +46,7 @@ namespace DalvaNix.Tests
         public void Dispose()
         {
             service.Dispose();
+            System.IO.File.Delete(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"));
         }
 
         void Sql(string text, params object[] values)
@@ -337,7 +338,7 @@ namespace DalvaNix.Tests
         {
             History(DateTime.Today.AddDays(-20), "old", 1000, "", ada);
             History(DateTime.Today.AddDays(-5), "recent", 1000, "", ada);
-            string file = System.IO.Path.GetTempFileName();
+            string file = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
             using (HistoryPurge form = new HistoryPurge())
             {
                 Click(form, "HistoryPurge_Load");
@@ -413,6 +414,45 @@ namespace DalvaNix.Tests
                 Assert.Contains("time is invalid", Click(form, "OKButton_Click").Single());
             }
             Assert.Equal("0 0 12:00", Parameter("SyncInterval") + " " + Parameter("PurgeInterval") + " " + Parameter("PurgeTime"));
+        }
+
+        [Fact]
+        public void ClientOptionsAreSavedAndTakeEffect()
+        {
+            using (Main main = new Main())
+            {
+                Click(main, "MenuItem14_Click", fill: f =>
+                {
+                    Field<CheckBox>(f, "_TimeoutEnabled").Checked = true;
+                    Field<NumericUpDown>(f, "TimeoutMinutes").Value = 1;
+                    Field<CheckBox>(f, "EnableCardOrders").Checked = true;
+                    Field<CheckBox>(f, "ShowCardsInCardholderTree").Checked = true;
+                    Field<CheckBox>(f, "EnableLegacy").Checked = true;
+                    Click(f, "OKButton_Click");
+                });
+                Assert.Subset(new HashSet<string>(System.IO.File.ReadAllLines(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"))),
+                    new HashSet<string> { "ClientTimeoutEnabled=True", "ClientTimeout=1", "EnableCardOrders=True", "ShowCardsInCardholderTree=True", "EnableLegacy=True" });
+                main.OperatorLoggedIn = true;
+                Global.InactivityTimer = 59;
+                Click(main, "ClientInactivityTimer_Tick");
+                Assert.False(main.OperatorLoggedIn);
+                Assert.Equal("Client logged out.", Value("SELECT Message FROM History"));
+                Assert.Equal(new[] { "Order Cards, Fobs or Wafers" }, Click(main, "ToolBar1_ButtonClick", DialogResult.Cancel, new ToolBarButtonClickEventArgs(Field<ToolBarButton>(main, "ToolBarButton5"))));
+            }
+        }
+
+        [Fact]
+        public void HelpShipsBesideTheProgramAndAnswersWhatIsAndAbout()
+        {
+            Assert.True(System.IO.File.Exists(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm")));
+            using (Main main = new Main())
+                foreach (string item in new[] { "MenuItem77_Click", "MenuItem66_Click", "MenuItem122_Click", "MenuItem123_Click", "MenuItem64_Click", "MenuItem70_Click", "MenuItem71_Click", "MenuItem65_Click", "MenuItem15_Click" })
+                    Assert.StartsWith("A", Click(main, item).Single());
+            using (AboutForm about = new AboutForm())
+            {
+                Click(about, "AboutForm_Load");
+                Assert.Equal("Version " + Application.ProductVersion, Field<Label>(about, "VersionLabel").Text);
+            }
         }
     }
 }
