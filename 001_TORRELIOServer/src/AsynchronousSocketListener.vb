@@ -199,9 +199,9 @@ Public Class AsynchronousSocketListener
     Private Shared Function QueryDevice(ByVal ip As String, ByVal port As String, ByVal password As String) As String
         Try
             Using tcpclnt As New TcpClient()
+                tcpclnt.Connect(ip.Trim, Convert.ToInt32(port.Trim))
                 tcpclnt.ReceiveTimeout = 15000
                 tcpclnt.SendTimeout = 15000
-                tcpclnt.Connect(ip.Trim, Convert.ToInt32(port.Trim))
                 Dim stm As NetworkStream = tcpclnt.GetStream()
                 Dim response As New List(Of Byte)
                 Dim oneByte(0) As Byte

@@ -49,14 +49,18 @@ Public Module [Global]
     ''' The connection string ServerManager writes to HKLM\SOFTWARE\HMSSERVER; "" when none is set.
     ''' </summary>
     Public Function LoadConnectionString() As String
-        Try
-            Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\HMSSERVER")
-                If regKey Is Nothing Then Return ""
-                Return Convert.ToString(regKey.GetValue("ConnectionString", ""))
-            End Using
-        Catch
-            Return ""
-        End Try
+        ' Mono's file-backed registry is not safe for the workers' concurrent reads.
+        SyncLock RegistryLock
+            Try
+                Using regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\HMSSERVER")
+                    If regKey Is Nothing Then Return ""
+                    Return Convert.ToString(regKey.GetValue("ConnectionString", ""))
+                End Using
+            Catch
+                Return ""
+            End Try
+        End SyncLock
     End Function
+    Private ReadOnly RegistryLock As New Object
 
 End Module

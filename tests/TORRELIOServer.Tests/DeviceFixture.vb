@@ -160,10 +160,15 @@ Public Class DeviceFixture
         Return device
     End Function
 
-    ''' <summary>Disconnects (103) and disables a device so that nothing reconnects it.</summary>
+    ''' <summary>
+    ''' Disconnects (103) and disables a device so that nothing reconnects it, and waits until its
+    ''' worker is gone: a worker that ends after its slot was handed on clears the new one.
+    ''' </summary>
     Public Sub Retire(ByVal device As TestDevice)
         Execute("UPDATE Devices SET Enabled = 0 WHERE DeviceID = @p0", CLng(device.ID))
         Send("103|" & device.ID & "|||HIGH")
+        WaitFor(Function() device.Controller Is Nothing OrElse device.Controller.ConnectionCount = 0)
+        Threading.Thread.Sleep(500)
     End Sub
 
     ''' <summary>A schedule with interval 1 from start to end on the given days (Sun … Sat, Hol).</summary>

@@ -2,7 +2,8 @@ Imports ControllerStandIn
 
 ''' <summary>
 ''' The device jobs, each started by the client's command over the wire and carried out by the
-''' worker ComProcessor starts for the device type, against the controller stand-in.
+''' worker ComProcessor starts for the device type, against the controller stand-in; then the
+''' access rules and protocol error paths they rest on.
 ''' </summary>
 <Collection("Devices")>
 Public Class DeviceWorkerTests
@@ -55,7 +56,7 @@ Public Class DeviceWorkerTests
         For m As Integer = 0 To 2
             F.Send(codes(m))
             For Each d In devices
-                Assert.True(WaitFor(Function() d.Controller.Doors.All(Function(x) x.Mode = modes(m))), codes(m) & " type " & d.Controller.Type & String.Join(",", d.Controller.ReceivedSoFar()))
+                Assert.True(WaitFor(Function() d.Controller.Doors.All(Function(x) x.Mode = modes(m))), codes(m) & " type " & d.Controller.Type)
             Next
         Next
         Dim one = devices(0), pico = devices(1), j = devices(2), t8 = devices(3)
@@ -85,7 +86,6 @@ Public Class DeviceWorkerTests
             Sync(d, request)
         Next
         Dim bank = CType(d.Controller, OneController).Active
-        Assert.True(bank.Cards(0).ContainsKey("5001"), String.Join(" ", d.Controller.ReceivedSoFar().Where(Function(x) x.StartsWith("F565") OrElse x.StartsWith("F200") OrElse x.StartsWith("F905"))))
         Assert.True(CType(d.Controller, OneController).InSchedule(0, bank.Cards(0)("5001").Schedule))
         Assert.Equal(0, bank.Cards(1)("5001").Schedule)
         Assert.False(bank.Cards(2).ContainsKey("5001"))
@@ -142,28 +142,14 @@ Public Class DeviceWorkerTests
         F.Retire(d)
         Dim one = F.Connect("150")
         F.Execute("INSERT INTO CommandQueue (Command, Parameter1) VALUES ('RTE', @p0)", one.Doors(3))
-        Assert.True(WaitFor(Function() one.Controller.ReceivedSoFar().Contains("F010303")), "RTE " & String.Join(",", one.Controller.ReceivedSoFar().Where(Function(x) x <> "F500")))
+        Assert.True(WaitFor(Function() one.Controller.ReceivedSoFar().Contains("F010303")))
         Assert.True(WaitFor(Function() F.Logged(0, "Message", "Access Granted by Operator: SQL_DB_ADMIN")))
         Assert.Equal("", F.Value("SELECT Command FROM CommandQueue WHERE Parameter1 = @p0", one.Doors(3)))
         F.Retire(one)
     End Sub
-End Class
 
-''' <summary>
-''' The access rules the service applies itself (J and Pico send the card, the service decides) and
-''' the protocol error paths.
-''' </summary>
-<Collection("Devices")>
-Public Class DeviceRuleTests
-    Private ReadOnly F As DeviceFixture
-
-    Public Sub New(ByVal fixture As DeviceFixture)
-        F = fixture
-    End Sub
-
-    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 15) As Boolean
-        Return DeviceFixture.WaitFor(condition, seconds)
-    End Function
+    ' The access rules the service applies itself (J and Pico send the card, the service decides),
+    ' then the protocol error paths.
 
     <Fact>
     Public Sub HolidayIntervalGrantsOnARecurringHoliday()
@@ -221,6 +207,7 @@ Public Class DeviceRuleTests
     Public Sub WrongVersionLineEndsTheConnection()
         Dim c = F.Controllers.Add("160")
         Dim d = F.AddDevice("150", c.Port)
+        d.Controller = c
         F.Send("102|" & d.ID & "|||HIGH")
         Assert.True(WaitFor(Function() F.Logged(698, "Message", "4 door MelvezaOne with a 8 door driver")))
         Assert.True(WaitFor(Function() c.ConnectionCount = 0))
@@ -232,6 +219,7 @@ Public Class DeviceRuleTests
         Dim c = F.Controllers.Add("150")
         c.Silent = True
         Dim d = F.AddDevice("150", c.Port)
+        d.Controller = c
         F.Send("102|" & d.ID & "|||HIGH")
         Assert.True(WaitFor(Function() c.ReceivedSoFar().Contains("F000")))
         Assert.True(WaitFor(Function() c.ConnectionCount = 0))
