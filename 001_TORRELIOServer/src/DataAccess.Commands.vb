@@ -640,9 +640,10 @@ Partial Public Class DataAccess
         CmdStamp("HardwareLastChange")
     End Sub
 
-    '596
+    '596: stamped so that the client's trees, which show cards, are rebuilt.
     Public Sub DeleteCard(cardID As String)
         CmdExecute("DELETE FROM Cards WHERE CardID = @p0", cardID)
+        CmdStamp("CardholdersLastChange")
     End Sub
 
     '597

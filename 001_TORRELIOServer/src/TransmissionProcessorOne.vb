@@ -1173,7 +1173,7 @@ Friend Class TransmissionProcessorOne
 			End If
 
 
-			If usLocked AndAlso unlockschedule.Tables("UnlockSchedules").Rows(RecordIndex)("ScheduleID").ToString.TrimEnd <> "Never" And
+			If usLocked AndAlso unlockschedule.Tables("UnlockSchedules").Rows(RecordIndex)("ScheduleID").ToString.TrimEnd <> "Never" AndAlso
 				unlockschedule.Tables("UnlockSchedules").Rows(RecordIndex)("ScheduleID").ToString.TrimEnd <> "Always" Then
 				'add special unlocked schedule
 				Dim SearchScheduleID As String = unlockschedule.Tables("UnlockSchedules").Rows(RecordIndex)("ScheduleID").ToString.TrimEnd

@@ -31,9 +31,11 @@ namespace DalvaNix.Tests
             string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
             foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE PROCEDURE [^\"]+)\"\\)"))
                 ReportTests.Execute(cs, m.Groups[1].Value);
+            foreach (Match m in Regex.Matches(install, "VALUES\\('(\\w+LastChange)','"))
+                ReportTests.Execute(cs, "INSERT INTO DatabaseParameters (Parameter, Timestamp) VALUES (@p0, @p1)", m.Groups[1].Value, DateTime.Now.AddDays(-1));
             ReportTests.Execute(cs, "INSERT INTO DatabaseParameters (Parameter, Value) VALUES ('Version', '7.0')");
-            Activator.CreateInstance(typeof(AsynchronousSocketListener).Assembly.GetType("TORRELIOServer.DatabaseChecker")).GetType().GetMethod("DatabaseIntegrityCheck")
-                .Invoke(Activator.CreateInstance(typeof(AsynchronousSocketListener).Assembly.GetType("TORRELIOServer.DatabaseChecker"), true), null);
+            Type checker = typeof(AsynchronousSocketListener).Assembly.GetType("TORRELIOServer.DatabaseChecker");
+            checker.GetMethod("DatabaseIntegrityCheck").Invoke(Activator.CreateInstance(checker, true), null);
             ReportTests.Execute(cs, "INSERT INTO Cardholders (FirstName, LastName, AdminBoolean, AdminLogin, AdminPassword) VALUES ('Default', 'Admin', 1, 'admin', @p0)", new Cryptography().CreateDBPassword("password"));
             Global.ServerLocation = "127.0.0.1";
             Global.CommandPort = service.Port;
@@ -120,52 +122,57 @@ namespace DalvaNix.Tests
         [Fact]
         public void CardholderIsAddedEditedBrowsedMadeAdminRenamedAndDeleted()
         {
-            using (CardholdersForm form = new CardholdersForm())
-            {
-                Assert.Empty(Click(form, "CardholdersForm_Load"));
-                Tool(form, 1);
-                Text(form, "FirstName", "Ray");
-                Text(form, "LastNameTextBox", "Ortiz");
-                Text(form, "Address1Text", "1 Main St");
-                Text(form, "Phone1Text", "555-0100");
-                Text(form, "CompanyText", "Acme");
-                Text(form, "Data1Text", "Blue");
-                Assert.Empty(Tool(form, 4));
-                DataRow ray = Table("SELECT * FROM Cardholders WHERE LastName = 'Ortiz'").Rows[0];
-                Assert.Equal(new[] { "Ray", "1 Main St", "555-0100", "Acme", "Blue" }, new[] { "FirstName", "Address1", "Phone1", "Company", "Data1" }.Select(c => ray[c].ToString().Trim()));
-                Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
-
-                // Edit: an administrator with a login and password, who can then log in.
-                Tool(form, 0);
-                Text(form, "CityText", "Springfield");
-                Field<CheckBox>(form, "_AdminCheck").Checked = true;
-                Text(form, "AdminLogin", "ray");
-                Text(form, "_AdminPassword", "secret1");
-                Text(form, "AdminPasswordVerification", "secret1");
-                Assert.Empty(Tool(form, 4));
-                Assert.Equal("Springfield", Value("SELECT City FROM Cardholders WHERE LastName = 'Ortiz'"));
-                Assert.Equal("True", new ServerDataAccess().LookupEncryptedLogin("ray", "secret1"));
-
-                // Browse back and forth, refresh.
-                Tool(form, 12);
-                Assert.Equal("Admin, Default", Field<ComboBox>(form, "_LastNameBox").Text);
-                Tool(form, 13);
-                Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
-                ReportTests.Execute(cs, "UPDATE Cardholders SET FirstName = 'Raymond' WHERE LastName = 'Ortiz'");
-                Tool(form, 17);
-                Assert.Contains("Raymond", Field<ComboBox>(form, "_LastNameBox").Items.Cast<DataRowView>().Select(v => v["FullName"].ToString()).Last());
-
-                // The Data1 field renamed, its label shown again.
-                Click(form, "Data1Label_Click", fill: d => { Field<TextBox>(d, "_NewFieldName").Text = "Badge colour"; Click(d, "AddCardOK_Click"); });
-                Assert.Equal("Badge colour", Field<Label>(form, "_Data1Label").Text);
-
-                // Delete, confirmed.
-                Tool(form, 13);
-                Assert.Equal("Are you sure you want to delete this user?", Tool(form, 6, DialogResult.Yes).Single());
-                Assert.Null(Value("SELECT ID FROM Cardholders WHERE LastName = 'Ortiz'"));
-            }
+            // System > Edit User Records opens the window modally; closing it tells the devices to sync.
+            using (Main main = new Main())
+                Click(main, "MenuItem2_Click", fill: d => Cardholders((CardholdersForm)d));
+            Assert.Contains(service.Requests, r => r.StartsWith("138|"));
         }
-    
+
+        void Cardholders(CardholdersForm form)
+        {
+            Tool(form, 1);
+            Text(form, "FirstName", "Ray");
+            Text(form, "LastNameTextBox", "Ortiz");
+            Text(form, "Address1Text", "1 Main St");
+            Text(form, "Phone1Text", "555-0100");
+            Text(form, "CompanyText", "Acme");
+            Text(form, "Data1Text", "Blue");
+            Assert.Empty(Tool(form, 4));
+            DataRow ray = Table("SELECT * FROM Cardholders WHERE LastName = 'Ortiz'").Rows[0];
+            Assert.Equal(new[] { "Ray", "1 Main St", "555-0100", "Acme", "Blue" }, new[] { "FirstName", "Address1", "Phone1", "Company", "Data1" }.Select(c => ray[c].ToString().Trim()));
+            Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
+
+            // Edit: an administrator with a login and password, who can then log in.
+            Tool(form, 0);
+            Text(form, "CityText", "Springfield");
+            Field<CheckBox>(form, "_AdminCheck").Checked = true;
+            Text(form, "AdminLogin", "ray");
+            Text(form, "_AdminPassword", "secret1");
+            Text(form, "AdminPasswordVerification", "secret1");
+            Assert.Empty(Tool(form, 4));
+            Assert.Equal("Springfield", Value("SELECT City FROM Cardholders WHERE LastName = 'Ortiz'"));
+            Assert.Equal("True", new ServerDataAccess().LookupEncryptedLogin("ray", "secret1"));
+
+            // Browse back and forth, refresh.
+            Tool(form, 12);
+            Assert.Equal("Admin, Default", Field<ComboBox>(form, "_LastNameBox").Text);
+            Tool(form, 13);
+            Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
+            ReportTests.Execute(cs, "UPDATE Cardholders SET FirstName = 'Raymond' WHERE LastName = 'Ortiz'");
+            Tool(form, 17);
+            Assert.Contains("Raymond", Field<ComboBox>(form, "_LastNameBox").Items.Cast<DataRowView>().Select(v => v["FullName"].ToString()).Last());
+
+            // The Data1 field renamed, its label shown again.
+            Click(form, "Data1Label_Click", fill: d => { Field<TextBox>(d, "_NewFieldName").Text = "Badge colour"; Click(d, "AddCardOK_Click"); });
+            Assert.Equal("Badge colour", Field<Label>(form, "_Data1Label").Text);
+
+            // Delete, confirmed.
+            Tool(form, 13);
+            Assert.Equal("Are you sure you want to delete this user?", Tool(form, 6, DialogResult.Yes).Single());
+            Assert.Null(Value("SELECT ID FROM Cardholders WHERE LastName = 'Ortiz'"));
+            Tool(form, 15);
+        }
+
         [Fact]
         public void CardsAreAddedSetRemovedMovedAndBulkAddedAndShownInTheTree()
         {
@@ -210,8 +217,11 @@ namespace DalvaNix.Tests
                     Click(d, "OKButton_Click");
                 });
                 Assert.Equal(ray, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
+                cards.SelectedIndex = cards.Items.Cast<object>().ToList().FindIndex(c => c.ToString().Trim() == "102");
+                Click(form, "RemoveButton_Click");
                 Assert.Empty(Tool(form, 4));
                 Assert.Equal(ada, Value("SELECT CardholderID FROM Cards WHERE CardID = '101'"));
+                Assert.Null(Value("SELECT CardID FROM Cards WHERE CardID = '102'"));
             }
 
             using (Main main = new Main())
@@ -280,7 +290,9 @@ namespace DalvaNix.Tests
                 Assert.Contains("Ortiz, Ray", TreeMenu(main, "MenuItem117_Click", "Cardholder/" + ray, "Ortiz, Ray").Single());
                 Assert.Contains("Lane, Ada", TreeMenu(main, "MenuItem114_Click", "Administrator/" + ada, "Lane, Ada").Single());
                 Assert.Contains("at least one Administrator", TreeMenu(main, "MenuItem114_Click", "Administrator/" + admin, "Admin, Default").Single());
+                string stamp = new ServerDataAccess().LookupCardholdersLastChange();
                 Assert.Contains("555", TreeMenu(main, "MenuItem116_Click", "Card", "555 - Active").Single());
+                Assert.NotEqual(stamp, new ServerDataAccess().LookupCardholdersLastChange()); // the trees are rebuilt
             }
             Assert.Equal(new[] { admin }, Table("SELECT ID FROM Cardholders").Rows.Cast<DataRow>().Select(r => r[0].ToString()));
             Assert.Empty(Table("SELECT CardID FROM Cards").Rows);
@@ -455,7 +467,7 @@ namespace DalvaNix.Tests
                 Assert.Equal(3, service.Requests.Count(r => r.StartsWith("138|")));
             }
         }
-    
+
         [Fact]
         public void HolidaysAreAddedShownAndDeletedFromTheTree()
         {
@@ -497,7 +509,7 @@ namespace DalvaNix.Tests
                 Assert.Equal(4, service.Requests.Count(r => r.StartsWith("138|")));
             }
         }
-    
+
         [Fact]
         public void ScheduleWithABadTimeOrAStartAfterItsEndIsRefused()
         {

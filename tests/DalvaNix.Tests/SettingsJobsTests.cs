@@ -3,9 +3,10 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using System.Diagnostics;
+using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
-using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using Microsoft.Reporting.WinForms;
@@ -46,7 +47,7 @@ namespace DalvaNix.Tests
         public void Dispose()
         {
             service.Dispose();
-            System.IO.File.Delete(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"));
+            File.Delete(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"));
         }
 
         void Sql(string text, params object[] values)
@@ -103,8 +104,8 @@ namespace DalvaNix.Tests
             return rows;
         }
 
-        // A generator whose Load lists what can be ticked: the item with the given text is ticked, the range set
-        // to the last week, and Generate pressed.
+        // A generator whose Load lists what can be ticked and sets the range to the last week: the item with the
+        // given text is ticked and Generate pressed.
         static List<DataRow> Generate(Form generator, string item)
         {
             return Report(generator, "OKButton_Click", g =>
@@ -112,7 +113,6 @@ namespace DalvaNix.Tests
                 Click(g, "CustomActivityReport_Load");
                 CheckedListBox list = Field<CheckedListBox>(g, "_CardHoldersSelection");
                 list.SetItemChecked(list.Items.IndexOf(item), true);
-                Field<DateTimePicker>(g, "DateTimePicker2").Value = DateTime.Now;
             });
         }
 
@@ -123,6 +123,21 @@ namespace DalvaNix.Tests
             History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
             using (Main main = new Main())
                 Assert.Equal(new[] { "Access granted, ID: 100", "Client logged in." }, Report(main, "MenuItem121_Click_1").Select(r => r["Message"]));
+        }
+
+        [Fact]
+        public void CustomActivityFailuresOnlyListsTheFailuresOldestFirstWhenUnticked()
+        {
+            History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
+            foreach (int days in new[] { 1, 2 })
+                Sql("INSERT INTO History (Timestamp, HardwareTimestamp, Message, LogType, ActionID) VALUES (@p0, @p0, @p1, 'FAIL', 401)", DateTime.Now.AddDays(-days), "denied " + days);
+            using (Generator_CustomActivityReport generator = new Generator_CustomActivityReport())
+                Assert.Equal(new[] { "denied 2", "denied 1" }, Report(generator, "OKButton_Click", g =>
+                {
+                    Click(g, "CustomActivityReport_Load");
+                    Field<CheckBox>(g, "FailuresOnly").Checked = true;
+                    Field<CheckBox>(g, "_OrderCheckBox").Checked = false;
+                }).Select(r => r["Message"]));
         }
 
         [Fact]
@@ -238,6 +253,7 @@ namespace DalvaNix.Tests
         public void SmtpSettingsAreLoadedSavedAndATestEmailArrives()
         {
             Settings();
+            // Debian's aiosmtpd, which prints each message it takes, on a free port.
             TcpListener free = new TcpListener(IPAddress.Loopback, 0);
             free.Start();
             string port = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
@@ -256,15 +272,16 @@ namespace DalvaNix.Tests
                     Field<TextBox>(form, "EmailFrom").Text = "doors@example.com";
                     for (int i = 0; i < 100 && !Connects(int.Parse(port)); i++)
                         System.Threading.Thread.Sleep(100);
+                    // The recipient dialog, then the delivery message.
                     Assert.Equal(new[] { "Email sent successfully." }, Click(form, "SendTestEmail_Click", fill: f =>
                     {
                         Field<TextBox>(f, "_Email").Text = "ops@example.com";
                         Click(f, "SendButton_Click");
                     }).Skip(1));
                     Assert.Equal("127.0.0.1 " + port + " False doors@example.com", string.Join(" ", new[] { "ServerName", "Port", "RequiresAuthentication", "EmailFrom" }.Select(c => Value("SELECT " + c + " FROM SMTPServerConfig"))));
-                    string mail = "";
-                    while (!mail.Contains("SMTP server settings are valid"))
-                        mail += smtp.StandardOutput.ReadLine() + "\n";
+                    string mail = "", line;
+                    while (!mail.Contains("SMTP server settings are valid") && (line = smtp.StandardOutput.ReadLine()) != null)
+                        mail += line + "\n";
                     Assert.Contains("To: ops@example.com", mail);
                 }
                 finally
@@ -338,7 +355,7 @@ namespace DalvaNix.Tests
         {
             History(DateTime.Today.AddDays(-20), "old", 1000, "", ada);
             History(DateTime.Today.AddDays(-5), "recent", 1000, "", ada);
-            string file = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xml");
             using (HistoryPurge form = new HistoryPurge())
             {
                 Click(form, "HistoryPurge_Load");
@@ -349,7 +366,7 @@ namespace DalvaNix.Tests
             Assert.Equal("recent", Value("SELECT Message FROM History WHERE ActionID = 1000"));
             DataSet saved = new DataSet();
             saved.ReadXml(file);
-            System.IO.File.Delete(file);
+            File.Delete(file);
             Assert.Equal("old", saved.Tables["History"].Rows.Cast<DataRow>().Single()["Message"].ToString().Trim());
         }
 
@@ -430,7 +447,7 @@ namespace DalvaNix.Tests
                     Field<CheckBox>(f, "EnableLegacy").Checked = true;
                     Click(f, "OKButton_Click");
                 });
-                Assert.Subset(new HashSet<string>(System.IO.File.ReadAllLines(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"))),
+                Assert.Subset(new HashSet<string>(File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Settings", "ClientParameters.txt"))),
                     new HashSet<string> { "ClientTimeoutEnabled=True", "ClientTimeout=1", "EnableCardOrders=True", "ShowCardsInCardholderTree=True", "EnableLegacy=True" });
                 main.OperatorLoggedIn = true;
                 Global.InactivityTimer = 59;
@@ -444,7 +461,7 @@ namespace DalvaNix.Tests
         [Fact]
         public void HelpShipsBesideTheProgramAndAnswersWhatIsAndAbout()
         {
-            Assert.True(System.IO.File.Exists(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm")));
+            Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm")));
             using (Main main = new Main())
                 foreach (string item in new[] { "MenuItem77_Click", "MenuItem66_Click", "MenuItem122_Click", "MenuItem123_Click", "MenuItem64_Click", "MenuItem70_Click", "MenuItem71_Click", "MenuItem65_Click", "MenuItem15_Click" })
                     Assert.StartsWith("A", Click(main, item).Single());
