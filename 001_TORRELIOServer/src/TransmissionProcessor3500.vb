@@ -193,7 +193,7 @@ Class TransmissionProcessor3500
         ' field of the same name.
         Dim deviceIP As String = Access.LookupIPByDeviceID(ConnectionThreadTable(ConnectionNumber))
         Dim devicePortString As String = Access.LookupPortByDeviceID(ConnectionThreadTable(ConnectionNumber)).ToString.Trim
-        Dim devicePort As Integer = Convert.ToInt32(devicePortString)
+        Dim devicePort As Integer = CInt(Val(devicePortString))
         If HardwareCommand Is Nothing Then HardwareCommand = ""
         ' An unknown or missing command code does nothing apart from recording the return time.
         Select Case HardwareCommand

@@ -241,7 +241,7 @@ Public Class TransmissionProcessorJ
         Dim Location As String = SubQueueItem(8)
         Dim deviceCommand As String = SubQueueItem(2)
         Dim ipAddress As String = remote.LookupIPByDeviceID(ConnectionThreadTable(ConnectionNumber))
-        Dim devicePort As Integer = Convert.ToInt32(remote.LookupPortByDeviceID(ConnectionThreadTable(ConnectionNumber)).ToString.Trim)
+        Dim devicePort As Integer = CInt(Val(remote.LookupPortByDeviceID(ConnectionThreadTable(ConnectionNumber)).ToString.Trim))
         ' Nothing becomes "", so it reaches Case Else and matches no inner case.
         If CommandType Is Nothing Then
             CommandType = ""

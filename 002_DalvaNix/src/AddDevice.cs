@@ -404,8 +404,8 @@ namespace DalvaNix
             // The table must exist before it is bound. It always holds at least three rows, so
             // Rows[0] below is present.
             this.InitializeTCPIPDeviceTable();
-            DeviceType.DataSource = this.DeviceDataset.Tables["SupportedDevices"];
             DeviceType.DisplayMember = "DeviceName";
+            DeviceType.DataSource = this.DeviceDataset.Tables["SupportedDevices"];
             // Default type ID taken from the first row ("150"). Changing SelectedIndex in code
             // does not raise SelectionChangeCommitted, so this value is not updated here.
             // OKButton_Click resolves it again from the shown name.
