@@ -167,6 +167,7 @@ Partial Public Class DataAccess
     Public Sub DeleteDeviceByDeviceID(ByVal deviceID As String, ByVal adminID As String)
         Try
             ExecuteCommand("DELETE FROM Devices WHERE DeviceID = @DeviceID", IDParam("@DeviceID", deviceID))
+            ExecuteCommand("DELETE FROM Doors WHERE DeviceID = @DeviceID", IDParam("@DeviceID", deviceID))
             ExecuteCommand("UPDATE DatabaseParameters SET Timestamp = @Now WHERE Parameter = 'HardwareLastChange'", New SqlParameter("@Now", SqlDbType.DateTime) With {.Value = Date.Now})
             Log("Device deleted, ID: " & deviceID.Trim, "MESSAGE", 0, "", "", "", "", "", "", "", "", "", "", "", "", adminID)
         Catch

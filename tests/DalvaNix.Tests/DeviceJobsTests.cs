@@ -299,13 +299,14 @@ namespace DalvaNix.Tests
         [InlineData("8", "grid", "MenuItem139_Click")]
         [InlineData("100", "tree", "DeleteDeviceAsyncronous_Click")]
         [InlineData("110", "grid", "StatusPopupAsynchronous_Click")]
-        public void DeleteDeviceRemovesItAndItsNetworkAndDisconnects(string type, string where, string handler)
+        public void DeleteDeviceRemovesItWithItsNetworkAndDoorsAndDisconnects(string type, string where, string handler)
         {
             Added d = Connected(type);
             string network = f.Value("SELECT NetworkID FROM Devices WHERE DeviceID = @p0", int.Parse(d.ID));
             Menu(where, where == "tree" ? "Device/" + d.ID : d.ID, handler, DialogResult.Yes);
             Assert.Equal("0", f.Value("SELECT COUNT(*) FROM Devices WHERE DeviceID = @p0", int.Parse(d.ID)));
             Assert.Equal("0", f.Value("SELECT COUNT(*) FROM Networks WHERE NetworkID = @p0", network));
+            Assert.Equal("0", f.Value("SELECT COUNT(*) FROM Doors WHERE DeviceID = @p0", int.Parse(d.ID)));
             Assert.True(WaitFor(() => new ServerCommunications().SendCommandToServer("133", d.ID) == "FALSE"));
             Assert.True(WaitFor(() => d.Controller.ConnectionCount == 0), "connection closed");
         }
