@@ -43,6 +43,7 @@ namespace ControllerStandIn
         public bool Panic;
         readonly List<string> events = new List<string>();
         readonly object gate = new object();
+        TimeSpan clockOffset;
 
         public OneController(string type, string password)
             : base(type, type == "160" ? 4 : 8, type == "160" ? "MelvezaOne 4 Door Controller 36.30" : "MelvezaOne Version 8 Door 36.30")
@@ -73,7 +74,7 @@ namespace ControllerStandIn
             {
                 case "F000": return VersionLine;
                 case "F500": return Status();
-                case "F870": return DateTime.Now.ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture);
+                case "F870": return (DateTime.Now + clockOffset).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture);
                 case "F905": pending = new OneBank(); return "OK";
                 case "F200":
                     if (pending != null) Active = pending;
@@ -94,6 +95,9 @@ namespace ControllerStandIn
             {
                 switch (code)
                 {
+                    case "F875":   // F875 ddMMyyyyHHmmss sets the controller's clock
+                        clockOffset = DateTime.ParseExact(a, "ddMMyyyyHHmmss", CultureInfo.InvariantCulture) - DateTime.Now;
+                        return "OK";
                     case "F010":   // F010<d><ss> unlock door d for ss seconds
                         {
                             var door = DoorAt(a.Substring(0, 1));

@@ -234,6 +234,7 @@ namespace DalvaNix.Tests
             Menu("tree", "Device/" + one.ID, "MenuItem291_Click", fill: dialog => Click(dialog, "OKButton_Click"));
             Menu("grid", t8.ID, "MenuItem158_Click_1", fill: dialog => Click(dialog, "OKButton_Click"));
             Assert.True(WaitFor(() => one.Controller.ReceivedSoFar().Any(c => c.StartsWith("F875" + DateTime.Now.ToString("ddMMyyyy")))));
+            Assert.True(WaitFor(() => f.Logged("Clock set by operator")));
             Assert.True(WaitFor(() => t8.Controller.ReceivedSoFar().Any(c => c.StartsWith("+" + DateTime.Now.ToString("yyMMdd")))));
         }
 
