@@ -1,6 +1,7 @@
 // Stands in for the door controllers (devices) and their network adaptor: holds the simulated
 // controllers of one run (each on its own 127.0.0.1 port) and the adaptor port that
-// RebootNetworkAdaptor talks to (port 87 on a real device). Tests start it in-process.
+// RebootNetworkAdaptor talks to (port 87 on a real device), and, when asked, the devices' answers to
+// the client's UDP device search (TCPIPSearch). Tests start it in-process.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -15,6 +16,7 @@ namespace ControllerStandIn
     {
         readonly List<Controller> controllers = new List<Controller>();
         TcpListener adaptor;
+        UdpClient searchOne, searchAdaptor;
         DateTime adaptorLoggedIn = DateTime.MinValue;
         /// <summary>The adaptor's password, sent as "PASS" + password.</summary>
         public string AdaptorPassword = "11111";
@@ -50,6 +52,61 @@ namespace ControllerStandIn
             new Thread(AdaptorLoop) { IsBackground = true, Name = "adaptor" }.Start();
             Output("network adaptor listening on 127.0.0.1:" + AdaptorPort);
             return AdaptorPort;
+        }
+
+        /// <summary>
+        /// Answers the device searches, which are broadcasts: "HighpowerDeviceSearch" on UDP 3050 is
+        /// answered by each MelvezaOne to the searcher's port 3051 with one character, then
+        /// "MAC|port|model"; the 4 bytes 00 00 00 F6 on UDP 30718 are answered by each legacy
+        /// controller (100, 110, 8) to the sender with 30 bytes whose bytes 24-29 are the MAC.
+        /// The listeners take the wildcard address to receive broadcasts; the answers are sent
+        /// from 127.0.0.1, the controllers' address. Run it only in a network namespace of its own.
+        /// </summary>
+        public void StartDiscovery(int onePort = 3050, int adaptorPort = 30718)
+        {
+            searchOne = SearchListener(onePort);
+            searchAdaptor = SearchListener(adaptorPort);
+            new Thread(() => SearchLoop(searchOne, false)) { IsBackground = true, Name = "search " + onePort }.Start();
+            new Thread(() => SearchLoop(searchAdaptor, true)) { IsBackground = true, Name = "search " + adaptorPort }.Start();
+            Output("answering device searches on UDP " + onePort + " and " + adaptorPort);
+        }
+
+        static UdpClient SearchListener(int port)
+        {
+            var u = new UdpClient();
+            u.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);
+            u.Client.Bind(new IPEndPoint(IPAddress.Any, port));
+            return u;
+        }
+
+        void SearchLoop(UdpClient u, bool legacy)
+        {
+            while (true)
+            {
+                IPEndPoint from = null;
+                byte[] query;
+                try { query = u.Receive(ref from); } catch { return; }
+                bool asked = legacy ? query.SequenceEqual(new byte[] { 0x00, 0x00, 0x00, 0xF6 })
+                                    : Encoding.ASCII.GetString(query) == "HighpowerDeviceSearch";
+                if (!asked) continue;
+                Controller[] answering;
+                lock (controllers) answering = controllers.Where(c => c.Running && (c is OneController) != legacy).ToArray();
+                foreach (var c in answering)
+                {
+                    byte[] mac = { 0x02, 0x00, 0x00, byte.Parse(c.Type), (byte)(c.Port >> 8), (byte)c.Port };
+                    byte[] reply;
+                    if (legacy)
+                    {
+                        reply = new byte[30];
+                        Array.Copy(mac, 0, reply, 24, 6);
+                    }
+                    else
+                        reply = Encoding.ASCII.GetBytes("#" + BitConverter.ToString(mac) + "|" + c.Port + "|HighpowerOne " + c.Doors.Length + " Door");
+                    using (var s = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
+                        s.Send(reply, reply.Length, new IPEndPoint(from.Address, legacy ? from.Port : 3051));
+                    Output("search from " + from + ": answered for type " + c.Type + " port " + c.Port);
+                }
+            }
         }
 
         public Controller this[int port]
@@ -161,6 +218,8 @@ namespace ControllerStandIn
         public void Dispose()
         {
             try { adaptor?.Stop(); } catch { }
+            searchOne?.Close();
+            searchAdaptor?.Close();
             lock (controllers)
             {
                 foreach (var c in controllers) c.Stop();

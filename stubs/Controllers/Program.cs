@@ -1,7 +1,9 @@
 // Stands in for the door controllers (devices) that the service drives: one simulated controller per
 // argument "type:port[:password]" on 127.0.0.1 (types 150/160 MelvezaOne 8/4 door, 100 Pico,
 // 110 J series, 8 the 8000), plus "adaptor:port" for the network adaptor that a real device has on
-// port 87. Console lines (stdin) act at the doors: card <port> <door> <cardid>, rex, dps, status.
+// port 87, and "discovery" to answer the client's UDP device search (broadcasts: only inside a
+// network namespace made for the run). Console lines (stdin) act at the doors: card <port> <door>
+// <cardid>, rex, dps, status.
 //   mono Controllers.exe 150:3001 160:3002:password 100:3003 110:3004 8:3005 adaptor:87
 using System;
 using System.Threading;
@@ -14,7 +16,7 @@ namespace ControllerStandIn
         {
             if (args.Length == 0)
             {
-                Console.Error.WriteLine("usage: Controllers.exe type:port[:password] ... [adaptor:port]");
+                Console.Error.WriteLine("usage: Controllers.exe type:port[:password] ... [adaptor:port] [discovery]");
                 return 2;
             }
             var host = new ControllerHost();
@@ -24,7 +26,8 @@ namespace ControllerStandIn
                 foreach (string a in args)
                 {
                     string[] p = a.Split(new[] { ':' }, 3);
-                    if (p[0] == "adaptor") host.AddAdaptor(int.Parse(p[1]));
+                    if (p[0] == "discovery") host.StartDiscovery();
+                    else if (p[0] == "adaptor") host.AddAdaptor(int.Parse(p[1]));
                     else host.Add(p[0], int.Parse(p[1]), p.Length > 2 ? p[2] : "");
                 }
             }

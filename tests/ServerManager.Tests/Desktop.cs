@@ -27,13 +27,18 @@ namespace ServerManager.Tests
             if (string.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")))
             {
                 xvfb = Process.Start(new ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp") { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
-                Environment.SetEnvironmentVariable("DISPLAY", ":" + xvfb.StandardOutput.ReadLine());
+                string display = ":" + xvfb.StandardOutput.ReadLine();
+                Environment.SetEnvironmentVariable("DISPLAY", display);
+                setenv("DISPLAY", display, 1); // Mono's X11 driver reads the process environment
             }
             Directory.CreateDirectory(folder);
             Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(folder, "registry"));
             Sql = new TdsServer(folder, "SMTEST", SaPassword, 0);
             Sql.Start();
         }
+
+        [System.Runtime.InteropServices.DllImport("libc")]
+        static extern int setenv(string name, string value, int overwrite);
 
         public void Dispose()
         {
