@@ -480,7 +480,6 @@ namespace DalvaNix
                     byte[] msg = System.Text.Encoding.ASCII.GetBytes("HighpowerDeviceSearch");
                     udpclient.EnableBroadcast = true;
                     udpclient.ExclusiveAddressUse = false;
-                    udpclient.AllowNatTraversal(true);
                     IPEndPoint epsend = new IPEndPoint(IPAddress.Broadcast, 3050);   // Send to broadcast address (255.255.255.255)
                     IPEndPoint epreceive = new IPEndPoint(IPAddress.Parse(AdapterIP), 3050); // Receive all messages sent to this port
                     // Binding to the adapter's own address sends the broadcast from that address,
@@ -543,7 +542,6 @@ namespace DalvaNix
                     // Set before Bind, as UdpClient requires. The Lantronix listener already holds
                     // port 30718 on all addresses.
                     udpclient.ExclusiveAddressUse = false;
-                    udpclient.AllowNatTraversal(true);
                     IPEndPoint epsend = new IPEndPoint(IPAddress.Broadcast, 30718); // Send to broadcast address (255.255.255.255)
                     IPEndPoint epreceive = new IPEndPoint(IPAddress.Parse(AdapterIP), 30718); // Receive all messages sent to this port
                     udpclient.Client.Bind(epreceive);
