@@ -167,14 +167,21 @@ namespace DalvaNix
 			this.TimePicker.Value = DateTime.Now;
 		}
 
-		private void OKButton_Click(object sender, EventArgs e)
+		protected void OKButton_Click(object sender, EventArgs e)
 		{
 			ServerCommunications serverCommunications = new ServerCommunications();
-			// As for the other commands to one device: 102 connects it, then 104 writes the
-			// "+yyMMddHHmmssD" clock string and logs the device's reply.
+			// As for the other commands to one device: 102 connects it, then 104 writes the clock.
 			serverCommunications.SendCommandToServer("102", this.DeviceIDExternal, "", "", "HIGH");
-			serverCommunications.SendCommandToServer("104", this.DeviceIDExternal, TimeRoutines.STATime(this.DatePicker.Value, this.TimePicker.Value), "POST", "HIGH", "201");
+			this.SendClock(serverCommunications, this.DatePicker.Value, this.TimePicker.Value);
 			this.Close();
+		}
+
+		/// <summary>
+		/// Writes the "+yyMMddHHmmssD" clock string and logs the device's reply.
+		/// </summary>
+		internal virtual void SendClock(ServerCommunications serverCommunications, DateTime date, DateTime time)
+		{
+			serverCommunications.SendCommandToServer("104", this.DeviceIDExternal, TimeRoutines.STATime(date, time), "POST", "HIGH", "201");
 		}
 
 		private void ClockSet_MouseMove(object sender, MouseEventArgs e)
