@@ -105,7 +105,7 @@ Public Class AsynchronousSocketListener
 
         Select Case code
             Case "102", "103", "104", "106", "109", "138"
-                Queue(code, fields(0), fields(1), fields(2), fields(3), fields(4), fields(5), fields(6), fields(7))
+                Main.Queue(code, fields(0), fields(1), fields(2), fields(3), fields(4), fields(5), fields(6), fields(7))
                 Return ""
             Case "107"
                 Return QueryDevice(fields(0), fields(1), "")
@@ -171,20 +171,20 @@ Public Class AsynchronousSocketListener
             Dim doors = allDoors.Rows.Cast(Of DataRow)().Where(Function(d) Convert.ToString(d("DeviceID")).Trim = DeviceID)
             Select Case p_DataAccess.LookupDeviceTypeByDeviceID(DeviceID)
                 Case "100"
-                    Queue("104", DeviceID, oneCommand, "SUCCESS", "HIGH", "201", "", p_DataAccess.RetrieveDoorName(DeviceID, 0), "")
+                    Main.Queue("104", DeviceID, oneCommand, "SUCCESS", "HIGH", "201", "", p_DataAccess.RetrieveDoorName(DeviceID, 0), "")
                 Case "110"
-                    Queue("104", DeviceID, "", "SUCCESS", "HIGH", commandTypeJ, "", p_DataAccess.RetrieveDoorName(DeviceID, 0), "")
+                    Main.Queue("104", DeviceID, "", "SUCCESS", "HIGH", commandTypeJ, "", p_DataAccess.RetrieveDoorName(DeviceID, 0), "")
                 Case "150", "160"
                     For Each door As DataRow In doors
-                        Queue("104", DeviceID, oneCommand & Convert.ToString(door("DoorNumber")).Trim, "SUCCESS", "HIGH", "220", message, Convert.ToString(door("DoorName")).Trim, "OK")
+                        Main.Queue("104", DeviceID, oneCommand & Convert.ToString(door("DoorNumber")).Trim, "SUCCESS", "HIGH", "220", message, Convert.ToString(door("DoorName")).Trim, "OK")
                     Next
                 Case "8"
                     For Each door As DataRow In doors
                         Select Case Convert.ToString(door("DoorNumber")).Trim
                             Case "0"
-                                Queue("104", DeviceID, command8000, "SUCCESS", "HIGH", "210", message, Convert.ToString(door("DoorName")).Trim, "O")
+                                Main.Queue("104", DeviceID, command8000, "SUCCESS", "HIGH", "210", message, Convert.ToString(door("DoorName")).Trim, "O")
                             Case "1"
-                                Queue("104", DeviceID, command8000, "SUCCESS", "HIGH", "211", message, Convert.ToString(door("DoorName")).Trim, "O")
+                                Main.Queue("104", DeviceID, command8000, "SUCCESS", "HIGH", "211", message, Convert.ToString(door("DoorName")).Trim, "O")
                         End Select
                     Next
             End Select
@@ -237,23 +237,5 @@ Public Class AsynchronousSocketListener
             Return "Error"
         End Try
     End Function
-
-    ''' <summary>
-    ''' Builds the main-queue record as Main.Queue does. Only an exact "HIGH" goes to the high queue.
-    ''' </summary>
-    Private Shared Sub Queue(ByVal cmd As String, ByVal deviceId As String, ByVal deviceCommand As String, ByVal logType As String, ByVal priority As String, ByVal deviceCommandType As String, ByVal message As String, ByVal location As String, ByVal verifyStr As String)
-        Try
-            Dim values As String() = {cmd, deviceId, deviceCommand, logType, priority, deviceCommandType, "1", message, location, verifyStr, Nothing}
-
-            If priority = "HIGH" Then
-                [Global].HighPriorityQueue.Enqueue(values)
-            Else
-                [Global].LowPriorityQueue.Enqueue(values)
-            End If
-
-            [Global].MainQueueEvent.Set()
-        Catch e1 As NullReferenceException
-        End Try
-    End Sub
 
 End Class

@@ -48,9 +48,7 @@ Partial Public Class DataAccess
     ''' A numeric key; text that is not a number gives NULL, which matches no row.
     ''' </summary>
     Private Shared Function IDParam(ByVal name As String, ByVal id As String) As SqlParameter
-        Dim value As Long
-        If Long.TryParse(If(id, "").Trim, value) Then Return New SqlParameter(name, SqlDbType.BigInt) With {.Value = value}
-        Return New SqlParameter(name, SqlDbType.BigInt) With {.Value = DBNull.Value}
+        Return New SqlParameter(name, SqlDbType.BigInt) With {.Value = CmdID(id)}
     End Function
 
     ''' <summary>

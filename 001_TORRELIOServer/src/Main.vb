@@ -194,7 +194,7 @@ Public Class Main
     ''' Builds the 11-element record read by ComProcessor. Any priority other than exactly
     ''' "HIGH" goes to the low queue.
     ''' </summary>
-    Private Shared Sub Queue(ByVal cmd As String, ByVal deviceId As String, ByVal deviceCommand As String, ByVal logType As String, ByVal priority As String, Optional ByVal deviceCommandType As String = "", Optional message As String = "", Optional location As String = "", Optional verifyStr As String = "")
+    Friend Shared Sub Queue(ByVal cmd As String, ByVal deviceId As String, ByVal deviceCommand As String, ByVal logType As String, ByVal priority As String, Optional ByVal deviceCommandType As String = "", Optional message As String = "", Optional location As String = "", Optional verifyStr As String = "")
 
         Try
             Dim queueContent(10) As String

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Globalization
 
 ''' <summary>
 ''' Runs once a minute from [Global].SixtySecond: the automatic device sync (DatabaseParameters
@@ -15,14 +14,14 @@ Public Class OneMinuteProcessess
         Try
             ' A sync is only sent when the database changed since the devices were last synced.
             Dim LastChange As String = p_DataAccess.LookupDatabaseLastChange
-            If IsSyncDue(SettingValue("SyncInterval"), Date.Now, LastSync) AndAlso LastChange <> [Global].TimeOfLastChangeInDatabase Then
+            If IsSyncDue(p_DataAccess.SyncInterval(), Date.Now, LastSync) AndAlso LastChange <> [Global].TimeOfLastChangeInDatabase Then
                 LastSync = Date.Now
-                Queue("109", "", "", "", "HIGH")
+                Main.Queue("109", "", "", "", "HIGH")
                 p_DataAccess.Log("Automatic synchronization requested.", "MESSAGE", 0, "", "", "", "", "", "", "", Environment.MachineName, "", "", "", "", "")
             End If
 
-            Dim PurgeDays As Integer = CInt(Val(SettingValue("PurgeInterval")))
-            If PurgeDays > 0 AndAlso IsPurgeDue(SettingValue("PurgeTime"), Date.Now, LastPurge) Then
+            Dim PurgeDays As Integer = CInt(Val(p_DataAccess.PurgeInterval()))
+            If PurgeDays > 0 AndAlso IsPurgeDue(p_DataAccess.PurgeTime(), Date.Now, LastPurge) Then
                 LastPurge = Date.Now
                 Using sqlConnection1 As New SqlConnection(LoadConnectionString()), cmd As New SqlCommand("DELETE FROM History WHERE Timestamp < @Cutoff", sqlConnection1)
                     cmd.Parameters.Add("@Cutoff", SqlDbType.DateTime).Value = Date.Now.AddDays(-PurgeDays)
@@ -62,26 +61,5 @@ Public Class OneMinuteProcessess
         Dim dueTime As Date = now.Date.AddHours(CInt(Val(hhmm.Substring(0, 2)))).AddMinutes(CInt(Val(hhmm.Substring(2, 2))))
         Return now >= dueTime AndAlso lastRun < dueTime
     End Function
-
-    Private Shared Function SettingValue(ByVal parameter As String) As String
-        Dim ds As DataSet = New DataAccess().RetrieveCustomDataset("SELECT Parameter, Value FROM DatabaseParameters", "DatabaseParameters")
-        For Each row As DataRow In ds.Tables("DatabaseParameters").Rows
-            If Convert.ToString(row("Parameter")).Trim = parameter Then Return Convert.ToString(row("Value")).Trim
-        Next
-        Return ""
-    End Function
-
-    Private Shared Sub Queue(ByVal cmd As String, ByVal deviceId As String, ByVal deviceCommand As String, ByVal logType As String, ByVal priority As String)
-        Try
-            Dim values As String() = {cmd, deviceId, deviceCommand, logType, priority, "", "1", "", "", "", Nothing}
-            If priority = "HIGH" Then
-                [Global].HighPriorityQueue.Enqueue(values)
-            Else
-                [Global].LowPriorityQueue.Enqueue(values)
-            End If
-            [Global].MainQueueEvent.Set()
-        Catch e1 As NullReferenceException
-        End Try
-    End Sub
 
 End Class

@@ -11,25 +11,12 @@ Public Class ReconnectDevicesService
             For Each row As DataRow In devices.Rows
                 Dim DeviceID As String = Convert.ToString(row("DeviceID")).Trim
                 If Array.IndexOf([Global].ConnectionThreadTable, DeviceID) = -1 AndAlso p_DataAccess.LookupEnableStatusByDeviceID(DeviceID) Then
-                    Queue("102", DeviceID, "", "", "LOW")
+                    Main.Queue("102", DeviceID, "", "", "LOW")
                 End If
             Next
         Catch
         Finally
             [Global].ReconnectTimer.Start()
-        End Try
-    End Sub
-
-    Private Shared Sub Queue(ByVal cmd As String, ByVal deviceId As String, ByVal deviceCommand As String, ByVal logType As String, ByVal priority As String)
-        Try
-            Dim values As String() = {cmd, deviceId, deviceCommand, logType, priority, "", "1", "", "", "", Nothing}
-            If priority = "HIGH" Then
-                [Global].HighPriorityQueue.Enqueue(values)
-            Else
-                [Global].LowPriorityQueue.Enqueue(values)
-            End If
-            [Global].MainQueueEvent.Set()
-        Catch e1 As NullReferenceException
         End Try
     End Sub
 
