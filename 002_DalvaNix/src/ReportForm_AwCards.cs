@@ -18,28 +18,8 @@ namespace DalvaNix
 
         private void ActivityReportForm_Load(object sender, EventArgs e)
         {
-            var ServerData = new ServerDataAccess();
-            // The administrators, sorted by last name as in the tree, each followed by its cards.
-            DS = ServerData.RetrieveCustomDataset("SELECT FirstName,LastName,Initial,ID FROM Cardholders WHERE AdminBoolean = 1 ORDER BY Lastname", "Cardholders");
-            DataSet CardsDS = ServerData.RetrieveCustomDataset("SELECT CardID,CardholderID,Status,AccessLevel FROM Cards ORDER BY CardID", "Cards");
-            DS.Tables["Cardholders"].Columns.Add("Cards");
-            for (int i = 0, loopTo = DS.Tables["Cardholders"].Rows.Count - 1; i <= loopTo; i++)
-            {
-                string CardholderID = DS.Tables["Cardholders"].Rows[i]["ID"].ToString().Trim();
-                string CardList = "";
-                foreach (DataRow Card in CardsDS.Tables["Cards"].Rows)
-                {
-                    if (Card["CardholderID"].ToString().Trim() != CardholderID)
-                        continue;
-                    // Each card reads as in the tree: "CardID - Status", plus the access level
-                    // name when the card is active.
-                    string CardText = Card["CardID"].ToString().Trim() + " - " + Card["Status"].ToString().Trim();
-                    if (Card["Status"].ToString().Trim() == "Active")
-                        CardText = CardText + " - " + ServerData.RetrieveAccessLevelName(Card["AccessLevel"].ToString().Trim()).Trim();
-                    CardList = CardList.Length == 0 ? CardText : CardList + ", " + CardText;
-                }
-                DS.Tables["Cardholders"].Rows[i]["Cards"] = CardList;
-            }
+            // The administrators, each followed by its cards, as in the users' report.
+            DS = ReportForm_CHwCards.WithCards(true);
             CardholdersBindingSource.DataSource = DS;
             ReportViewer1.RefreshReport();
         }

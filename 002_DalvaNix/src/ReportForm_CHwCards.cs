@@ -18,9 +18,18 @@ namespace DalvaNix
 
         private void ActivityReportForm_Load(object sender, EventArgs e)
         {
+            // The users (not administrators), each followed by its cards.
+            DS = WithCards(false);
+            CardholdersBindingSource.DataSource = DS;
+            ReportViewer1.RefreshReport();
+        }
+
+        // The users or the administrators, sorted by last name as in the tree, each with a "Cards" column
+        // listing its cards; the administrators' report (ReportForm_AwCards) uses it too.
+        internal static DataSet WithCards(bool administrators)
+        {
             var ServerData = new ServerDataAccess();
-            // The users (not administrators), sorted by last name as in the tree, each followed by its cards.
-            DS = ServerData.RetrieveCustomDataset("SELECT FirstName,LastName,Initial,ID FROM Cardholders WHERE AdminBoolean = 0 ORDER BY Lastname", "Cardholders");
+            DataSet DS = ServerData.RetrieveCustomDataset("SELECT FirstName,LastName,Initial,ID FROM Cardholders WHERE AdminBoolean = " + (administrators ? "1" : "0") + " ORDER BY Lastname", "Cardholders");
             DataSet CardsDS = ServerData.RetrieveCustomDataset("SELECT CardID,CardholderID,Status,AccessLevel FROM Cards ORDER BY CardID", "Cards");
             DS.Tables["Cardholders"].Columns.Add("Cards");
             for (int i = 0, loopTo = DS.Tables["Cardholders"].Rows.Count - 1; i <= loopTo; i++)
@@ -40,8 +49,7 @@ namespace DalvaNix
                 }
                 DS.Tables["Cardholders"].Rows[i]["Cards"] = CardList;
             }
-            CardholdersBindingSource.DataSource = DS;
-            ReportViewer1.RefreshReport();
+            return DS;
         }
     }
 }
