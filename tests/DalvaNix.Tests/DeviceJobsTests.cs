@@ -33,10 +33,7 @@ namespace DalvaNix.Tests
         public DeviceService()
         {
             Cs = database.Create();
-            string root = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
-                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
-            string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
+            string install = ReportDatabase.InstallerSource();
             foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"((CREATE PROCEDURE|INSERT INTO) [^\"]+)\"\\)"))
                 ReportTests.Execute(Cs, m.Groups[1].Value);
             foreach (Match m in Regex.Matches(install, "VALUES\\('(\\w+)','\" \\+"))

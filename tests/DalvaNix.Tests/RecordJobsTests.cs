@@ -25,10 +25,7 @@ namespace DalvaNix.Tests
         public RecordJobsTests(Desktop desktop, ReportDatabase database)
         {
             cs = database.Create();
-            string root = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
-                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
-            string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
+            string install = ReportDatabase.InstallerSource();
             foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE PROCEDURE [^\"]+)\"\\)"))
                 ReportTests.Execute(cs, m.Groups[1].Value);
             foreach (Match m in Regex.Matches(install, "VALUES\\('(\\w+LastChange)','"))

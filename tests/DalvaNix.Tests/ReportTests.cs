@@ -40,14 +40,20 @@ namespace DalvaNix.Tests
             string name = "Reports" + ++count;
             ReportTests.Execute(master, "CREATE DATABASE " + name);
             string cs = master + ";Initial Catalog=" + name;
-            string root = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
-                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
-            string install = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
+            string install = InstallerSource();
             foreach (Match m in Regex.Matches(install, "ExecuteNonQuery\\(\"(CREATE TABLE [^\"]+)\"\\)"))
                 ReportTests.Execute(cs, m.Groups[1].Value);
             Registry.LocalMachine.CreateSubKey(@"SOFTWARE\HMSSERVER").SetValue("ConnectionString", cs);
             return cs;
+        }
+
+        // The installer's source (SQL_Operations.cs), whose statements make the databases the tests use.
+        internal static string InstallerSource()
+        {
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "TORRELIO.sln")))
+                root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
+            return File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"));
         }
 
         public void Dispose()
@@ -126,8 +132,9 @@ namespace DalvaNix.Tests
             Field<DateTimePicker>(generator, "DateTimePicker2").Value = end;
         }
 
-        // Runs what opens a report modally and returns the rows its viewer shows, then closes it.
-        static List<DataRow> Report(Form form, string handler)
+        // Runs what opens a report modally (a handler, after the optional step before it, or the report form itself
+        // when handler is null) and returns the rows its viewer shows; every window is closed again.
+        internal static List<DataRow> Report(Form form, string handler, Action<Form> before = null)
         {
             List<DataRow> rows = null;
             using (Timer timer = new Timer { Interval = 50 })
@@ -146,7 +153,11 @@ namespace DalvaNix.Tests
                 if (handler == null)
                     form.ShowDialog();
                 else
+                {
+                    if (before != null)
+                        before(form);
                     form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
+                }
             }
             return rows;
         }

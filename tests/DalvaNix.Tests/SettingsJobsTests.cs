@@ -9,7 +9,6 @@ using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Windows.Forms;
-using Microsoft.Reporting.WinForms;
 using TORRELIOServer;
 using Xunit;
 using static DalvaNix.Tests.Desktop;
@@ -74,41 +73,11 @@ namespace DalvaNix.Tests
             Sql("INSERT INTO Cards (CardID, CardholderID, AccessLevel, CreationDate, Status, CardExpires, ExpirationDate) VALUES (@p0, @p1, @p2, @p3, 'Active', @p4, @p5)", cardID, holderID, staff, DateTime.Now, expires != DBNull.Value, expires);
         }
 
-        // Runs what opens a report modally (a handler, or the report form itself when handler is null) and returns
-        // the rows its viewer shows; every window is closed again.
-        static List<DataRow> Report(Form form, string handler, Action<Form> before = null)
-        {
-            List<DataRow> rows = null;
-            using (Timer timer = new Timer { Interval = 50 })
-            {
-                timer.Tick += delegate
-                {
-                    foreach (Form open in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList())
-                    {
-                        ReportViewer viewer = open.Controls.OfType<ReportViewer>().FirstOrDefault();
-                        if (viewer != null && rows == null)
-                            rows = ((BindingSource)viewer.LocalReport.DataSources[0].Value).List.Cast<DataRowView>().Select(v => v.Row).ToList();
-                        open.DialogResult = DialogResult.Cancel;
-                    }
-                };
-                timer.Start();
-                if (handler == null)
-                    form.ShowDialog();
-                else
-                {
-                    if (before != null)
-                        before(form);
-                    form.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { null, EventArgs.Empty });
-                }
-            }
-            return rows;
-        }
-
         // A generator whose Load lists what can be ticked and sets the range to the last week: the item with the
         // given text is ticked and Generate pressed.
         static List<DataRow> Generate(Form generator, string item)
         {
-            return Report(generator, "OKButton_Click", g =>
+            return ReportTests.Report(generator, "OKButton_Click", g =>
             {
                 Click(g, "CustomActivityReport_Load");
                 CheckedListBox list = Field<CheckedListBox>(g, "_CardHoldersSelection");
@@ -122,7 +91,7 @@ namespace DalvaNix.Tests
             History(DateTime.Now.AddDays(-3), "Client logged in. ", 1000, "", ada);
             History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
             using (Main main = new Main())
-                Assert.Equal(new[] { "Access granted, ID: 100", "Client logged in." }, Report(main, "MenuItem121_Click_1").Select(r => r["Message"]));
+                Assert.Equal(new[] { "Access granted, ID: 100", "Client logged in." }, ReportTests.Report(main, "MenuItem121_Click_1").Select(r => r["Message"]));
         }
 
         [Fact]
@@ -132,7 +101,7 @@ namespace DalvaNix.Tests
             foreach (int days in new[] { 1, 2 })
                 Sql("INSERT INTO History (Timestamp, HardwareTimestamp, Message, LogType, ActionID) VALUES (@p0, @p0, @p1, 'FAIL', 401)", DateTime.Now.AddDays(-days), "denied " + days);
             using (Generator_CustomActivityReport generator = new Generator_CustomActivityReport())
-                Assert.Equal(new[] { "denied 2", "denied 1" }, Report(generator, "OKButton_Click", g =>
+                Assert.Equal(new[] { "denied 2", "denied 1" }, ReportTests.Report(generator, "OKButton_Click", g =>
                 {
                     Click(g, "CustomActivityReport_Load");
                     Field<CheckBox>(g, "FailuresOnly").Checked = true;
@@ -178,14 +147,14 @@ namespace DalvaNix.Tests
             History(DateTime.Now.AddDays(-1), "Email alert sent to ops@example.com", 1044, ray, "");
             History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
             using (Generator_CustomActivityReportEmail generator = new Generator_CustomActivityReportEmail())
-                Assert.Equal("Email alert sent to ops@example.com", Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single()["Message"]);
+                Assert.Equal("Email alert sent to ops@example.com", ReportTests.Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single()["Message"]);
         }
 
         [Fact]
         public void UserReportsListTheUsersCondensedAndCompleteWithResolvedNames()
         {
-            Assert.Equal(new[] { "Lane", "Ortiz" }, Report(new ReportForm_Cardholder(), null).Select(r => r["LastName"].ToString().Trim()));
-            DataRow ortiz = Report(new ReportForm_CHComplete(), null).Single(r => r["FirstName"].ToString().Trim() == "Ray");
+            Assert.Equal(new[] { "Lane", "Ortiz" }, ReportTests.Report(new ReportForm_Cardholder(), null).Select(r => r["LastName"].ToString().Trim()));
+            DataRow ortiz = ReportTests.Report(new ReportForm_CHComplete(), null).Single(r => r["FirstName"].ToString().Trim() == "Ray");
             Assert.Equal("Ortiz, Ray", ortiz["LastName"]);
             Assert.Equal("555-1", ortiz["Phone1"].ToString().Trim());
         }
@@ -195,9 +164,9 @@ namespace DalvaNix.Tests
         {
             Card("300", ada, DBNull.Value);
             Card("100", ray, DBNull.Value);
-            Assert.Equal("Lane", Report(new ReportForm_AdminCondensed(), null).Single()["LastName"].ToString().Trim());
-            Assert.Equal("300 - Active - Staff", Report(new ReportForm_AwCards(), null).Single()["Cards"]);
-            Assert.Equal("Lane, Ada", Report(new ReportForm_AdminComplete(), null).Single()["LastName"]);
+            Assert.Equal("Lane", ReportTests.Report(new ReportForm_AdminCondensed(), null).Single()["LastName"].ToString().Trim());
+            Assert.Equal("300 - Active - Staff", ReportTests.Report(new ReportForm_AwCards(), null).Single()["Cards"]);
+            Assert.Equal("Lane, Ada", ReportTests.Report(new ReportForm_AdminComplete(), null).Single()["LastName"]);
         }
 
         [Fact]
@@ -207,12 +176,12 @@ namespace DalvaNix.Tests
             Card("300", ada, DBNull.Value);
             using (Main main = new Main())
             {
-                List<DataRow> all = Report(main, "CardsReportComplete_Click");
+                List<DataRow> all = ReportTests.Report(main, "CardsReportComplete_Click");
                 Assert.Equal(new[] { "100 Ortiz, Ray Staff", "300 Lane, Ada Staff" }, all.Select(r => r["CardID"] + " " + r["CardholderID"] + " " + r["AccessLevel"]).OrderBy(t => t));
             }
             using (Generator_CardsExpirationReportExtended generator = new Generator_CardsExpirationReportExtended())
             {
-                DataRow card = Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single();
+                DataRow card = ReportTests.Report(generator, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")).Single();
                 Assert.Equal("100 Ortiz, Ray Staff 555-1 ray@example.com", string.Join(" ", card["CardID"].ToString().Trim(), card["CardholderID"], card["AccessLevel"], card["Phone1"], card["Email"]));
             }
         }
@@ -222,17 +191,17 @@ namespace DalvaNix.Tests
         {
             Sql("INSERT INTO EventHolidays (Name, StartDate, EndDate) VALUES ('Closure', @p0, @p1)", new DateTime(2026, 12, 24), new DateTime(2026, 12, 27));
             Sql("INSERT INTO RecurringHolidays (Name, StartMonth, StartDate, StartTime, EndMonth, EndDate, EndTime) VALUES ('New Year', '1', '1', '0000', '1', '2', '0930')");
-            Assert.Equal("Closure", Report(new ReportForm_EventHolidays(), null).Single()["Name"].ToString().Trim());
-            DataRow recurring = Report(new ReportForm_RecurringHolidays(), null).Single();
+            Assert.Equal("Closure", ReportTests.Report(new ReportForm_EventHolidays(), null).Single()["Name"].ToString().Trim());
+            DataRow recurring = ReportTests.Report(new ReportForm_RecurringHolidays(), null).Single();
             Assert.Equal("01/01 00:00 01/02 09:30", string.Join(" ", recurring["StartDate"], recurring["StartTime"], recurring["EndDate"], recurring["EndTime"]));
         }
 
         [Fact]
         public void DeviceAndDoorReportsShowTheDoorsWithTheirController()
         {
-            Assert.Equal("Lobby Front", string.Join(" ", Report(new ReportForm_Devices(), null).Single().ItemArray.Take(2).Select(v => v.ToString().Trim())));
+            Assert.Equal("Lobby Front", string.Join(" ", ReportTests.Report(new ReportForm_Devices(), null).Single().ItemArray.Take(2).Select(v => v.ToString().Trim())));
             using (Main main = new Main())
-                Assert.Equal("Front", Report(main, "DoorsReport_Click_1").Single()["DoorName"]);
+                Assert.Equal("Front", ReportTests.Report(main, "DoorsReport_Click_1").Single()["DoorName"]);
         }
 
         // The rows the installer and the service's start-up check give a new database for these settings.

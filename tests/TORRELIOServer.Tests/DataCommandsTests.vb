@@ -18,11 +18,7 @@ Public Class DataCommandsTests
     Public Sub New(db As ServiceDatabase)
         Dim cs As String = db.Create()
         ' ServiceDatabase makes the installer's tables; its procedures and change-stamp rows are added here.
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(root, "TORRELIO.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Dim script As String = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"))
+        Dim script As String = ServiceDatabase.InstallerSource()
         For Each m As Match In Regex.Matches(script, "ExecuteNonQuery\(""(CREATE PROCEDURE [^""]+)""\)")
             ServiceDatabase.Execute(cs, m.Groups(1).Value)
         Next

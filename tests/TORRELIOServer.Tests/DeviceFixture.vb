@@ -47,11 +47,7 @@ Public Class DeviceFixture
 
     ''' <summary>The installer's statements (SQL_Operations.CreateDatabase) after CREATE DATABASE/USE.</summary>
     Private Shared Function InstallerScript() As IEnumerable(Of String)
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not File.Exists(Path.Combine(dir.FullName, "TORRELIO.sln"))
-            dir = dir.Parent
-        End While
-        Dim source As String = File.ReadAllText(Path.Combine(dir.FullName, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"))
+        Dim source As String = ServiceDatabase.InstallerSource()
         Return From m As Match In Regex.Matches(source, "serverConn\.ExecuteNonQuery\(""(.*)""\);")
                Where Not m.Groups(1).Value.Contains("QuoteIdentifier")
                Select Regex.Replace(m.Groups(1).Value, """ \+ DateTime\.Now\.ToString\(""([^""]*)""[^)]*\) \+ """,

@@ -32,11 +32,7 @@ Public Class ServiceDatabase
         Dim master As String = "Data Source=127.0.0.1," & Server.Port.ToString & ";User ID=sa;Password=Pw12345!;Encrypt=False"
         Execute(master, "CREATE DATABASE " & name)
         Dim cs As String = master & ";Initial Catalog=" & name
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(root, "TORRELIO.sln"))
-            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Dim script As String = File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"))
+        Dim script As String = InstallerSource()
         For Each m As Match In Regex.Matches(script, "ExecuteNonQuery\(""(CREATE TABLE [^""]+)""\)")
             Execute(cs, m.Groups(1).Value)
         Next
@@ -47,6 +43,15 @@ Public Class ServiceDatabase
         Execute(cs, "INSERT INTO SMTPServerConfig (ServerName, Port, RequiresAuthentication, EnableSSL) VALUES ('', '587', 0, 0)")
         Registry.LocalMachine.CreateSubKey("SOFTWARE\HMSSERVER").SetValue("ConnectionString", cs)
         Return cs
+    End Function
+
+    ''' <summary>The installer's source (SQL_Operations.cs), whose statements make the test databases.</summary>
+    Public Shared Function InstallerSource() As String
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(root, "TORRELIO.sln"))
+            root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Return File.ReadAllText(Path.Combine(root, "004_TelviVan", "src", "TelviVan", "SQL_Operations.cs"))
     End Function
 
     Public Shared Sub Execute(cs As String, sql As String, ParamArray values() As Object)
