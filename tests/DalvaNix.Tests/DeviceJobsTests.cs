@@ -106,6 +106,11 @@ namespace DalvaNix.Tests
                 ReportTests.Execute(f.Cs, "UPDATE Devices SET Enabled = 0 WHERE DeviceID = @p0", int.Parse(d.ID));
                 new ServerCommunications().SendCommandToServer("103", d.ID, "", "", "HIGH");
             }
+            // A worker frees its slot by number, and more than once as its socket's callbacks fail; so each
+            // ends on "Z" while its controller still answers, before the next test's device may take the slot.
+            foreach (Added d in added.Where(d => d.ID != ""))
+                WaitFor(() => Array.IndexOf(TORRELIOServer.Global.ConnectionThreadTable, d.ID) < 0);
+            Thread.Sleep(500);
             foreach (Added d in added)
                 d.Controller.Stop();
             main.Dispose();
@@ -148,7 +153,8 @@ namespace DalvaNix.Tests
                 d.Said.AddRange(Click(dialog, "OKButton_Click"));
             });
             d.Said.AddRange(said.Skip(1));   // after the dialog itself, what the outer click answered
-            d.ID = f.Value("SELECT DeviceID FROM Devices d, Networks n WHERE n.NetworkID = d.NetworkID AND n.Port = @p0", d.Controller.Port.ToString());
+            // The newest device on the port: an earlier test's device may have had the same free port.
+            d.ID = f.Value("SELECT MAX(d.DeviceID) FROM Devices d, Networks n WHERE n.NetworkID = d.NetworkID AND n.Port = @p0", d.Controller.Port.ToString());
             return d;
         }
 
