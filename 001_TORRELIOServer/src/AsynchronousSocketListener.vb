@@ -19,7 +19,7 @@ Public Class AsynchronousSocketListener
     ''' Runs on its own thread until the thread is aborted; the listening socket is closed then.
     ''' </summary>
     Public Shared Sub StartListening()
-        Dim localEndPoint As New IPEndPoint(IPAddress.Loopback, [Global].CommandPort)
+        Dim localEndPoint As New IPEndPoint(IPAddress.Any, [Global].CommandPort)
         Dim listener As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 
         Try
@@ -199,18 +199,16 @@ Public Class AsynchronousSocketListener
     Private Shared Function QueryDevice(ByVal ip As String, ByVal port As String, ByVal password As String) As String
         Try
             Using tcpclnt As New TcpClient()
-                tcpclnt.Connect(ip.Trim, Convert.ToInt32(port.Trim))
-                tcpclnt.ReceiveTimeout = 15000
-                tcpclnt.SendTimeout = 15000
+                Dim timeout As Date = Date.Now.AddSeconds(15)
+                tcpclnt.EndConnect(Within(tcpclnt.BeginConnect(ip.Trim, Convert.ToInt32(port.Trim), Nothing, Nothing), timeout))
                 Dim stm As NetworkStream = tcpclnt.GetStream()
                 Dim response As New List(Of Byte)
                 Dim oneByte(0) As Byte
-                Dim timeout As Date = Date.Now.AddSeconds(15)
                 If String.IsNullOrEmpty(password) Then
                     Dim sData() As Byte = Encoding.ASCII.GetBytes("F000" & ControlChars.Cr)
-                    stm.Write(sData, 0, sData.Length)
+                    stm.EndWrite(Within(stm.BeginWrite(sData, 0, sData.Length, Nothing, Nothing), timeout))
                     Do
-                        If stm.Read(oneByte, 0, 1) = 0 Then Exit Do
+                        If stm.EndRead(Within(stm.BeginRead(oneByte, 0, 1, Nothing, Nothing), timeout)) = 0 Then Exit Do
                         response.Add(oneByte(0))
                     Loop Until oneByte(0) = 13 Or Date.Now >= timeout
                     If response.Count = 0 Then Return "Error"
@@ -220,10 +218,10 @@ Public Class AsynchronousSocketListener
                     Dim aesProvider As Aes = Aes.Create()
                     Dim Key() As Byte = Encoding.UTF8.GetBytes(password.PadRight(32, "0"c))
                     Dim block() As Byte = one.MelvezaOneEncryptionBlockWrapper(aesProvider.IV, TransmissionProcessorOne.EncryptStringToBytes_Aes("F000", Key, aesProvider.IV))
-                    stm.Write(block, 0, block.Length)
+                    stm.EndWrite(Within(stm.BeginWrite(block, 0, block.Length, Nothing, Nothing), timeout))
                     Dim endFlag As Byte() = {3, 3, 3, 3, 3, 4, 4, 4, 4, 4}
                     Do
-                        If stm.Read(oneByte, 0, 1) = 0 Then Return "Error"
+                        If stm.EndRead(Within(stm.BeginRead(oneByte, 0, 1, Nothing, Nothing), timeout)) = 0 Then Return "Error"
                         response.Add(oneByte(0))
                         ' Anything before the last start flag is discarded.
                         If response.Count >= 5 AndAlso response.Skip(response.Count - 5).All(Function(b) b = 2) Then response.Clear()
@@ -236,6 +234,16 @@ Public Class AsynchronousSocketListener
         Catch
             Return "Error"
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Waits for a socket step until the deadline, else throws TimeoutException. A blocking call's own
+    ''' socket timeout can't be the deadline: under Mono it starts again each time a signal (as the
+    ''' garbage collector's) interrupts the call.
+    ''' </summary>
+    Private Shared Function Within(ByVal pending As IAsyncResult, ByVal deadline As Date) As IAsyncResult
+        If Not pending.AsyncWaitHandle.WaitOne(Math.Max(0, CInt((deadline - Date.Now).TotalMilliseconds))) Then Throw New TimeoutException
+        Return pending
     End Function
 
 End Class

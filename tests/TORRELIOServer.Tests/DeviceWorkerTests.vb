@@ -128,6 +128,16 @@ Public Class DeviceWorkerTests
     End Sub
 
     <Fact>
+    Public Sub QueryOfAControllerThatNeverAnswersGivesErrorWithinTheDeadline()
+        ' The worker holds the encrypted controller's connection; the plain F000 gets no reply.
+        Dim d = F.Connect("150", "k3y")
+        Dim query = Threading.Tasks.Task.Run(Function() F.Send("107|127.0.0.1|" & d.Port & "||||"))
+        Assert.True(query.Wait(25000), "the query answers within its deadline")
+        Assert.Equal("Error", query.Result)
+        F.Retire(d)
+    End Sub
+
+    <Fact>
     Public Sub ReconnectAfterRestartAndMonitorUnlock()
         Dim d = F.Connect("8")
         d.Controller.Stop()
