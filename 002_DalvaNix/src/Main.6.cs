@@ -187,7 +187,7 @@ namespace DalvaNix
                         {
                             // Process.Start on a file path opens it with its associated program. A
                             // missing file surfaces as an exception caught below.
-                            Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm"));
+                            NativeMethods.OpenDocument(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm"));
                         }
                         catch (SystemException)
                         {

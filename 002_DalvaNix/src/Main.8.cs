@@ -550,7 +550,7 @@ namespace DalvaNix
             try
             {
                 // The file is opened from the program's folder, as the toolbar Help does.
-                System.Diagnostics.Process.Start(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm"));
+                NativeMethods.OpenDocument(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TORRELIOHelp.htm"));
             }
             catch (Win32Exception)
             {

@@ -1,4 +1,6 @@
 using System;
+using System.ComponentModel;
+using System.Diagnostics;
 using System.Runtime.InteropServices;
 
 namespace DalvaNix
@@ -52,6 +54,19 @@ namespace DalvaNix
         {
             try { return DestroyWindowNative(hWnd); }
             catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException) { return false; }
+        }
+
+        /// <summary>
+        /// Opens a document or link with the desktop's program (Process.Start). Where the shell can't hand it
+        /// on (Mono on Unix throws Win32Exception), xdg-open opens it; if that can't start, its exception is thrown.
+        /// </summary>
+        internal static void OpenDocument(string target)
+        {
+            try { Process.Start(target); }
+            catch (Win32Exception) when (Environment.OSVersion.Platform == PlatformID.Unix)
+            {
+                Process.Start(new ProcessStartInfo("xdg-open", "\"" + target + "\"") { UseShellExecute = false });
+            }
         }
     }
 }

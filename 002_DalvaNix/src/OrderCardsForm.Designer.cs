@@ -495,7 +495,7 @@ namespace DalvaNix
                 var process = new Process();
                 processStartInfo.FileName = "mailto:sales@vendor.example?subject=TORRELIO%20Credential%20Order%20Request&body=" + urlstring.ToString();
                 process.StartInfo = processStartInfo;
-                process.Start();
+                NativeMethods.OpenDocument(processStartInfo.FileName);
             }
             catch (Exception ex)
             {
