@@ -56,6 +56,9 @@ namespace ControllerStandIn
         public string VersionLine;
         /// <summary>When set the controller reads but answers nothing (a hung device).</summary>
         public bool Silent;
+        /// <summary>How far the controller's clock, as last set by the service, is from this machine's.</summary>
+        protected TimeSpan clockOffset;
+        public DateTime Clock { get { return DateTime.Now + clockOffset; } }
         /// <summary>Every command received, in order.</summary>
         public readonly List<string> Received = new List<string>();
         internal Action<string> Output = delegate { };

@@ -1,6 +1,8 @@
 // Stands in for the two-door type 8 controller (device) driven by TransmissionProcessor8000:
 // CR-terminated ASCII commands, one reply line to each, except the relay pulses "!ss" (door 0)
 // and "^ss" (door 1), which are answered with silence.
+using System;
+using System.Globalization;
 using System.Net.Sockets;
 
 namespace ControllerStandIn
@@ -32,6 +34,12 @@ namespace ControllerStandIn
                     return "OK";
                 case "X0571": case "X0570": Doors[0].FirstPersonIn = c.EndsWith("1"); return "OK";
                 case "X0651": case "X0650": Doors[1].FirstPersonIn = c.EndsWith("1"); return "OK";
+            }
+            DateTime clock;
+            if (c[0] == '+' && c.Length == 14 && DateTime.TryParseExact(c.Substring(1, 12), "yyMMddHHmmss", CultureInfo.InvariantCulture, DateTimeStyles.None, out clock))
+            {
+                clockOffset = clock - DateTime.Now;   // "+yyMMddHHmmssW" sets the clock (W the weekday, Monday 1)
+                return "OK";
             }
             if (c[0] == '!' || c[0] == '^')
             {

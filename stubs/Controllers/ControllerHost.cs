@@ -4,6 +4,7 @@
 // the client's UDP device search (TCPIPSearch). Tests start it in-process.
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
@@ -144,7 +145,7 @@ namespace ControllerStandIn
                         lock (controllers)
                             foreach (var c in controllers)
                             {
-                                sb.AppendLine("type " + c.Type + " port " + c.Port + ", " + c.ConnectionCount + " connection(s)");
+                                sb.AppendLine("type " + c.Type + " port " + c.Port + ", " + c.ConnectionCount + " connection(s), clock " + c.Clock.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture));
                                 foreach (var d in c.Doors) sb.AppendLine("  " + d);
                                 var one = c as OneController;
                                 if (one != null)

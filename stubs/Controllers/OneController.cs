@@ -43,7 +43,6 @@ namespace ControllerStandIn
         public bool Panic;
         readonly List<string> events = new List<string>();
         readonly object gate = new object();
-        TimeSpan clockOffset;
 
         public OneController(string type, string password)
             : base(type, type == "160" ? 4 : 8, type == "160" ? "MelvezaOne 4 Door Controller 36.30" : "MelvezaOne Version 8 Door 36.30")

@@ -429,6 +429,13 @@ namespace SqlServerStandIn
             return Scalar(SqlTranslator.Translate(this, toks));
         }
 
+        /// <summary>An empty or blank name ("[]") is refused before anything is made or dropped.</summary>
+        static void RefuseEmptyName(string name)
+        {
+            if (name.Trim().Length == 0)
+                throw new SqlServerError(1038, 15, "An object or column name is missing or empty. For SELECT INTO statements, verify each column has a name. For other statements, look for empty alias names. Aliases defined as \"\" or [] are not allowed. Change the alias to a valid name.");
+        }
+
         static string ObjectName(List<Tok> toks, ref int p)
         {
             string name = toks[p].T;
@@ -804,6 +811,7 @@ namespace SqlServerStandIn
                 case "DATABASE":
                     {
                         string name = ObjectName(t, ref p);
+                        RefuseEmptyName(name);
                         storage.CreateDatabase(name);
                         Done(0, false);
                         return;
@@ -1014,6 +1022,7 @@ namespace SqlServerStandIn
                 {
                     case "DATABASE":
                         {
+                            RefuseEmptyName(name);
                             string canonical = storage.FindDatabase(name);
                             if (canonical == null) { if (ifExists) break; throw new SqlServerError(3701, 11, "Cannot drop the database '" + name + "', because it does not exist or you do not have permission."); }
                             if (string.Equals(canonical, Database, StringComparison.OrdinalIgnoreCase))

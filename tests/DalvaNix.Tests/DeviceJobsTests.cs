@@ -234,11 +234,14 @@ namespace DalvaNix.Tests
         public void SetClockSendsThePickedTimeToEachModel()
         {
             Added one = Connected("150"), t8 = Connected("8");
+            const string confirmations = "SELECT COUNT(*) FROM History WHERE LogType = 'POST' AND Message = 'OK'";
+            string before = f.Value(confirmations);
             Menu("tree", "Device/" + one.ID, "MenuItem291_Click", fill: dialog => Click(dialog, "OKButton_Click"));
             Menu("grid", t8.ID, "MenuItem158_Click_1", fill: dialog => Click(dialog, "OKButton_Click"));
             Assert.True(WaitFor(() => one.Controller.ReceivedSoFar().Any(c => c.StartsWith("F875" + DateTime.Now.ToString("ddMMyyyy")))));
             Assert.True(WaitFor(() => f.Logged("Clock set by operator")));
             Assert.True(WaitFor(() => t8.Controller.ReceivedSoFar().Any(c => c.StartsWith("+" + DateTime.Now.ToString("yyMMdd")))));
+            Assert.True(WaitFor(() => f.Value(confirmations) != before), "the 8000 confirms its clock");
         }
 
         [Fact]
