@@ -73,7 +73,7 @@ namespace ControllerStandIn
             {
                 case "F000": return VersionLine;
                 case "F500": return Status();
-                case "F870": return (DateTime.Now + clockOffset).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture);
+                case "F870": return Clock.ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture);
                 case "F905": pending = new OneBank(); return "OK";
                 case "F200":
                     if (pending != null) Active = pending;
