@@ -492,9 +492,7 @@ namespace DalvaNix
             try
             {
                 var processStartInfo = new ProcessStartInfo();
-                var process = new Process();
                 processStartInfo.FileName = "mailto:sales@vendor.example?subject=TORRELIO%20Credential%20Order%20Request&body=" + urlstring.ToString();
-                process.StartInfo = processStartInfo;
                 NativeMethods.OpenDocument(processStartInfo.FileName);
             }
             catch (Exception ex)
