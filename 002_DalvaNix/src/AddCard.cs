@@ -3,6 +3,7 @@
 using System;
 using System.Runtime.CompilerServices;
 using System.Security.Cryptography;
+using System.Globalization;
 using Microsoft.VisualBasic;
 
 namespace DalvaNix
@@ -171,7 +172,12 @@ namespace DalvaNix
         {
             // The padding target is capped at 40 to match CardID.MaxLength. This check runs even
             // when padding is off.
-            if (Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(DigitLength.Text) > 40)
+            int digitLength;
+            if (!int.TryParse(DigitLength.Text, NumberStyles.AllowLeadingWhite | NumberStyles.AllowTrailingWhite, CultureInfo.InvariantCulture, out digitLength))
+            {
+                digitLength = 0;
+            }
+            if (digitLength > 40)
             {
                 Microsoft.VisualBasic.Interaction.MsgBox("The number of digits in a Card ID must be less than or equal to 40 digits.", Microsoft.VisualBasic.MsgBoxStyle.Critical, "Too Many Digits");
                 return;
@@ -181,7 +187,7 @@ namespace DalvaNix
             {
                 // PadLeft only adds zeros on the left and never truncates. "123" at length 5
                 // becomes "00123", but a 7-character ID stays as it is.
-                CardID.Text = CardID.Text.PadLeft(Microsoft.VisualBasic.CompilerServices.Conversions.ToInteger(DigitLength.Text), '0');
+                CardID.Text = CardID.Text.PadLeft(digitLength, '0');
             }
             // Settings are saved only on OK, so Cancel leaves the stored values unchanged.
             SaveDefaultValues();
