@@ -558,7 +558,21 @@ namespace DalvaNix
             // The start must be strictly below the end, so a single-card range such as 100 to 100
             // is rejected. This check runs before the padding checks, whatever the padding
             // setting.
-            if (Conversions.ToInteger(StartingCardID.Text.TrimEnd()) >= Conversions.ToInteger(EndingCardID.Text.TrimEnd()))
+            int startID;
+            int endID;
+            try
+            {
+                startID = Conversions.ToInteger(StartingCardID.Text.TrimEnd());
+                endID = Conversions.ToInteger(EndingCardID.Text.TrimEnd());
+            }
+            catch (OverflowException)
+            {
+                Err = true;
+                ErrorMessage = "A Card ID is too large.  Please verify your Card IDs.";
+                return;
+            }
+
+            if (startID >= endID)
             {
                 Err = true;
                 ErrorMessage = "The Starting Card ID must be Less than the Ending Card ID.  Please verify your Card IDs.";
@@ -568,6 +582,13 @@ namespace DalvaNix
             // DigitLength allows two characters, so 41 to 99 can be typed. This check rejects
             // them. & evaluates both sides, so DigitLength.Text is converted even when padding is
             // off.
+            if (string.IsNullOrEmpty(DigitLength.Text))
+            {
+                Err = true;
+                ErrorMessage = "Please enter the Digit Length of All IDs.";
+                return;
+            }
+
             if (Conversions.ToInteger(DigitLength.Text) > 40 & UniformIDLength.Checked == true)
             {
                 Err = true;
