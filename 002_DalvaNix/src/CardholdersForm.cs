@@ -3379,7 +3379,7 @@ namespace DalvaNix
                 ToReturn = "There must be at least one administrator in your database.  Leave" + " this user as an administrator until an additional administrator is added.";
                 return ToReturn;
             }
-            if (AdminCheck.Checked)
+            if (AdminCheck.Checked & (EditMode == 2 | !UserIsAdmin | ChangePasswordForAdmin))
             {
                 var VerifiedAdminPassword = (AdminPasswordVerification.Text.Trim());
                 var AdminPasswordValue = (AdminPassword.Text.Trim());
@@ -4004,6 +4004,7 @@ namespace DalvaNix
 
             // This function loads the image associated
             var ImageAsByteArray = PictureDataAccess.LoadCardholderImage(CardholderID);
+            PictureBox1.Image = null;
             try
             {
                 if (ImageAsByteArray.Count() > 0)
