@@ -203,6 +203,8 @@ namespace DalvaNix
             if (AccessLevelsCombo.Text == "")
                 return;
             int i = AccessLevelsCombo.Text.IndexOf(" ");
+            if (i < 0)
+                return;
             SelectedValue = AccessLevelsCombo.Text.Substring(0, i).Trim();
             action = true;
             Close();
