@@ -216,7 +216,18 @@ namespace DalvaNix
             // and MaxLength 3 limits typed input to three characters, so at most 999. Entering 0
             // saves the same value as accumulate, so the dialog reopens in accumulate mode.
             if (AutoPurge.Checked)
-                interval = Conversions.ToInteger(AutoPurgeDays.Text.TrimEnd());
+            {
+                try
+                {
+                    interval = Conversions.ToInteger(AutoPurgeDays.Text.TrimEnd());
+                }
+                catch (InvalidCastException)
+                {
+                    MessageBox.Show("Enter the number of days as a number.", Text);
+                    AutoPurgeDays.Focus();
+                    return;
+                }
+            }
 
             db.ChangePurgeInterval(interval);
 
