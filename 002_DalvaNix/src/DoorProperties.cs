@@ -525,7 +525,7 @@ namespace DalvaNix
                 // Schedule items read "ID - Name", so the ID is the text before the first space,
                 // e.g. "3 - Weekdays" gives "3".
                 int indexOfSpace = UnlockSchedule.Text.IndexOf(" ", StringComparison.Ordinal);
-                ID = UnlockSchedule.Text.Substring(0, indexOfSpace).TrimEnd();
+                ID = indexOfSpace < 0 ? UnlockSchedule.Text.TrimEnd() : UnlockSchedule.Text.Substring(0, indexOfSpace).TrimEnd();
             }
 
             serverData.ChangeUnlockSchedule(DoorID, ID);
