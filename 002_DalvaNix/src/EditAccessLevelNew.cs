@@ -384,6 +384,14 @@ public class EditAccessLevelNew : Form
 			MessageBox.Show("Please provide a name for this access level.");
 			return;
 		}
+		for (int k = 0; k < dataGridView1.Rows.Count; k++)
+		{
+			if (dataGridView1.Rows[k].Cells[2].Value == null)
+			{
+				MessageBox.Show("Please choose a schedule for every door.");
+				return;
+			}
+		}
 		ServerDataAccess serverDataAccess = new ServerDataAccess();
 		// Every matrix row for this level is removed first, then one row per door is written back.
 		// Stopping partway leaves the level with only some of its doors.
