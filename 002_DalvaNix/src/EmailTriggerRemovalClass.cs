@@ -219,6 +219,10 @@ namespace DalvaNix
 
 		private void OKButton_Click(System.Object sender, System.EventArgs e)
 		{
+			if (TriggerComboBox.SelectedIndex < 0)
+			{
+				return;
+			}
 			ServerDataAccess da = new ServerDataAccess();
 			if (RadioButton1.Checked)
 			{
