@@ -211,9 +211,9 @@ namespace DalvaNix
 		private void BuildDataset()
 		{
 			ServerDataAccess serverDataAccess = new ServerDataAccess();
-			// The range includes the start and excludes the end. Picker values keep their time of
-			// day, so neither bound has to fall at midnight.
-			string text = "SELECT * FROM Cards WHERE ExpirationDate >= '" + this.DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND ExpirationDate < '" + this.DateTimePicker2.Value.ToString("yyyy-MM-dd HH:mm:ss") + "'";
+			// The range covers whole days from the start date through the end date. Picker values
+			// are cut to midnight, and the upper bound is midnight after the end date.
+			string text = "SELECT * FROM Cards WHERE ExpirationDate >= '" + this.DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND ExpirationDate < '" + this.DateTimePicker2.Value.Date.AddDays(1).ToString("yyyy-MM-dd HH:mm:ss") + "'";
 			this.CardsDataset = serverDataAccess.RetrieveCustomDataset(text, "Cards");
 			// These contact columns are not in the query result. They are added empty and filled
 			// per row below.
