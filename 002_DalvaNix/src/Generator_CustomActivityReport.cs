@@ -307,12 +307,12 @@ namespace DalvaNix
 
             string Sql;
             // Unlike the cardholder report, this filters on Timestamp. The exclusive end bound is
-            // the end picker's value plus 24 hours. Ticking FailuresOnly adds only the LogType =
+            // the start of the day after the end picker's date. Ticking FailuresOnly adds only the LogType =
             // 'Fail' condition.
             if (FailuresOnly.Checked == false)
-                Sql = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' ORDER BY Timestamp " + DateOrder.Trim();
+                Sql = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.Date.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' ORDER BY Timestamp " + DateOrder.Trim();
             else
-                Sql = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' AND LogType = 'Fail' ORDER BY Timestamp " + DateOrder.Trim();
+                Sql = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.Date.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' AND LogType = 'Fail' ORDER BY Timestamp " + DateOrder.Trim();
             // The result replaces any earlier dataset rather than being merged into it.
             HistoryDS = cc.RetrieveCustomDataset(Sql, "History");
 
