@@ -403,6 +403,12 @@ namespace DalvaNix
 
         private void OKButton_Click(object sender, EventArgs e)
         {
+            if (CardHoldersSelection.CheckedItems.Count == 0)
+            {
+                OKButton.Enabled = false;
+                return;
+            }
+
             BuildDataset();
             ReportForm_AdminActivity frm = new ReportForm_AdminActivity();
             frm.SetDataset(HistoryDataset);
