@@ -284,6 +284,12 @@ namespace DalvaNix
         /// </summary>
         private void OKButton_Click(object sender, EventArgs e)
         {
+            if (CardHoldersSelection.CheckedItems.Count == 0)
+            {
+                OKButton.Enabled = false;
+                return;
+            }
+
             BuildDataset();
 
             var f = new ReportForm_UserActivity();
