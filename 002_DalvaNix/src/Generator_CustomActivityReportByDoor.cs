@@ -297,8 +297,7 @@ namespace DalvaNix
         private void CustomActivityReport_Load(object sender, EventArgs e)
         {
             PopulateCardHoldersComboBox();
-            // The picker starts at the current date and time, so the range begins seven days back
-            // at the clock time the dialog opened.
+            // The range begins seven days back, from midnight.
             DateTimePicker1.Value = DateTimePicker1.Value.AddDays(-7.0);
         }
 
@@ -312,6 +311,12 @@ namespace DalvaNix
 
         private void OKButton_Click(object sender, EventArgs e)
         {
+            if (CardHoldersSelection.CheckedItems.Count == 0)
+            {
+                OKButton.Enabled = false;
+                return;
+            }
+
             BuildDataset();
             ReportForm_DoorActivity frm = new ReportForm_DoorActivity();
             frm.SetDataset(HistoryDataset);
@@ -339,9 +344,9 @@ namespace DalvaNix
             {
                 if (CardHoldersSelection.GetItemCheckState(i) == CheckState.Checked)
                 {
-                    // The end bound is exclusive and one day after the end picker's value, so the
-                    // chosen end day is included.
-                    string QueryString = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE HardwareTimestamp >= '" + DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND HardwareTimestamp < '" + DateTimePicker2.Value.AddDays(1.0).ToString("yyyy-MM-dd HH:mm:ss") + "' AND DoorID = '" + CardholdersDataset.Tables["Doors"].Rows[i]["DoorID"].ToString().Trim().Replace("'", "''") + "' ORDER BY HardwareTimestamp " + OrderBy;
+                    // The range starts at midnight of the start picker's date. The end bound is exclusive
+                    // and at midnight after the end picker's date, so the chosen end day is included.
+                    string QueryString = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE HardwareTimestamp >= '" + DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND HardwareTimestamp < '" + DateTimePicker2.Value.Date.AddDays(1.0).ToString("yyyy-MM-dd HH:mm:ss") + "' AND DoorID = '" + CardholdersDataset.Tables["Doors"].Rows[i]["DoorID"].ToString().Trim().Replace("'", "''") + "' ORDER BY HardwareTimestamp " + OrderBy;
                     var TempDataset = GetCardHolders.RetrieveCustomDataset(QueryString, "History");
                     // Each checked door runs its own query and the results are appended in list
                     // order, so the sort order applies within each door's block, not across the
