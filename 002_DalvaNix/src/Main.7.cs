@@ -444,8 +444,9 @@ public partial class Main : Form
 				s.SendCommandToServer("138", "", "", "", "HIGH", "", "", "", "");
 			}
 		}
-		catch (Exception)
+		catch (Exception ex)
 		{
+			MessageBox.Show("The cardholder could not be deleted: " + ex.Message, "Delete Cardholder", MessageBoxButtons.OK, MessageBoxIcon.Error);
 		}
 	}
 
