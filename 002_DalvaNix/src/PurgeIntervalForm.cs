@@ -349,14 +349,15 @@ namespace DalvaNix
             // Conversion.Val reads the leading number and gives 0 for text it cannot read. The
             // check below rejects 0 while automatic purge is ticked.
             int days = Conversions.ToInteger(Conversion.Val(this.DaysText.Text));
-            Global.PurgeIntervalDays = int.Parse(this.DaysText.Text);
-            ParameterHandler.SaveCurrentValues();
 
             if (days <= 0 & this.AutoPurgeEnabledCheckBox.Checked)
             {
                 Interaction.MsgBox("Automatic purge can not be set for less than one day.  Please adjust your input.", MsgBoxStyle.Critical, "Invalid Days Input");
                 return;
             }
+
+            Global.PurgeIntervalDays = days;
+            ParameterHandler.SaveCurrentValues();
 
             // The time is checked with trailing spaces removed, and that same trimmed text is what
             // gets saved.
