@@ -32,12 +32,12 @@ namespace DalvaNix
                 DS.Tables["RecurringHolidays"].Rows[iIndex]["StartDate"]= strMonth + "/" + strDay;
                 DS.Tables["RecurringHolidays"].Rows[iIndex]["EndDate"]= strEndMonth + "/" + strEndDay;
                 // Times are expected as at least four digits in HHMM form, so "0930" becomes
-                // "09:30". A shorter or empty value makes Substring throw and stops the load.
+                // "09:30". A shorter value is padded with leading zeros, and an empty value stays empty.
                 strTime = DS.Tables["RecurringHolidays"].Rows[iIndex]["StartTime"].ToString().Trim();
-                strTime = strTime.Substring(0, 2) + ":" + strTime.Substring(2, 2);
+                strTime = strTime.Length == 0 ? strTime : strTime.PadLeft(4, '0').Substring(0, 2) + ":" + strTime.PadLeft(4, '0').Substring(2, 2);
                 DS.Tables["RecurringHolidays"].Rows[iIndex]["StartTime"] = strTime;
                 strTime = DS.Tables["RecurringHolidays"].Rows[iIndex]["EndTime"].ToString().Trim();
-                strTime = strTime.Substring(0, 2) + ":" + strTime.Substring(2, 2);
+                strTime = strTime.Length == 0 ? strTime : strTime.PadLeft(4, '0').Substring(0, 2) + ":" + strTime.PadLeft(4, '0').Substring(2, 2);
                 DS.Tables["RecurringHolidays"].Rows[iIndex]["EndTime"] = strTime;
             }
             // Binding is replaced only after all rows are reformatted.
