@@ -47,7 +47,7 @@ namespace DalvaNix
 
         public void Log2(DateTime HardwareTimestamp, String Transaction, String LogType, Int32 ActionID, string Property1, string Property2, string Property3, string Property4, String Reader, String CardID, String UserName, String DoorName, String AdminName, String Location, String UserID, String DoorID, string AdminID)
         {
-            String htString = HardwareTimestamp.ToString("MM/dd/yyyy hh:mm tt");
+            String htString = HardwareTimestamp.ToString("MM/dd/yyyy hh:mm tt", CultureInfo.InvariantCulture);
             parameters = htString + "|" + Transaction + "|" + LogType + "|" + ActionID.ToString() + "|" + Property1 + "|" + Property2 + "|" + Property3 + "|" + Property4 + "|" + Reader + "|" +
                 CardID + "|" + UserName + "|" + DoorName + "|" + AdminName + "|" + Location + "|" + UserID + "|" + DoorID + "|" + AdminID;
             ServerComms.SendCommandToServer("512", parameters);
@@ -107,8 +107,8 @@ namespace DalvaNix
 
         public void AddEventHolidayToDatabase(String HolidayName, DateTime StartDate, DateTime EndDate)
         {
-            String s = StartDate.ToString("MM/dd/yyyy hh:mm tt");
-            String es = EndDate.ToString("MM/dd/yyyy hh:mm tt");
+            String s = StartDate.ToString("MM/dd/yyyy hh:mm tt", CultureInfo.InvariantCulture);
+            String es = EndDate.ToString("MM/dd/yyyy hh:mm tt", CultureInfo.InvariantCulture);
 
             parameters = HolidayName + "|" + s + "|" + es;
             ServerComms.SendCommandToServer("513", parameters);
