@@ -209,13 +209,13 @@ namespace DalvaNix
 		{
 			ServerDataAccess serverDataAccess = new ServerDataAccess();
 			this.CardsDataset = serverDataAccess.RetrieveCustomDataset("SELECT * FROM Cards", "Cards");
-			// Only the cards whose expiration date falls in the range stay: the start is included,
-			// the end excluded, both with the pickers' time of day. Cards without a date drop out.
+			// Only the cards whose expiration date falls in the range stay: whole days from the start
+			// date through the end date. Cards without a date drop out.
 			DataTable cards = this.CardsDataset.Tables["Cards"];
 			for (int i = cards.Rows.Count - 1; i >= 0; i--)
 			{
 				object expiration = cards.Rows[i]["ExpirationDate"];
-				if (expiration == DBNull.Value || Conversions.ToDate(expiration) < this.DateTimePicker1.Value || Conversions.ToDate(expiration) >= this.DateTimePicker2.Value)
+				if (expiration == DBNull.Value || Conversions.ToDate(expiration) < this.DateTimePicker1.Value.Date || Conversions.ToDate(expiration) >= this.DateTimePicker2.Value.Date.AddDays(1))
 				{
 					cards.Rows.RemoveAt(i);
 				}

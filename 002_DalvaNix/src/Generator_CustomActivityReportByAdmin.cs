@@ -298,8 +298,7 @@ namespace DalvaNix
         private void CustomActivityReport_Load(object sender, EventArgs e)
         {
             PopulateCardHoldersComboBox();
-            // The picker starts at the current date and time, so the range begins seven days back
-            // at the clock time the dialog opened.
+            // The range begins seven days back, from midnight.
             DateTimePicker1.Value = DateTimePicker1.Value.AddDays(-7.0);
         }
 
@@ -330,9 +329,9 @@ namespace DalvaNix
                 if (CardHoldersSelection.GetItemCheckState(i) == CheckState.Checked)
                 {
                     // This filters on Timestamp, not HardwareTimestamp, and matches AdminID
-                    // against the cardholder ID. The end bound is one day past the end picker's
-                    // value and exclusive.
-                    string QueryString = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.AddDays(1.0).ToString("yyyy-MM-dd HH:mm:ss") + "' AND AdminID = '" + CardholdersDataset.Tables["Cardholders"].Rows[i]["ID"].ToString().Trim().Replace("'", "''") + "' ORDER BY Timestamp " + OrderBy;
+                    // against the cardholder ID. The range runs from midnight of the start date to
+                    // midnight after the end date, that bound exclusive.
+                    string QueryString = "SELECT Timestamp,HardwareTimestamp,Message,UserName,DoorName,Location,AdminName FROM History WHERE Timestamp >= '" + DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND Timestamp < '" + DateTimePicker2.Value.Date.AddDays(1.0).ToString("yyyy-MM-dd HH:mm:ss") + "' AND AdminID = '" + CardholdersDataset.Tables["Cardholders"].Rows[i]["ID"].ToString().Trim().Replace("'", "''") + "' ORDER BY Timestamp " + OrderBy;
                     var TempDataset = GetCardHolders.RetrieveCustomDataset(QueryString, "History");
                     // Results are appended per administrator in list order, so the sort order
                     // applies only within each administrator's block.

@@ -322,10 +322,9 @@ namespace DalvaNix
                 if (CardHoldersSelection.GetItemCheckState(i) == CheckState.Checked)
 
                 {
-                    // The upper bound is exclusive and is the end picker's value, time of day
-                    // included, plus 24 hours. With an end value of 09:00 on day D, rows up to
-                    // just before 09:00 on day D+1 match.
-                    string Sql = "SELECT HardwareTimestamp,Message,UserName,DoorName FROM History WHERE HardwareTimestamp >= '" + DateTimePicker1.Value.ToString("yyyy-MM-dd HH:mm:ss") + "' AND HardwareTimestamp < '" + DateTimePicker2.Value.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' AND UserID = '" + CardholdersDataset.Tables["Cardholders"].Rows[i]["ID"].ToString().Trim().Replace("'", "''") + "' ORDER BY HardwareTimestamp " + DateOrder;
+                    // The range starts at midnight of the start date. The upper bound is exclusive
+                    // and is midnight after the end date, so all of day D matches for an end on D.
+                    string Sql = "SELECT HardwareTimestamp,Message,UserName,DoorName FROM History WHERE HardwareTimestamp >= '" + DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND HardwareTimestamp < '" + DateTimePicker2.Value.Date.AddDays(1.0d).ToString("yyyy-MM-dd HH:mm:ss") + "' AND UserID = '" + CardholdersDataset.Tables["Cardholders"].Rows[i]["ID"].ToString().Trim().Replace("'", "''") + "' ORDER BY HardwareTimestamp " + DateOrder;
                     Dataset = cc.RetrieveCustomDataset(Sql, "History");
                     // Each cardholder's rows are appended after the earlier ones. The chosen date
                     // order therefore holds within each cardholder, and cardholders appear in list

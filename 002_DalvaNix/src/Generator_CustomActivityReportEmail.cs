@@ -239,10 +239,10 @@ namespace DalvaNix
             string sql = "SELECT * FROM History WHERE (ActionID='1044' OR ActionID='1033' OR ActionID='1034' OR ActionID='1045')";
 
             this.HistoryDataset = sda.RetrieveCustomDataset(sql, "History");
-            // Only rows from the start picker's value up to one day past the end picker's value
+            // Only rows from midnight of the start date up to midnight after the end date
             // are kept, the range the other activity reports filter Timestamp on.
             foreach (DataRow row in this.HistoryDataset.Tables["History"].Select())
-                if (!(row["Timestamp"] is DateTime t && t >= this.DateTimePicker1.Value && t < this.DateTimePicker2.Value.AddDays(1.0d)))
+                if (!(row["Timestamp"] is DateTime t && t >= this.DateTimePicker1.Value.Date && t < this.DateTimePicker2.Value.Date.AddDays(1.0d)))
                     row.Delete();
             this.HistoryDataset.Tables["History"].AcceptChanges();
 

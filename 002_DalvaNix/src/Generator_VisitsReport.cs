@@ -194,11 +194,11 @@ namespace DalvaNix
             var cc = new ServerDataAccess();
 
             // A visit is a granted card access (ActionID 400, which carries the user). The range
-            // runs from the start picker to the end picker plus 24 hours, as in the custom
+            // runs from the start date to the end of the end date, as in the custom
             // activity report, on the controller's timestamp.
             DataSet HistoryDS = cc.RetrieveCustomDataset("SELECT UserID,UserName,HardwareTimestamp FROM History WHERE ActionID = 400 ORDER BY UserName", "History");
-            DateTime StartDate = DateTimePicker1.Value;
-            DateTime EndDate = DateTimePicker2.Value.AddDays(1.0d);
+            DateTime StartDate = DateTimePicker1.Value.Date;
+            DateTime EndDate = DateTimePicker2.Value.Date.AddDays(1.0d);
 
             VisitsDS = new DataSet();
             DataTable Visits = VisitsDS.Tables.Add("Visits");
