@@ -258,7 +258,7 @@ namespace DalvaNix
                     {
                         // Only the ID before the first space is sent, so "3 - Lobby" becomes "3".
                         var index = rowAccessLevelsCombo.IndexOf(" ", StringComparison.Ordinal);
-                        rowAccessLevelsCombo = rowAccessLevelsCombo.Substring(0, index).TrimEnd();
+                        rowAccessLevelsCombo = index < 0 ? rowAccessLevelsCombo.TrimEnd() : rowAccessLevelsCombo.Substring(0, index).TrimEnd();
                     }
                         
                     var rowExp = dataGridView1[3, intCounter].Value.ToString();
