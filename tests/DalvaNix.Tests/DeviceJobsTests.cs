@@ -137,7 +137,7 @@ namespace DalvaNix.Tests
         static readonly string[] Types = { "150", "160", "100", "8", "110" };
 
         // System ▸ Add Device: the dialog filled for the type, Query Device, then Add (J/JX: no query).
-        Added Add(string type, string password = "", bool query = true)
+        Added Add(string type, string password = "", bool query = true, string typed = null)
         {
             Added d = new Added { Controller = f.Controllers.Add(type, 0, password), Said = new List<string>() };
             added.Add(d);
@@ -145,7 +145,7 @@ namespace DalvaNix.Tests
             {
                 Field<ComboBox>(dialog, "_DeviceType").SelectedIndex = Array.IndexOf(Types, type);
                 Field<CheckBox>(dialog, "_UseEncrypted").Checked = password.Length > 0;
-                Field<TextBox>(dialog, "EncryptionPassword").Text = password;
+                Field<TextBox>(dialog, "EncryptionPassword").Text = typed ?? password;
                 Field<TextBox>(dialog, "IPName").Text = "127.0.0.1";
                 Field<TextBox>(dialog, "_Port").Text = d.Controller.Port.ToString();
                 if (query)
@@ -191,12 +191,14 @@ namespace DalvaNix.Tests
         [InlineData("150", "k3y")]
         [InlineData("160", "")]
         [InlineData("160", "k3y")]
+        [InlineData("160", "", "k3y")]   // typed, then encryption unticked
         [InlineData("100", "")]
         [InlineData("110", "")]
         [InlineData("8", "")]
-        public void AddDeviceQueriesAddsAndConnectsItWithItsDoors(string type, string password)
+        public void AddDeviceQueriesAddsAndConnectsItWithItsDoors(string type, string password, string typed = null)
         {
-            Added d = Add(type, password, type != "110");
+            Added d = Add(type, password, type != "110", typed);
+            Assert.Equal(password, f.Value("SELECT Property4 FROM Devices WHERE DeviceID = @p0", int.Parse(d.ID)).Trim());
             // The query asks every type for "F000", which only the MelvezaOne models know.
             Assert.Equal(type == "110" ? new string[0] : new[] { type.StartsWith("1") && type != "100" ? d.Controller.VersionLine : "ERROR" }, d.Said);
             TreeNode node = Field<TreeView>(main, "_ItemTree").Nodes["Devices"].Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "Device/" + d.ID);

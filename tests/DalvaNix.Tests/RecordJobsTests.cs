@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -146,6 +147,7 @@ namespace DalvaNix.Tests
             Text(form, "AdminLogin", "ray");
             Text(form, "_AdminPassword", "secret1");
             Text(form, "AdminPasswordVerification", "secret1");
+            Field<PictureBox>(form, "PictureBox1").Image = new System.Drawing.Bitmap(4, 4);
             Assert.Empty(Tool(form, 4));
             Assert.Equal("Springfield", Value("SELECT City FROM Cardholders WHERE LastName = 'Ortiz'"));
             Assert.Equal("True", new ServerDataAccess().LookupEncryptedLogin("ray", "secret1"));
@@ -153,6 +155,13 @@ namespace DalvaNix.Tests
             // Browse back and forth, refresh.
             Tool(form, 12);
             Assert.Equal("Admin, Default", Field<ComboBox>(form, "_LastNameBox").Text);
+            // An administrator edited without retyping the password is saved, and Ray's photo stays with Ray.
+            Tool(form, 0);
+            Text(form, "CityText", "Shelbyville");
+            Assert.Empty(Tool(form, 4));
+            Assert.Equal("Shelbyville", Value("SELECT City FROM Cardholders WHERE LastName = 'Admin'"));
+            Assert.Empty(new ServerDataAccess().LoadCardholderImage(Global.AdminID));
+            Assert.NotEmpty(new ServerDataAccess().LoadCardholderImage(Value("SELECT ID FROM Cardholders WHERE LastName = 'Ortiz'")));
             Tool(form, 13);
             Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
             ReportTests.Execute(cs, "UPDATE Cardholders SET FirstName = 'Raymond' WHERE LastName = 'Ortiz'");
@@ -411,6 +420,15 @@ namespace DalvaNix.Tests
                 Assert.Equal("Back,Never,Never; Front," + night + ",Night", Matrix(guards));
                 Assert.Equal("Night guards", Value("SELECT AccessLevelName FROM AccessLevels WHERE ID = @p0", guards));
 
+                // A door added since has no schedule in the level: OK asks for one and keeps the level's doors.
+                ReportTests.Execute(cs, "INSERT INTO Doors (DoorName, DoorNumber, DeviceID) VALUES ('Side', '2', 1)");
+                TreeMenu(main, "EditAccessLevel_Click", "AccessLevelMatrix/" + guards, "Night guards", fill: d =>
+                {
+                    Assert.Equal("Please choose a schedule for every door.", Click(d, "OKButton_Click").Single());
+                    d.DialogResult = DialogResult.Cancel;
+                });
+                Assert.Equal("Back,Never,Never; Front," + night + ",Night", Matrix(guards));
+
                 TreeMenu(main, "DeleteAccessLevel_click", "AccessLevelMatrix/" + staff, "Staff");
                 Assert.Equal("", Matrix(staff));
                 Assert.Equal(new[] { "Night guards" }, Tree(main, 6));
@@ -472,15 +490,24 @@ namespace DalvaNix.Tests
             using (Main main = new Main())
             {
                 Call(main, "InitiateTree");
-                Click(main, "MenuItem58_Click", fill: d =>
+                CultureInfo culture = CultureInfo.CurrentCulture;
+                CultureInfo.CurrentCulture = new CultureInfo("de-DE"); // no AM/PM, dots in dates
+                try
                 {
-                    Text(d, "HolidayName", "Fair");
-                    Field<DateTimePicker>(d, "DateTimePicker1").Value = day;
-                    Field<DateTimePicker>(d, "DateTimePicker2").Value = day.AddDays(1);
-                    ((AddEventHoliday)d).StartTime.Text = "0930";
-                    ((AddEventHoliday)d).EndTime.Text = "1715";
-                    Click(d, "OKButton_Click");
-                });
+                    Click(main, "MenuItem58_Click", fill: d =>
+                    {
+                        Text(d, "HolidayName", "Fair");
+                        Field<DateTimePicker>(d, "DateTimePicker1").Value = day;
+                        Field<DateTimePicker>(d, "DateTimePicker2").Value = day.AddDays(1);
+                        ((AddEventHoliday)d).StartTime.Text = "0930";
+                        ((AddEventHoliday)d).EndTime.Text = "1715";
+                        Click(d, "OKButton_Click");
+                    });
+                }
+                finally
+                {
+                    CultureInfo.CurrentCulture = culture;
+                }
                 DataRow fair = Table("SELECT * FROM EventHolidays").Rows[0];
                 Assert.Equal(new object[] { "Fair", day.AddHours(9.5), day.AddDays(1).AddHours(17.25) }, new[] { fair["Name"].ToString().Trim(), fair["StartDate"], fair["EndDate"] });
                 Assert.Equal(new[] { "Fair" }, Tree(main, 3));

@@ -166,13 +166,14 @@ namespace DalvaNix.Tests
         public void CustomActivityReportShowsTheEventsOfTheDateRange()
         {
             History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", "Success", 400, ray, "Ortiz, Ray");
+            History(DateTime.Today.AddDays(-7), "Access granted, ID: 200", "Success", 400, ray, "Ortiz, Ray");   // the first day's midnight
             History(DateTime.Now.AddDays(-30), "Access denied, invalid ID: 9", "Fail", 401, "", "");
             using (Generator_CustomActivityReport generator = new Generator_CustomActivityReport())
             {
                 Pick(generator, DateTime.Now.AddDays(-7), DateTime.Now);
                 List<DataRow> rows = Report(generator, "OKButton_Click");
-                Assert.Equal("Access granted, ID: 100", rows.Single()["Message"]);
-                Assert.Equal("Ortiz, Ray", rows.Single()["UserName"]);
+                Assert.Equal(new[] { "Access granted, ID: 100", "Access granted, ID: 200" }, rows.Select(r => r["Message"]));
+                Assert.Equal("Ortiz, Ray", rows[0]["UserName"]);
             }
         }
 

@@ -124,6 +124,8 @@ namespace DalvaNix.Tests
         {
             History(DateTime.Now.AddDays(-1), "Access granted, ID: 100", 400, ray, "");
             History(DateTime.Now.AddDays(-1), "Client logged in. ", 1000, "", ada);
+            using (Generator_CustomActivityReportByCardholder none = new Generator_CustomActivityReportByCardholder())
+                Assert.Null(ReportTests.Report(none, "OKButton_Click", g => Click(g, "CustomActivityReport_Load")));   // none ticked: no report
             using (Generator_CustomActivityReportByCardholder generator = new Generator_CustomActivityReportByCardholder())
             {
                 DataRow row = Generate(generator, "Ortiz, Ray J").Single();
