@@ -411,49 +411,49 @@ namespace DalvaNix
 			// not by text, so this order is the contract. Card ID is 0, Access Level 6,
 			// ActivationDate 7, Status 8, the custom fields 24 to 37, Notes 38 and PIN 39.
 			// Inserting or moving an item shifts every case after it in both switches.
-			this.SearchCombo.Items.Add((object)"Card ID");
-			this.SearchCombo.Items.Add((object)"First Name");
-			this.SearchCombo.Items.Add((object)"Last Name");
-			this.SearchCombo.Items.Add((object)"Initials");
-			this.SearchCombo.Items.Add((object)"Admin Login");
-			this.SearchCombo.Items.Add((object)"Admin Password");
-			this.SearchCombo.Items.Add((object)"Access Level");
-			this.SearchCombo.Items.Add((object)"ActivationDate");
-			this.SearchCombo.Items.Add((object)"Status");
-			this.SearchCombo.Items.Add((object)"Address 1");
-			this.SearchCombo.Items.Add((object)"Address 2");
-			this.SearchCombo.Items.Add((object)"City");
-			this.SearchCombo.Items.Add((object)"State/Province");
-			this.SearchCombo.Items.Add((object)"Country");
-			this.SearchCombo.Items.Add((object)"Postal Code");
-			this.SearchCombo.Items.Add((object)"Phone 1");
-			this.SearchCombo.Items.Add((object)"Phone 2");
-			this.SearchCombo.Items.Add((object)"Cell");
-			this.SearchCombo.Items.Add((object)"Fax");
-			this.SearchCombo.Items.Add((object)"Company");
-			this.SearchCombo.Items.Add((object)"Position");
-			this.SearchCombo.Items.Add((object)"Department");
-			this.SearchCombo.Items.Add((object)"Email");
-			this.SearchCombo.Items.Add((object)"Web");
+			this.SearchCombo.Items.Add("Card ID");
+			this.SearchCombo.Items.Add("First Name");
+			this.SearchCombo.Items.Add("Last Name");
+			this.SearchCombo.Items.Add("Initials");
+			this.SearchCombo.Items.Add("Admin Login");
+			this.SearchCombo.Items.Add("Admin Password");
+			this.SearchCombo.Items.Add("Access Level");
+			this.SearchCombo.Items.Add("ActivationDate");
+			this.SearchCombo.Items.Add("Status");
+			this.SearchCombo.Items.Add("Address 1");
+			this.SearchCombo.Items.Add("Address 2");
+			this.SearchCombo.Items.Add("City");
+			this.SearchCombo.Items.Add("State/Province");
+			this.SearchCombo.Items.Add("Country");
+			this.SearchCombo.Items.Add("Postal Code");
+			this.SearchCombo.Items.Add("Phone 1");
+			this.SearchCombo.Items.Add("Phone 2");
+			this.SearchCombo.Items.Add("Cell");
+			this.SearchCombo.Items.Add("Fax");
+			this.SearchCombo.Items.Add("Company");
+			this.SearchCombo.Items.Add("Position");
+			this.SearchCombo.Items.Add("Department");
+			this.SearchCombo.Items.Add("Email");
+			this.SearchCombo.Items.Add("Web");
 			// The labels of the fourteen custom fields come from the server through FieldName, so
 			// their text can be anything. Only their position, 24 for Data1 up to 37 for Data14,
 			// ties them to the columns searched.
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data1").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data2").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data3").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data4").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data5").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data6").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data7").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data8").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data9").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data10").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data11").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data12").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data13").ToString().Trim());
-			this.SearchCombo.Items.Add((object)SQLPerform.FieldName("Data14").ToString().Trim());
-			this.SearchCombo.Items.Add((object)"Notes");
-			this.SearchCombo.Items.Add((object)"PIN");
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data1").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data2").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data3").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data4").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data5").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data6").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data7").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data8").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data9").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data10").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data11").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data12").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data13").ToString().Trim());
+			this.SearchCombo.Items.Add(SQLPerform.FieldName("Data14").ToString().Trim());
+			this.SearchCombo.Items.Add("Notes");
+			this.SearchCombo.Items.Add("PIN");
 			// Setting the index raises SelectedIndexChanged, which runs the Card ID branch. That
 			// shows the text box, turns Exact Match on and hides the date picker. The designer
 			// leaves the picker visible at the same spot as the text box until this happens.
@@ -493,7 +493,7 @@ namespace DalvaNix
 							// twice and cannot change between the reads.
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
+								var loopTo = DSearch.Tables["Cards"].Rows.Count - 1;
 								for (I = 0; I <= loopTo; I++)
 								{
 									// Rows whose CardID is null are never hits.
@@ -536,7 +536,7 @@ namespace DalvaNix
 											// The exact branch does not check for duplicates. A
 											// cardholder is listed once per card row whose CardID
 											// equals the text.
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											// Preselects the first entry so Select and
 											// double-click always have a selection to read.
 											this.Results.SelectedIndex = 0;
@@ -550,7 +550,7 @@ namespace DalvaNix
 							// the fragment, so this branch removes duplicates by ID.
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo2 = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
+								var loopTo2 = DSearch.Tables["Cards"].Rows.Count - 1;
 								for (I = 0; I <= loopTo2; I++)
 								{
 									if (DSearch.Tables["Cards"].Rows[I]["CardID"] != System.Convert.DBNull)
@@ -607,7 +607,7 @@ namespace DalvaNix
 											}
 											if (GoodToGo)
 											{
-												this.Results.Items.Add((object)(RecordFound));
+												this.Results.Items.Add(RecordFound);
 											}
 
 											// Set for duplicates too. The list already holds the
@@ -627,7 +627,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo6 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo6 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo6; I++)
 								{
 									// Cardholders with a null first name are never hits.
@@ -649,7 +649,7 @@ namespace DalvaNix
 											// case-insensitive match, so both refer to the same
 											// column.
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -660,7 +660,7 @@ namespace DalvaNix
 							// name.
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo7 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo7 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo7; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["FirstName"] != System.Convert.DBNull)
@@ -677,7 +677,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -693,7 +693,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo8 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo8 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo8; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["LastName"] != System.Convert.DBNull)
@@ -709,7 +709,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -718,7 +718,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo9 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo9 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo9; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["LastName"] != System.Convert.DBNull)
@@ -734,7 +734,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -751,7 +751,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Initial FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo10 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo10 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo10; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Initial"] != System.Convert.DBNull)
@@ -765,7 +765,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -774,7 +774,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo11 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo11 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo11; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Initial"] != System.Convert.DBNull)
@@ -790,7 +790,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -806,7 +806,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,AdminLogin FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo12 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo12 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo12; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["AdminLogin"] != System.Convert.DBNull)
@@ -820,7 +820,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -829,7 +829,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo13 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo13 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo13; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["AdminLogin"] != System.Convert.DBNull)
@@ -845,7 +845,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -859,7 +859,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,AdminPassword FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo14 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo14 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo14; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["AdminPassword"] != System.Convert.DBNull)
@@ -873,7 +873,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -882,7 +882,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo15 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo15 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo15; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["AdminPassword"] != System.Convert.DBNull)
@@ -896,7 +896,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -932,7 +932,7 @@ namespace DalvaNix
 							// Results were already cleared at the top of the handler. The list is
 							// empty when the card scan starts.
 							this.Results.Items.Clear();
-							var loopTo16 = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
+							var loopTo16 = DSearch.Tables["Cards"].Rows.Count - 1;
 							for (J = 0; J <= loopTo16; J++)
 							{
 								// The card's AccessLevel is compared as trimmed text,
@@ -978,7 +978,7 @@ namespace DalvaNix
 									}
 									if (GoodToGo)
 									{
-										this.Results.Items.Add((object)(RecordFound));
+										this.Results.Items.Add(RecordFound);
 									}
 
 									this.Results.SelectedIndex = 0;
@@ -994,7 +994,7 @@ namespace DalvaNix
 							DSearch = SQLPerform.RetrieveCustomDataset("SELECT * FROM Cards;", "Cards");
 							DCardholders = SQLPerform.RetrieveEntireCardholdersDataset();
 							this.Results.Items.Clear();
-							var loopTo20 = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
+							var loopTo20 = DSearch.Tables["Cards"].Rows.Count - 1;
 							for (I = 0; I <= loopTo20; I++)
 							{
 								// The date part of the card's CreationDate is matched with the
@@ -1040,7 +1040,7 @@ namespace DalvaNix
 									}
 									if (GoodToGo)
 									{
-										this.Results.Items.Add((object)(RecordFound));
+										this.Results.Items.Add(RecordFound);
 									}
 
 									this.Results.SelectedIndex = 0;
@@ -1056,7 +1056,7 @@ namespace DalvaNix
 							DSearch = SQLPerform.RetrieveCustomDataset("SELECT * FROM Cards;", "Cards");
 							DCardholders = SQLPerform.RetrieveEntireCardholdersDataset();
 							this.Results.Items.Clear();
-							var loopTo24 = (int)(DSearch.Tables["Cards"].Rows.Count - 1);
+							var loopTo24 = DSearch.Tables["Cards"].Rows.Count - 1;
 							for (I = 0; I <= loopTo24; I++)
 							{
 								// Compared case-sensitively against the chosen list text, so a
@@ -1103,7 +1103,7 @@ namespace DalvaNix
 									}
 									if (GoodToGo)
 									{
-										this.Results.Items.Add((object)(RecordFound));
+										this.Results.Items.Add(RecordFound);
 									}
 
 									this.Results.SelectedIndex = 0;
@@ -1117,7 +1117,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Address1 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo28 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo28 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo28; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Address1"] != System.Convert.DBNull)
@@ -1131,7 +1131,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1140,7 +1140,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo29 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo29 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo29; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Address1"] != System.Convert.DBNull)
@@ -1154,7 +1154,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1168,7 +1168,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Address2 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo30 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo30 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo30; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Address2"] != System.Convert.DBNull)
@@ -1182,7 +1182,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1191,7 +1191,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo31 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo31 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo31; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Address2"] != System.Convert.DBNull)
@@ -1205,7 +1205,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1221,7 +1221,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,City FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo32 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo32 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo32; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["City"] != System.Convert.DBNull)
@@ -1235,7 +1235,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1244,7 +1244,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo33 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo33 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo33; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["City"] != System.Convert.DBNull)
@@ -1258,7 +1258,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1273,7 +1273,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,State FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo34 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo34 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo34; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["State"] != System.Convert.DBNull)
@@ -1287,7 +1287,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1296,7 +1296,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo35 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo35 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo35; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["State"] != System.Convert.DBNull)
@@ -1310,7 +1310,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1324,7 +1324,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Country FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo36 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo36 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo36; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Country"] != System.Convert.DBNull)
@@ -1338,7 +1338,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1347,7 +1347,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo37 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo37 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo37; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Country"] != System.Convert.DBNull)
@@ -1361,7 +1361,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1377,7 +1377,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Zip FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo38 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo38 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo38; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Zip"] != System.Convert.DBNull)
@@ -1391,7 +1391,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1400,7 +1400,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo39 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo39 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo39; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Zip"] != System.Convert.DBNull)
@@ -1414,7 +1414,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1431,7 +1431,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Phone1 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo40 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo40 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo40; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Phone1"] != System.Convert.DBNull)
@@ -1445,7 +1445,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1454,7 +1454,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo41 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo41 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo41; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Phone1"] != System.Convert.DBNull)
@@ -1468,7 +1468,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1483,7 +1483,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Phone2 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo42 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo42 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo42; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Phone2"] != System.Convert.DBNull)
@@ -1497,7 +1497,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1506,7 +1506,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo43 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo43 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo43; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Phone2"] != System.Convert.DBNull)
@@ -1520,7 +1520,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1535,7 +1535,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,PhoneCell FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo44 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo44 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo44; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"] != System.Convert.DBNull)
@@ -1549,7 +1549,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1558,7 +1558,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo45 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo45 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo45; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PhoneCell"] != System.Convert.DBNull)
@@ -1572,7 +1572,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1587,7 +1587,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Fax FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo46 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo46 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo46; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Fax"] != System.Convert.DBNull)
@@ -1601,7 +1601,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1610,7 +1610,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo47 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo47 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo47; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Fax"] != System.Convert.DBNull)
@@ -1624,7 +1624,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1639,7 +1639,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Company FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo48 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo48 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo48; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Company"] != System.Convert.DBNull)
@@ -1653,7 +1653,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1662,7 +1662,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo49 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo49 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo49; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Company"] != System.Convert.DBNull)
@@ -1676,7 +1676,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1691,7 +1691,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Position FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo50 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo50 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo50; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Position"] != System.Convert.DBNull)
@@ -1705,7 +1705,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1714,7 +1714,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo51 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo51 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo51; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Position"] != System.Convert.DBNull)
@@ -1728,7 +1728,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1743,7 +1743,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Department FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo52 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo52 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo52; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Department"] != System.Convert.DBNull)
@@ -1757,7 +1757,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1766,7 +1766,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo53 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo53 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo53; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Department"] != System.Convert.DBNull)
@@ -1780,7 +1780,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1796,7 +1796,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Email FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo54 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo54 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo54; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Email"] != System.Convert.DBNull)
@@ -1810,7 +1810,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1819,7 +1819,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo55 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo55 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo55; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Email"] != System.Convert.DBNull)
@@ -1833,7 +1833,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1848,7 +1848,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Web FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo56 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo56 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo56; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Web"] != System.Convert.DBNull)
@@ -1862,7 +1862,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1871,7 +1871,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo57 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo57 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo57; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Web"] != System.Convert.DBNull)
@@ -1885,7 +1885,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1902,7 +1902,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data1 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo58 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo58 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo58; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data1"] != System.Convert.DBNull)
@@ -1916,7 +1916,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1925,7 +1925,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo59 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo59 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo59; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data1"] != System.Convert.DBNull)
@@ -1939,7 +1939,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1954,7 +1954,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data2 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo60 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo60 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo60; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data2"] != System.Convert.DBNull)
@@ -1968,7 +1968,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -1977,7 +1977,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo61 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo61 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo61; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data2"] != System.Convert.DBNull)
@@ -1991,7 +1991,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2006,7 +2006,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data3 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo62 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo62 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo62; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data3"] != System.Convert.DBNull)
@@ -2020,7 +2020,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2029,7 +2029,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo63 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo63 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo63; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data3"] != System.Convert.DBNull)
@@ -2043,7 +2043,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2058,7 +2058,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data4 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo64 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo64 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo64; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data4"] != System.Convert.DBNull)
@@ -2072,7 +2072,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2081,7 +2081,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo65 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo65 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo65; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data4"] != System.Convert.DBNull)
@@ -2095,7 +2095,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2110,7 +2110,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data5 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo66 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo66 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo66; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data5"] != System.Convert.DBNull)
@@ -2124,7 +2124,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2133,7 +2133,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo67 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo67 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo67; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data5"] != System.Convert.DBNull)
@@ -2147,7 +2147,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2162,7 +2162,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data6 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo68 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo68 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo68; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data6"] != System.Convert.DBNull)
@@ -2176,7 +2176,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2185,7 +2185,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo69 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo69 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo69; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data6"] != System.Convert.DBNull)
@@ -2199,7 +2199,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2214,7 +2214,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data7 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo70 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo70 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo70; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data7"] != System.Convert.DBNull)
@@ -2228,7 +2228,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2237,7 +2237,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo71 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo71 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo71; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data7"] != System.Convert.DBNull)
@@ -2251,7 +2251,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2266,7 +2266,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data8 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo72 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo72 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo72; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data8"] != System.Convert.DBNull)
@@ -2280,7 +2280,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2289,7 +2289,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo73 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo73 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo73; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data8"] != System.Convert.DBNull)
@@ -2303,7 +2303,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2318,7 +2318,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data9 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo74 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo74 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo74; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data9"] != System.Convert.DBNull)
@@ -2332,7 +2332,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2341,7 +2341,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo75 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo75 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo75; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data9"] != System.Convert.DBNull)
@@ -2355,7 +2355,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2370,7 +2370,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data10 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo76 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo76 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo76; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data10"] != System.Convert.DBNull)
@@ -2384,7 +2384,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2393,7 +2393,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo77 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo77 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo77; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data10"] != System.Convert.DBNull)
@@ -2407,7 +2407,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2422,7 +2422,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data11 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo78 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo78 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo78; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data11"] != System.Convert.DBNull)
@@ -2436,7 +2436,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2445,7 +2445,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo79 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo79 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo79; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data11"] != System.Convert.DBNull)
@@ -2459,7 +2459,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2474,7 +2474,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data12 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo80 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo80 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo80; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data12"] != System.Convert.DBNull)
@@ -2488,7 +2488,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2497,7 +2497,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo81 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo81 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo81; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data12"] != System.Convert.DBNull)
@@ -2511,7 +2511,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2526,7 +2526,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data13 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo82 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo82 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo82; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data13"] != System.Convert.DBNull)
@@ -2540,7 +2540,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2549,7 +2549,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo83 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo83 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo83; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data13"] != System.Convert.DBNull)
@@ -2563,7 +2563,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2578,7 +2578,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,Data14 FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo84 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo84 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo84; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data14"] != System.Convert.DBNull)
@@ -2592,7 +2592,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2601,7 +2601,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo85 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo85 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo85; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Data14"] != System.Convert.DBNull)
@@ -2615,7 +2615,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2633,7 +2633,7 @@ namespace DalvaNix
 							// We don't allow an exact match
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo86 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo86 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo86; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["Notes"] != System.Convert.DBNull)
@@ -2650,7 +2650,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2664,7 +2664,7 @@ namespace DalvaNix
 							DataSet DCardholdersOnly = SQLPerform.RetrieveCustomDataset("SELECT FirstName,ID,Lastname,PIN FROM Cardholders", "Cardholders");
 							if (ExactMatch.Checked == true)
 							{
-								var loopTo87 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo87 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo87; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"] != System.Convert.DBNull)
@@ -2678,7 +2678,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2687,7 +2687,7 @@ namespace DalvaNix
 
 							if (ExactMatch.Checked == false)
 							{
-								var loopTo88 = (int)(DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1);
+								var loopTo88 = DCardholdersOnly.Tables["Cardholders"].Rows.Count - 1;
 								for (I = 0; I <= loopTo88; I++)
 								{
 									if (DCardholdersOnly.Tables["Cardholders"].Rows[I]["PIN"] != System.Convert.DBNull)
@@ -2701,7 +2701,7 @@ namespace DalvaNix
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Lastname"]).TrimEnd();
 											RecordFound = RecordFound + ", ";
 											RecordFound = RecordFound + Convert.ToString(DCardholdersOnly.Tables["Cardholders"].Rows[I]["Firstname"]).TrimEnd();
-											this.Results.Items.Add((object)(RecordFound));
+											this.Results.Items.Add(RecordFound);
 											this.Results.SelectedIndex = 0;
 										}
 									}
@@ -2875,13 +2875,13 @@ namespace DalvaNix
 						// Cleared before refilling so choosing Status again does not repeat the
 						// list.
 						this.SearchSpecCombo.Items.Clear();
-						this.SearchSpecCombo.Items.Add((object)"Active");
-						this.SearchSpecCombo.Items.Add((object)"Inactive");
-						this.SearchSpecCombo.Items.Add((object)"Lost");
-						this.SearchSpecCombo.Items.Add((object)"Stolen");
-						this.SearchSpecCombo.Items.Add((object)"Destroyed");
-						this.SearchSpecCombo.Items.Add((object)"Expired");
-						this.SearchSpecCombo.Items.Add((object)"Suspended");
+						this.SearchSpecCombo.Items.Add("Active");
+						this.SearchSpecCombo.Items.Add("Inactive");
+						this.SearchSpecCombo.Items.Add("Lost");
+						this.SearchSpecCombo.Items.Add("Stolen");
+						this.SearchSpecCombo.Items.Add("Destroyed");
+						this.SearchSpecCombo.Items.Add("Expired");
+						this.SearchSpecCombo.Items.Add("Suspended");
 						// Defaults the status search to the first list item, "Active".
 						this.SearchSpecCombo.SelectedIndex = 0;
 						break;
@@ -3331,8 +3331,8 @@ namespace DalvaNix
 			this.SearchSpecCombo.Items.Clear();
 			// Must stay first. The handler selects index 0 by default, and the search maps this
 			// exact text to "NA".
-			this.SearchSpecCombo.Items.Add((object)"No Access");
-			var loopTo = (int)(ADSr.Tables["AccessLevels"].Rows.Count - 1);
+			this.SearchSpecCombo.Items.Add("No Access");
+			var loopTo = ADSr.Tables["AccessLevels"].Rows.Count - 1;
 			for (I = 0; I <= loopTo; I++)
 			{
 				// The name is trimmed but the ID is not.
@@ -3341,7 +3341,7 @@ namespace DalvaNix
 				// text before the first space as the level key, so an ID containing a space would
 				// be cut short.
 				KVal = Convert.ToString(ADSr.Tables["AccessLevels"].Rows[I]["ID"]) + " - " + KVal;
-				this.SearchSpecCombo.Items.Add((object)(KVal));
+				this.SearchSpecCombo.Items.Add(KVal);
 			}
 
 		}
