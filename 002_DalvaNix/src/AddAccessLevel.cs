@@ -319,30 +319,30 @@ public class AddAccessLevel : Form
 	private void PopulateAccessLevelDataGrid()
 	{
 		ServerDataAccess serverDataAccess = new ServerDataAccess();
-		DataSet dataSet = serverDataAccess.RetrieveCustomDataset("SELECT DoorID,DoorName FROM DOORS", "Doors");
-		DataSet dataSet2 = serverDataAccess.RetrieveCustomDataset("SELECT ScheduleName, ScheduleID FROM Schedules", "Schedules");
+		DataSet doors = serverDataAccess.RetrieveCustomDataset("SELECT DoorID,DoorName FROM DOORS", "Doors");
+		DataSet schedules = serverDataAccess.RetrieveCustomDataset("SELECT ScheduleName, ScheduleID FROM Schedules", "Schedules");
 		// "Always" and "Never" go in as the first two choices with only column 0 set, so their
 		// ScheduleID is empty. The loop below lists them by name alone.
-		DataRow dataRow = dataSet2.Tables[0].NewRow();
+		DataRow dataRow = schedules.Tables[0].NewRow();
 		dataRow[0] = "Always";
-		dataSet2.Tables[0].Rows.InsertAt(dataRow, 0);
-		dataRow = dataSet2.Tables[0].NewRow();
+		schedules.Tables[0].Rows.InsertAt(dataRow, 0);
+		dataRow = schedules.Tables[0].NewRow();
 		dataRow[0] = "Never";
-		dataSet2.Tables[0].Rows.InsertAt(dataRow, 1);
+		schedules.Tables[0].Rows.InsertAt(dataRow, 1);
 		// Setting ColumnCount to 2 keeps the two designer columns. Column 1 is renamed DoorID and
 		// holds each door's ID, hidden below. The schedule combo added later becomes column 2,
 		// which every other method here indexes.
 		dataGridView1.ColumnCount = 2;
 		dataGridView1.Columns[0].Name = "Door";
 		dataGridView1.Columns[1].Name = "DoorID";
-		for (int i = 0; i < dataSet.Tables[0].Rows.Count; i++)
+		for (int i = 0; i < doors.Tables[0].Rows.Count; i++)
 		{
 			// The query returns DoorID, DoorName, so index 1 (name) goes into column 0 and index 0
 			// (ID) into column 1.
 			string[] values = new string[2]
 			{
-				dataSet.Tables[0].Rows[i][1].ToString(),
-				dataSet.Tables[0].Rows[i][0].ToString()
+				doors.Tables[0].Rows[i][1].ToString(),
+				doors.Tables[0].Rows[i][0].ToString()
 			};
 			dataGridView1.Rows.Add(values);
 		}
@@ -354,18 +354,18 @@ public class AddAccessLevel : Form
 			MaxDropDownItems = 10,
 			ValueType = typeof(string)
 		};
-		for (int j = 0; j < dataSet2.Tables[0].Rows.Count; j++)
+		for (int j = 0; j < schedules.Tables[0].Rows.Count; j++)
 		{
-			if (dataSet2.Tables[0].Rows[j][0].ToString().Trim() == "Always" || dataSet2.Tables[0].Rows[j][0].ToString().Trim() == "Never")
+			if (schedules.Tables[0].Rows[j][0].ToString().Trim() == "Always" || schedules.Tables[0].Rows[j][0].ToString().Trim() == "Never")
 			{
-				dataGridViewComboBoxColumn.Items.Add(dataSet2.Tables[0].Rows[j][0].ToString());
+				dataGridViewComboBoxColumn.Items.Add(schedules.Tables[0].Rows[j][0].ToString());
 			}
 			else
 			{
 				// Named schedules appear as "ID - Name", e.g. "12 - Night". ReturnDoorStatus
 				// builds the same form and OKButton_Click parses it back, so all three must change
 				// together.
-				dataGridViewComboBoxColumn.Items.Add(dataSet2.Tables[0].Rows[j][1].ToString() + " - " + dataSet2.Tables[0].Rows[j][0]);
+				dataGridViewComboBoxColumn.Items.Add(schedules.Tables[0].Rows[j][1].ToString() + " - " + schedules.Tables[0].Rows[j][0]);
 			}
 		}
 		dataGridView1.Columns.Add(dataGridViewComboBoxColumn);
@@ -389,25 +389,24 @@ public class AddAccessLevel : Form
 		string NewAccessLevelID = serverDataAccess.AddAccessLevelToDatabase(AccessLevelName.Text.Trim()).ToString();
 		for (int i = 0; i < dataGridView1.Rows.Count; i++)
 		{
-			string text = dataGridView1.Rows[i].Cells[1].Value.ToString();
-			// Despite its name, this holds the door name from column 0.
-			string accessLevelName = dataGridView1.Rows[i].Cells[0].Value.ToString();
-			string text2 = dataGridView1.Rows[i].Cells[2].Value.ToString();
+			string doorID = dataGridView1.Rows[i].Cells[1].Value.ToString();
+			string doorName = dataGridView1.Rows[i].Cells[0].Value.ToString();
+			string scheduleID = dataGridView1.Rows[i].Cells[2].Value.ToString();
 			string scheduleName = dataGridView1.Rows[i].Cells[2].Value.ToString();
 			// For "Always" or "Never", the same word is passed as both schedule ID and schedule
 			// name.
-			if (text2 == "Never" || text2 == "Always")
+			if (scheduleID == "Never" || scheduleID == "Always")
 			{
-				serverDataAccess.AddAccessLevelRowToMatrix(NewAccessLevelID, text, accessLevelName, text2, scheduleName);
+				serverDataAccess.AddAccessLevelRowToMatrix(NewAccessLevelID, doorID, doorName, scheduleID, scheduleName);
 				continue;
 			}
 			// The ID runs up to the first space, and the name starts 3 characters past it,
-			// skipping " - ". For "12 - Night", num is 2, giving ID "12" and name "Night".
-			int num = text2.IndexOf(" ", StringComparison.Ordinal);
-			text2 = text2.Substring(0, num).Trim();
+			// skipping " - ". For "12 - Night", spaceIndex is 2, giving ID "12" and name "Night".
+			int spaceIndex = scheduleID.IndexOf(" ", StringComparison.Ordinal);
+			scheduleID = scheduleID.Substring(0, spaceIndex).Trim();
 			scheduleName = dataGridView1.Rows[i].Cells[2].Value.ToString();
-			scheduleName = scheduleName.Substring(num + 3).Trim();
-			serverDataAccess.AddAccessLevelRowToMatrix(NewAccessLevelID, text, accessLevelName, text2, scheduleName);
+			scheduleName = scheduleName.Substring(spaceIndex + 3).Trim();
+			serverDataAccess.AddAccessLevelRowToMatrix(NewAccessLevelID, doorID, doorName, scheduleID, scheduleName);
 		}
 		serverDataAccess.DatabaseLastChangeStamp();
 		serverDataAccess.Log("Card access level added: " + AccessLevelName.Text.TrimEnd(Array.Empty<char>()), "MESSAGE", 20, "", "", "", "", "", "", "", Environment.MachineName, "", Environment.MachineName, "", "", Global.AdminID);
@@ -472,11 +471,11 @@ public class AddAccessLevel : Form
 			string doorID = dataGridView1.Rows[i].Cells[1].Value.ToString();
 			// The match is on trimmed text. When the source level has no entry for a door, the
 			// result is "", nothing matches, and the cell keeps its current value.
-			string text = ReturnDoorStatus(accessLevel, doorID);
+			string doorStatus = ReturnDoorStatus(accessLevel, doorID);
 			DataGridViewComboBoxCell dataGridViewComboBoxCell = dataGridView1.Rows[i].Cells[2] as DataGridViewComboBoxCell;
 			for (int j = 0; j < dataGridViewComboBoxCell.Items.Count; j++)
 			{
-				if (dataGridViewComboBoxCell.Items[j].ToString().Trim() == text.Trim())
+				if (dataGridViewComboBoxCell.Items[j].ToString().Trim() == doorStatus.Trim())
 				{
 					dataGridView1.Rows[i].Cells[2].Value = dataGridViewComboBoxCell.Items[j].ToString();
 				}
