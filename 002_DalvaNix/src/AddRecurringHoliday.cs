@@ -370,100 +370,100 @@ public class AddRecurringHoliday : Form
             return;
         }
 
-        string text = "";
-        // The month name becomes "1".."12" for storage. If the text matches no name, text stays
+        string startMonth = "";
+        // The month name becomes "1".."12" for storage. If the text matches no name, startMonth stays
         // empty.
         switch ((MonthCombo.Text ?? "").Trim())
         {
             case "January":
-                text = "1";
+                startMonth = "1";
                 break;
             case "February":
-                text = "2";
+                startMonth = "2";
                 break;
             case "March":
-                text = "3";
+                startMonth = "3";
                 break;
             case "April":
-                text = "4";
+                startMonth = "4";
                 break;
             case "May":
-                text = "5";
+                startMonth = "5";
                 break;
             case "June":
-                text = "6";
+                startMonth = "6";
                 break;
             case "July":
-                text = "7";
+                startMonth = "7";
                 break;
             case "August":
-                text = "8";
+                startMonth = "8";
                 break;
             case "September":
-                text = "9";
+                startMonth = "9";
                 break;
             case "October":
-                text = "10";
+                startMonth = "10";
                 break;
             case "November":
-                text = "11";
+                startMonth = "11";
                 break;
             case "December":
-                text = "12";
+                startMonth = "12";
                 break;
         }
 
-        string text2 = "";
+        string endMonth = "";
         switch ((EndMonthCombo.Text ?? "").Trim())
         {
             case "January":
-                text2 = "1";
+                endMonth = "1";
                 break;
             case "February":
-                text2 = "2";
+                endMonth = "2";
                 break;
             case "March":
-                text2 = "3";
+                endMonth = "3";
                 break;
             case "April":
-                text2 = "4";
+                endMonth = "4";
                 break;
             case "May":
-                text2 = "5";
+                endMonth = "5";
                 break;
             case "June":
-                text2 = "6";
+                endMonth = "6";
                 break;
             case "July":
-                text2 = "7";
+                endMonth = "7";
                 break;
             case "August":
-                text2 = "8";
+                endMonth = "8";
                 break;
             case "September":
-                text2 = "9";
+                endMonth = "9";
                 break;
             case "October":
-                text2 = "10";
+                endMonth = "10";
                 break;
             case "November":
-                text2 = "11";
+                endMonth = "11";
                 break;
             case "December":
-                text2 = "12";
+                endMonth = "12";
                 break;
         }
 
         // Months are compared by number, so a period that crosses the year end, such as December
         // to January, is refused rather than wrapped.
-        if (Conversions.ToInteger(text) > Conversions.ToInteger(text2))
+        if (Conversions.ToInteger(startMonth) > Conversions.ToInteger(endMonth))
         {
             Interaction.MsgBox("The End date must be later than the Start date.  Please correct your input and try again.", MsgBoxStyle.Critical);
             return;
         }
 
         // & does not short-circuit, so both day texts are converted even when the months differ.
-        if (Conversions.ToInteger(text) == Conversions.ToInteger(text2) & Conversions.ToInteger(DateCombo.Text) > Conversions.ToInteger(EndDateCombo.Text))
+        if (Conversions.ToInteger(startMonth) == Conversions.ToInteger(endMonth) & Conversions.ToInteger(DateCombo.Text) > Conversions.ToInteger(EndDateCombo.Text))
         {
             Interaction.MsgBox("The End date must be later than the Start date.  Please correct your input and try again.", MsgBoxStyle.Critical);
             return;
@@ -472,7 +472,7 @@ public class AddRecurringHoliday : Form
         // The times are compared as whole numbers. This works because both are zero-padded HHMM,
         // for example "0930" → 930 < "1015" → 1015. Equal times are rejected as well, so a period
         // on a single day must last at least one minute.
-        if (Conversions.ToInteger(text) == Conversions.ToInteger(text2) & Conversions.ToInteger(DateCombo.Text) == Conversions.ToInteger(EndDateCombo.Text) & Conversions.ToInteger(StartTime.Text) >= Conversions.ToInteger(EndTime.Text))
+        if (Conversions.ToInteger(startMonth) == Conversions.ToInteger(endMonth) & Conversions.ToInteger(DateCombo.Text) == Conversions.ToInteger(EndDateCombo.Text) & Conversions.ToInteger(StartTime.Text) >= Conversions.ToInteger(EndTime.Text))
         {
             Interaction.MsgBox("The End time must be later than the Start time.  Please correct your input and try again.", MsgBoxStyle.Critical);
             return;
@@ -480,19 +480,19 @@ public class AddRecurringHoliday : Form
 
         // The month is saved as its number, while the day and time strings are saved exactly as
         // entered. This runs only after every check above has passed.
-        serverDataAccess.AddRecurringHolidayToDatabase(HolidayName.Text, text, DateCombo.Text, StartTime.Text, text2, EndDateCombo.Text, EndTime.Text);
+        serverDataAccess.AddRecurringHolidayToDatabase(HolidayName.Text, startMonth, DateCombo.Text, StartTime.Text, endMonth, EndDateCombo.Text, EndTime.Text);
         // The hour and minute are cut from fixed positions, so the text must be exactly four
         // digits. MaxLength 4 and the padding on LostFocus keep it that way. For example, "0930"
         // gives hour 9 and minute 30. The date 2005-01-01 only carries the time to
         // ToShortTimeString, which formats it in the current culture, and it is used only for the
         // log line.
-        DateTime dateTime = new DateTime(2005, 1, 1, Conversions.ToInteger(StartTime.Text.Substring(0, 2)), Conversions.ToInteger(StartTime.Text.Substring(2, 2)), 0);
-        string text3 = dateTime.ToShortTimeString();
-        DateTime dateTime2 = new DateTime(2005, 1, 1, Conversions.ToInteger(EndTime.Text.Substring(0, 2)), Conversions.ToInteger(EndTime.Text.Substring(2, 2)), 0);
-        string text4 = dateTime2.ToShortTimeString();
+        DateTime startTimeOfDay = new DateTime(2005, 1, 1, Conversions.ToInteger(StartTime.Text.Substring(0, 2)), Conversions.ToInteger(StartTime.Text.Substring(2, 2)), 0);
+        string startTimeText = startTimeOfDay.ToShortTimeString();
+        DateTime endTimeOfDay = new DateTime(2005, 1, 1, Conversions.ToInteger(EndTime.Text.Substring(0, 2)), Conversions.ToInteger(EndTime.Text.Substring(2, 2)), 0);
+        string endTimeText = endTimeOfDay.ToShortTimeString();
         // The log uses the month names and the formatted times rather than the stored numbers and
         // HHMM strings.
-        serverDataAccess.Log("Recurring Holiday Added: " + HolidayName.Text.TrimEnd() + ", " + MonthCombo.Text.TrimEnd() + " " + DateCombo.Text.TrimEnd() + ", " + text3.TrimEnd() + " - " + EndMonthCombo.Text.TrimEnd() + " " + EndDateCombo.Text.TrimEnd() + ", " + text4.TrimEnd(), "MESSAGE", 9, "", "", "", "", "", "", "", "", "", "", "", "", Global.AdminID);
+        serverDataAccess.Log("Recurring Holiday Added: " + HolidayName.Text.TrimEnd() + ", " + MonthCombo.Text.TrimEnd() + " " + DateCombo.Text.TrimEnd() + ", " + startTimeText.TrimEnd() + " - " + EndMonthCombo.Text.TrimEnd() + " " + EndDateCombo.Text.TrimEnd() + ", " + endTimeText.TrimEnd(), "MESSAGE", 9, "", "", "", "", "", "", "", "", "", "", "", "", Global.AdminID);
         // The caller reads ButtonPressed: "OK" after a save, "CANCEL" from Cancel. With the
         // control box off, these buttons are the only ways out offered to the user.
         ButtonPressed = "OK";

@@ -213,32 +213,30 @@ namespace DalvaNix
 			ServerDataAccess serverDataAccess = new ServerDataAccess();
 			// The range covers whole days from the start date through the end date. Picker values
 			// are cut to midnight, and the upper bound is midnight after the end date.
-			string text = "SELECT * FROM Cards WHERE ExpirationDate >= '" + this.DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND ExpirationDate < '" + this.DateTimePicker2.Value.Date.AddDays(1).ToString("yyyy-MM-dd HH:mm:ss") + "'";
-			this.CardsDataset = serverDataAccess.RetrieveCustomDataset(text, "Cards");
+			string sql = "SELECT * FROM Cards WHERE ExpirationDate >= '" + this.DateTimePicker1.Value.Date.ToString("yyyy-MM-dd HH:mm:ss") + "' AND ExpirationDate < '" + this.DateTimePicker2.Value.Date.AddDays(1).ToString("yyyy-MM-dd HH:mm:ss") + "'";
+			this.CardsDataset = serverDataAccess.RetrieveCustomDataset(sql, "Cards");
 			// These contact columns are not in the query result. They are added empty and filled
 			// per row below.
 			this.CardsDataset.Tables["Cards"].Columns.Add("Phone1");
 			this.CardsDataset.Tables["Cards"].Columns.Add("Phone2");
 			this.CardsDataset.Tables["Cards"].Columns.Add("Cell");
 			this.CardsDataset.Tables["Cards"].Columns.Add("Email");
-			string str = "";
-			int num = this.CardsDataset.Tables["Cards"].Rows.Count - 1;
-			for (int i = 0; i <= num; i++)
+			string holderName = "";
+			int lastRow = this.CardsDataset.Tables["Cards"].Rows.Count - 1;
+			for (int i = 0; i <= lastRow; i++)
 			{
 				// Keep the raw ID here. The column is overwritten with the holder's name below,
 				// and the contact lookups still need the ID.
-				string str2 = this.CardsDataset.Tables["Cards"].Rows[i]["CardholderID"].ToString();
-				str = "";
-				bool flag = !string.IsNullOrEmpty(str2);
-				if (flag)
+				string holderID = this.CardsDataset.Tables["Cards"].Rows[i]["CardholderID"].ToString();
+				holderName = "";
+				if (!string.IsNullOrEmpty(holderID))
 				{
-					str = serverDataAccess.LookupCardholderName(str2.Trim());
+					holderName = serverDataAccess.LookupCardholderName(holderID.Trim());
 				}
 				// The CardholderID column now holds the trimmed name, or an empty string when the
 				// row had no ID.
-				this.CardsDataset.Tables["Cards"].Rows[i]["CardholderID"] = str.Trim();
-				bool flag2 = !string.IsNullOrEmpty(this.CardsDataset.Tables["Cards"].Rows[i]["AccessLevel"].ToString());
-				if (flag2)
+				this.CardsDataset.Tables["Cards"].Rows[i]["CardholderID"] = holderName.Trim();
+				if (!string.IsNullOrEmpty(this.CardsDataset.Tables["Cards"].Rows[i]["AccessLevel"].ToString()))
 				{
 					this.CardsDataset.Tables["Cards"].Rows[i]["AccessLevel"] = serverDataAccess.RetrieveAccessLevelName(Conversions.ToString(this.CardsDataset.Tables["Cards"].Rows[i]["AccessLevel"]).Trim()).ToString();
 				}
@@ -248,10 +246,10 @@ namespace DalvaNix
 					this.CardsDataset.Tables["Cards"].Rows[i]["AccessLevel"] = "No Access";
 				}
 				// The contact lookups run for every row, including those with an empty ID.
-				this.CardsDataset.Tables["Cards"].Rows[i]["Phone1"] = serverDataAccess.LookupCardholderPhone1(str2.Trim());
-				this.CardsDataset.Tables["Cards"].Rows[i]["Phone2"] = serverDataAccess.LookupCardholderPhone2(str2.Trim());
-				this.CardsDataset.Tables["Cards"].Rows[i]["Cell"] = serverDataAccess.LookupCardholderCell(str2.Trim());
-				this.CardsDataset.Tables["Cards"].Rows[i]["Email"] = serverDataAccess.LookupCardholderEmail(str2.Trim());
+				this.CardsDataset.Tables["Cards"].Rows[i]["Phone1"] = serverDataAccess.LookupCardholderPhone1(holderID.Trim());
+				this.CardsDataset.Tables["Cards"].Rows[i]["Phone2"] = serverDataAccess.LookupCardholderPhone2(holderID.Trim());
+				this.CardsDataset.Tables["Cards"].Rows[i]["Cell"] = serverDataAccess.LookupCardholderCell(holderID.Trim());
+				this.CardsDataset.Tables["Cards"].Rows[i]["Email"] = serverDataAccess.LookupCardholderEmail(holderID.Trim());
 			}
 		}
 
