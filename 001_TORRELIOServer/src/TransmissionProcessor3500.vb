@@ -20,7 +20,7 @@ Class TransmissionProcessor3500
 
     ' ManualResetEvent instances signal completion. 
     Private ReadOnly connectDone As New ManualResetEvent(False)
-    Private minuteTimeCounter As DateTime = DateTime.Now
+    Private lastScheduleCheck As DateTime = DateTime.Now
     Private PreviousPackets As String = ""
     Private OKToTerminate As Boolean
     Private LockDown As Boolean
@@ -91,7 +91,7 @@ Class TransmissionProcessor3500
             If OKToTerminate = False Then
                 ' The schedule check runs at most once per second, although the queue timer ticks
                 ' every 100 ms. The counter is reset only after a check.
-                If DateTime.Now > minuteTimeCounter.AddSeconds(1) Then
+                If DateTime.Now > lastScheduleCheck.AddSeconds(1) Then
                     Dim doorID As String = localAccess.RetrieveDoorID(deviceID, 0)
                     Dim unlockInterval As Boolean = UnlockSchedulePeriodOccurring(doorID)
                     ' The scheduled unlock is held back while the door is in lockdown, in passage
@@ -107,7 +107,7 @@ Class TransmissionProcessor3500
                         Send("F11" & ChrW(3) & "X")
                         localAccess.Log("Door returned to normal operation by schedule.", "SUCCESS", 441, "", "", "", "", "", "", "", localAccess.LookupDoorNameByDoorID(doorID), "", localAccess.LookupDoorNameByDoorID(doorID), "", "", "")
                     End If
-                    minuteTimeCounter = DateTime.Now
+                    lastScheduleCheck = DateTime.Now
                 End If
                 ' With AutoReset off, the next tick starts only after this one finishes, so ticks
                 ' never overlap. The timer is not restarted once termination is requested.

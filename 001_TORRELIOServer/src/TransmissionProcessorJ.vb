@@ -38,7 +38,7 @@ Public Class TransmissionProcessorJ
 
     Private ReadOnly connectDone As New Threading.ManualResetEvent(False)
     Private ReadOnly remote As New DataAccess
-    Private minuteTimeCounter As Date = Date.Now
+    Private lastScheduleCheck As Date = Date.Now
     ''' <summary>
     ''' Holds bytes received after the last CR until the rest of the line arrives.
     ''' </summary>
@@ -151,9 +151,9 @@ Public Class TransmissionProcessorJ
                 End If
             End If
             If OKToTerminate = False Then
-                ' Despite the field name, the unlock schedule is rechecked at most once per second
+                ' The unlock schedule is rechecked at most once per second
                 ' rather than on every tick, since each check queries the database.
-                If Date.Now > minuteTimeCounter.AddSeconds(1) Then
+                If Date.Now > lastScheduleCheck.AddSeconds(1) Then
                     Dim doorID As String = remote.RetrieveDoorID(deviceID, 0)
                     Dim scheduleActive As Boolean = UnlockSchedulePeriodOccurring(doorID)
                     ' Entering the unlock schedule also requires FirstPersonIn to be off; with it
@@ -177,7 +177,7 @@ Public Class TransmissionProcessorJ
                         Send("*")
                         remote.Log("Door returned to normal operation by schedule.", "SUCCESS", 441, "", "", "", "", "", "", "", remote.LookupDoorNameByDoorID(doorID), "", remote.LookupDoorNameByDoorID(doorID), "", "", "")
                     End If
-                    minuteTimeCounter = Date.Now
+                    lastScheduleCheck = Date.Now
                 End If
             Else
                 remote.Log("Connection process terminated.", "FAIL", 998, "", "", "", "", "", "", "", channeldescriptor, "", channeldescriptor, "", "", "")

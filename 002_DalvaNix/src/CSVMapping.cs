@@ -500,80 +500,79 @@ namespace DalvaNix
 				// Get mapped fields
 				// Default indexes
 				int[] IDIndex = new int[10];
-				// Despite the name, a Blank flag is set to true when its field is mapped. Only
-				// mapped fields are read from the data.
-				bool[] IDBlank = new bool[10];
+				// Only mapped fields are read from the data.
+				bool[] IDMapped = new bool[10];
 				for (int i = 0; i < 10; i++)
 				{
 					IDIndex[i] = 0;
-					IDBlank[i] = false;
+					IDMapped[i] = false;
 				}
 
-				bool LNBlank = false;
+				bool LNMapped = false;
 				int LNIndex = 0;
-				bool FNBlank = false;
+				bool FNMapped = false;
 				int FNIndex = 0;
-				bool InitBlank = false;
+				bool InitMapped = false;
 				int InitIndex = 0;
-				bool AD1Blank = false;
+				bool AD1Mapped = false;
 				int AD1Index = 0;
-				bool AD2Blank = false;
+				bool AD2Mapped = false;
 				int AD2Index = 0;
-				bool CityBlank = false;
+				bool CityMapped = false;
 				int CityIndex = 0;
-				bool StateBlank = false;
+				bool StateMapped = false;
 				int StateIndex = 0;
-				bool CtryBlank = false;
+				bool CtryMapped = false;
 				int CtryIndex = 0;
-				bool ZipBlank = false;
+				bool ZipMapped = false;
 				int ZipIndex = 0;
-				bool P1Blank = false;
+				bool P1Mapped = false;
 				int P1Index = 0;
-				bool P2Blank = false;
+				bool P2Mapped = false;
 				int P2Index = 0;
-				bool P3Blank = false;
+				bool P3Mapped = false;
 				int P3Index = 0;
-				bool CmpBlank = false;
+				bool CmpMapped = false;
 				int CmpIndex = 0;
-				bool PosBlank = false;
+				bool PosMapped = false;
 				int PosIndex = 0;
-				bool DeptBlank = false;
+				bool DeptMapped = false;
 				int DeptIndex = 0;
-				bool FaxBlank = false;
+				bool FaxMapped = false;
 				int FaxIndex = 0;
-				bool EmBlank = false;
+				bool EmMapped = false;
 				int EmIndex = 0;
-				bool WebBlank = false;
+				bool WebMapped = false;
 				int WebIndex = 0;
-				bool Data1Blank = false;
+				bool Data1Mapped = false;
 				int Data1Index = 0;
-				bool Data2Blank = false;
+				bool Data2Mapped = false;
 				int Data2Index = 0;
-				bool Data3Blank = false;
+				bool Data3Mapped = false;
 				int Data3Index = 0;
-				bool Data4Blank = false;
+				bool Data4Mapped = false;
 				int Data4Index = 0;
-				bool Data5Blank = false;
+				bool Data5Mapped = false;
 				int Data5Index = 0;
-				bool Data6Blank = false;
+				bool Data6Mapped = false;
 				int Data6Index = 0;
-				bool Data7Blank = false;
+				bool Data7Mapped = false;
 				int Data7Index = 0;
-				bool Data8Blank = false;
+				bool Data8Mapped = false;
 				int Data8Index = 0;
-				bool Data9Blank = false;
+				bool Data9Mapped = false;
 				int Data9Index = 0;
-				bool Data10Blank = false;
+				bool Data10Mapped = false;
 				int Data10Index = 0;
-				bool Data11Blank = false;
+				bool Data11Mapped = false;
 				int Data11Index = 0;
-				bool Data12Blank = false;
+				bool Data12Mapped = false;
 				int Data12Index = 0;
-				bool Data13Blank = false;
+				bool Data13Mapped = false;
 				int Data13Index = 0;
-				bool Data14Blank = false;
+				bool Data14Mapped = false;
 				int Data14Index = 0;
-				bool NotesBlank = false;
+				bool NotesMapped = false;
 				int NotesIndex = 0;
 
 				// Records the grid row, and so the CSV column, for each mapped field. The
@@ -588,301 +587,301 @@ namespace DalvaNix
 						case "Last Name":
 							{
 								LNIndex = i;
-								LNBlank = true;
+								LNMapped = true;
 								break;
 							}
 
 						case "ID 1":
 							{
 								IDIndex[0] = i;
-								IDBlank[0] = true;
+								IDMapped[0] = true;
 								break;
 							}
 
 						case "ID 2":
 							{
 								IDIndex[1] = i;
-								IDBlank[1] = true;
+								IDMapped[1] = true;
 								break;
 							}
 
 						case "ID 3":
 							{
 								IDIndex[2] = i;
-								IDBlank[2] = true;
+								IDMapped[2] = true;
 								break;
 							}
 
 						case "ID 4":
 							{
 								IDIndex[3] = i;
-								IDBlank[3] = true;
+								IDMapped[3] = true;
 								break;
 							}
 
 						case "ID 5":
 							{
 								IDIndex[4] = i;
-								IDBlank[4] = true;
+								IDMapped[4] = true;
 								break;
 							}
 
 						case "ID 6":
 							{
 								IDIndex[5] = i;
-								IDBlank[5] = true;
+								IDMapped[5] = true;
 								break;
 							}
 
 						case "ID 7":
 							{
 								IDIndex[6] = i;
-								IDBlank[6] = true;
+								IDMapped[6] = true;
 								break;
 							}
 
 						case "ID 8":
 							{
 								IDIndex[7] = i;
-								IDBlank[7] = true;
+								IDMapped[7] = true;
 								break;
 							}
 
 						case "ID 9":
 							{
 								IDIndex[8] = i;
-								IDBlank[8] = true;
+								IDMapped[8] = true;
 								break;
 							}
 
 						case "ID 10":
 							{
 								IDIndex[9] = i;
-								IDBlank[9] = true;
+								IDMapped[9] = true;
 								break;
 							}
 
 						case "First Name":
 							{
 								FNIndex = i;
-								FNBlank = true;
+								FNMapped = true;
 								break;
 							}
 
 						case "Initial":
 							{
 								InitIndex = i;
-								InitBlank = true;
+								InitMapped = true;
 								break;
 							}
 
 						case "Address 1":
 							{
 								AD1Index = i;
-								AD1Blank = true;
+								AD1Mapped = true;
 								break;
 							}
 
 						case "Address 2":
 							{
 								AD2Index = i;
-								AD2Blank = true;
+								AD2Mapped = true;
 								break;
 							}
 
 						case "City":
 							{
 								CityIndex = i;
-								CityBlank = true;
+								CityMapped = true;
 								break;
 							}
 
 						case "State":
 							{
 								StateIndex = i;
-								StateBlank = true;
+								StateMapped = true;
 								break;
 							}
 
 						case "Country":
 							{
 								CtryIndex = i;
-								CtryBlank = true;
+								CtryMapped = true;
 								break;
 							}
 
 						case "Zip":
 							{
 								ZipIndex = i;
-								ZipBlank = true;
+								ZipMapped = true;
 								break;
 							}
 
 						case "Phone 1":
 							{
 								P1Index = i;
-								P1Blank = true;
+								P1Mapped = true;
 								break;
 							}
 
 						case "Phone 2":
 							{
 								P2Index = i;
-								P2Blank = true;
+								P2Mapped = true;
 								break;
 							}
 
 						case "Phone Cell":
 							{
 								P3Index = i;
-								P3Blank = true;
+								P3Mapped = true;
 								break;
 							}
 
 						case "Company":
 							{
 								CmpIndex = i;
-								CmpBlank = true;
+								CmpMapped = true;
 								break;
 							}
 
 						case "Position":
 							{
 								PosIndex = i;
-								PosBlank = true;
+								PosMapped = true;
 								break;
 							}
 
 						case "Department":
 							{
 								DeptIndex = i;
-								DeptBlank = true;
+								DeptMapped = true;
 								break;
 							}
 
 						case "Fax":
 							{
 								FaxIndex = i;
-								FaxBlank = true;
+								FaxMapped = true;
 								break;
 							}
 
 						case "Email":
 							{
 								EmIndex = i;
-								EmBlank = true;
+								EmMapped = true;
 								break;
 							}
 
 						case "Web":
 							{
 								WebIndex = i;
-								WebBlank = true;
+								WebMapped = true;
 								break;
 							}
 
 						case "Data 1":
 							{
 								Data1Index = i;
-								Data1Blank = true;
+								Data1Mapped = true;
 								break;
 							}
 
 						case "Data 2":
 							{
 								Data2Index = i;
-								Data2Blank = true;
+								Data2Mapped = true;
 								break;
 							}
 
 						case "Data 3":
 							{
 								Data3Index = i;
-								Data3Blank = true;
+								Data3Mapped = true;
 								break;
 							}
 
 						case "Data 4":
 							{
 								Data4Index = i;
-								Data4Blank = true;
+								Data4Mapped = true;
 								break;
 							}
 
 						case "Data 5":
 							{
 								Data5Index = i;
-								Data5Blank = true;
+								Data5Mapped = true;
 								break;
 							}
 
 						case "Data 6":
 							{
 								Data6Index = i;
-								Data6Blank = true;
+								Data6Mapped = true;
 								break;
 							}
 
 						case "Data 7":
 							{
 								Data7Index = i;
-								Data7Blank = true;
+								Data7Mapped = true;
 								break;
 							}
 
 						case "Data 8":
 							{
 								Data8Index = i;
-								Data8Blank = true;
+								Data8Mapped = true;
 								break;
 							}
 
 						case "Data 9":
 							{
 								Data9Index = i;
-								Data9Blank = true;
+								Data9Mapped = true;
 								break;
 							}
 
 						case "Data 10":
 							{
 								Data10Index = i;
-								Data10Blank = true;
+								Data10Mapped = true;
 								break;
 							}
 
 						case "Data 11":
 							{
 								Data11Index = i;
-								Data11Blank = true;
+								Data11Mapped = true;
 								break;
 							}
 
 						case "Data 12":
 							{
 								Data12Index = i;
-								Data12Blank = true;
+								Data12Mapped = true;
 								break;
 							}
 
 						case "Data 13":
 							{
 								Data13Index = i;
-								Data13Blank = true;
+								Data13Mapped = true;
 								break;
 							}
 
 						case "Data 14":
 							{
 								Data14Index = i;
-								Data14Blank = true;
+								Data14Mapped = true;
 								break;
 							}
 
 						case "Notes":
 							{
 								NotesIndex = i;
-								NotesBlank = true;
+								NotesMapped = true;
 								break;
 							}
 					}
@@ -941,71 +940,71 @@ namespace DalvaNix
 				for (var r = 0; r < numrows; r++)
 				{
 					// Unmapped fields keep their initial empty string for every row.
-					if (LNBlank)
+					if (LNMapped)
 						LN = CSVDataTable.Rows[r][LNIndex].ToString();
-					if (FNBlank)
+					if (FNMapped)
 						FN = CSVDataTable.Rows[r][FNIndex].ToString();
-					if (InitBlank)
+					if (InitMapped)
 						Init = CSVDataTable.Rows[r][InitIndex].ToString();
-					if (AD1Blank)
+					if (AD1Mapped)
 						AD1 = CSVDataTable.Rows[r][AD1Index].ToString();
-					if (AD2Blank)
+					if (AD2Mapped)
 						AD2 = CSVDataTable.Rows[r][AD2Index].ToString();
-					if (CityBlank)
+					if (CityMapped)
 						City = CSVDataTable.Rows[r][CityIndex].ToString();
-					if (StateBlank)
+					if (StateMapped)
 						State = CSVDataTable.Rows[r][StateIndex].ToString();
-					if (CtryBlank)
+					if (CtryMapped)
 						Ctry = CSVDataTable.Rows[r][CtryIndex].ToString();
-					if (ZipBlank)
+					if (ZipMapped)
 						Zip = CSVDataTable.Rows[r][ZipIndex].ToString();
-					if (P1Blank)
+					if (P1Mapped)
 						P1 = CSVDataTable.Rows[r][P1Index].ToString();
-					if (P2Blank)
+					if (P2Mapped)
 						P2 = CSVDataTable.Rows[r][P2Index].ToString();
-					if (P3Blank)
+					if (P3Mapped)
 						P3 = CSVDataTable.Rows[r][P3Index].ToString();
-					if (CmpBlank)
+					if (CmpMapped)
 						Cmp = CSVDataTable.Rows[r][CmpIndex].ToString();
-					if (PosBlank)
+					if (PosMapped)
 						Pos = CSVDataTable.Rows[r][PosIndex].ToString();
-					if (DeptBlank)
+					if (DeptMapped)
 						Dprt = CSVDataTable.Rows[r][DeptIndex].ToString();
-					if (FaxBlank)
+					if (FaxMapped)
 						Fax = CSVDataTable.Rows[r][FaxIndex].ToString();
-					if (EmBlank)
+					if (EmMapped)
 						Em = CSVDataTable.Rows[r][EmIndex].ToString();
-					if (WebBlank)
+					if (WebMapped)
 						Web = CSVDataTable.Rows[r][WebIndex].ToString();
-					if (Data1Blank)
+					if (Data1Mapped)
 						Data1 = CSVDataTable.Rows[r][Data1Index].ToString();
-					if (Data2Blank)
+					if (Data2Mapped)
 						Data2 = CSVDataTable.Rows[r][Data2Index].ToString();
-					if (Data3Blank)
+					if (Data3Mapped)
 						Data3 = CSVDataTable.Rows[r][Data3Index].ToString();
-					if (Data4Blank)
+					if (Data4Mapped)
 						Data4 = CSVDataTable.Rows[r][Data4Index].ToString();
-					if (Data5Blank)
+					if (Data5Mapped)
 						Data5 = CSVDataTable.Rows[r][Data5Index].ToString();
-					if (Data6Blank)
+					if (Data6Mapped)
 						Data6 = CSVDataTable.Rows[r][Data6Index].ToString();
-					if (Data7Blank)
+					if (Data7Mapped)
 						Data7 = CSVDataTable.Rows[r][Data7Index].ToString();
-					if (Data8Blank)
+					if (Data8Mapped)
 						Data8 = CSVDataTable.Rows[r][Data8Index].ToString();
-					if (Data9Blank)
+					if (Data9Mapped)
 						Data9 = CSVDataTable.Rows[r][Data9Index].ToString();
-					if (Data10Blank)
+					if (Data10Mapped)
 						Data10 = CSVDataTable.Rows[r][Data10Index].ToString();
-					if (Data11Blank)
+					if (Data11Mapped)
 						Data11 = CSVDataTable.Rows[r][Data11Index].ToString();
-					if (Data12Blank)
+					if (Data12Mapped)
 						Data12 = CSVDataTable.Rows[r][Data12Index].ToString();
-					if (Data13Blank)
+					if (Data13Mapped)
 						Data13 = CSVDataTable.Rows[r][Data13Index].ToString();
-					if (Data14Blank)
+					if (Data14Mapped)
 						Data14 = CSVDataTable.Rows[r][Data14Index].ToString();
-					if (NotesBlank)
+					if (NotesMapped)
 						Notes = CSVDataTable.Rows[r][NotesIndex].ToString();
 
 					// Add the record.  This routine returns a long which is used to build the new card records
@@ -1016,7 +1015,7 @@ namespace DalvaNix
 					// Now add any corresponding card records
 					for (int i = 0; i < 10; i++)
 					{
-						if (IDBlank[i])
+						if (IDMapped[i])
 							IDCards[i] = CSVDataTable.Rows[r][IDIndex[i]].ToString();
 					}
 
@@ -1025,7 +1024,7 @@ namespace DalvaNix
 					{
 						// Cards are added only for mapped ID columns with a non-blank value in
 						// this row.
-						if (IDBlank[IDCnt] && IDCards[IDCnt].Trim() != "")
+						if (IDMapped[IDCnt] && IDCards[IDCnt].Trim() != "")
 						{
 							string AccessLevelID = AccessLevelsCombo.Text;
 							if (AccessLevelID == "No Access")
