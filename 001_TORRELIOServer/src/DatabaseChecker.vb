@@ -20,7 +20,7 @@ Friend Class DatabaseChecker
         ConnectedDevicesCheck()
 
         'Fill in missing expiration values for cards in database
-        DeleteCardsWithNullValues()
+        FillCardsNullValues()
 
         ' Delete cards with no cardholders
         CardsValidCardholderCheck()
@@ -197,10 +197,10 @@ Friend Class DatabaseChecker
 
 
     ''' <summary>
-    ''' No card is deleted here despite the name. Missing CardExpires becomes False and missing
+    ''' No card is deleted. Missing CardExpires becomes False and missing
     ''' ExpirationDate becomes today.
     ''' </summary>
-    Private Sub DeleteCardsWithNullValues()
+    Private Sub FillCardsNullValues()
         Using sqlConnection1 As New System.Data.SqlClient.SqlConnection(LoadConnectionString)
             Dim expcmd As String = "SELECT * FROM Cards"
             Dim sqlDA As New SqlClient.SqlDataAdapter(expcmd, sqlConnection1)
