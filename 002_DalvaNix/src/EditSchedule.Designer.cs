@@ -1,759 +1,909 @@
+using System.Windows.Forms;
+
 namespace DalvaNix
 {
-    public partial class EditSchedule : global::System.Windows.Forms.Form
+    public partial class EditSchedule
     {
-        internal global::System.Windows.Forms.TextBox Start6
+        [System.Diagnostics.DebuggerStepThrough]
+        private void InitializeComponentPart4()
         {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Start6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Start6 != null)
-                {
-                    _Start6.LostFocus -= Start6_LostFocus;
-                    _Start6.KeyPress -= Start6_KeyPress1;
-                }
-
-                _Start6 = value;
-                if (_Start6 != null)
-                {
-                    _Start6.LostFocus += Start6_LostFocus;
-                    _Start6.KeyPress += Start6_KeyPress1;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Fri6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Fri6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Fri6 != null)
-                {
-                    _Fri6.CheckedChanged -= Fri6_CheckedChanged;
-                }
-
-                _Fri6 = value;
-                if (_Fri6 != null)
-                {
-                    _Fri6.CheckedChanged += Fri6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sun6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sun6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sun6 != null)
-                {
-                    _Sun6.CheckedChanged -= Sun6_CheckedChanged;
-                }
-
-                _Sun6 = value;
-                if (_Sun6 != null)
-                {
-                    _Sun6.CheckedChanged += Sun6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Mon6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Mon6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Mon6 != null)
-                {
-                    _Mon6.CheckedChanged -= Mon6_CheckedChanged;
-                }
-
-                _Mon6 = value;
-                if (_Mon6 != null)
-                {
-                    _Mon6.CheckedChanged += Mon6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Tue6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Tue6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Tue6 != null)
-                {
-                    _Tue6.CheckedChanged -= Tue6_CheckedChanged;
-                }
-
-                _Tue6 = value;
-                if (_Tue6 != null)
-                {
-                    _Tue6.CheckedChanged += Tue6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Wed6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Wed6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Wed6 != null)
-                {
-                    _Wed6.CheckedChanged -= Wed6_CheckedChanged;
-                }
-
-                _Wed6 = value;
-                if (_Wed6 != null)
-                {
-                    _Wed6.CheckedChanged += Wed6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Thu6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Thu6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Thu6 != null)
-                {
-                    _Thu6.CheckedChanged -= Thu6_CheckedChanged;
-                }
-
-                _Thu6 = value;
-                if (_Thu6 != null)
-                {
-                    _Thu6.CheckedChanged += Thu6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sat6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sat6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sat6 != null)
-                {
-                    _Sat6.CheckedChanged -= Sat6_CheckedChanged;
-                }
-
-                _Sat6 = value;
-                if (_Sat6 != null)
-                {
-                    _Sat6.CheckedChanged += Sat6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Hol6
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Hol6;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Hol6 != null)
-                {
-                    _Hol6.CheckedChanged -= Hol6_CheckedChanged;
-                }
-
-                _Hol6 = value;
-                if (_Hol6 != null)
-                {
-                    _Hol6.CheckedChanged += Hol6_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.TextBox End7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _End7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_End7 != null)
-                {
-                    _End7.LostFocus -= End7_LostFocus;
-                    _End7.KeyPress -= End7_KeyPress1;
-                }
-
-                _End7 = value;
-                if (_End7 != null)
-                {
-                    _End7.LostFocus += End7_LostFocus;
-                    _End7.KeyPress += End7_KeyPress1;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.TextBox Start7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Start7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Start7 != null)
-                {
-                    _Start7.LostFocus -= Start7_LostFocus;
-                    _Start7.KeyPress -= Start7_KeyPress1;
-                }
-
-                _Start7 = value;
-                if (_Start7 != null)
-                {
-                    _Start7.LostFocus += Start7_LostFocus;
-                    _Start7.KeyPress += Start7_KeyPress1;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Fri7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Fri7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Fri7 != null)
-                {
-                    _Fri7.CheckedChanged -= Fri7_CheckedChanged;
-                }
-
-                _Fri7 = value;
-                if (_Fri7 != null)
-                {
-                    _Fri7.CheckedChanged += Fri7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sun7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sun7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sun7 != null)
-                {
-                    _Sun7.CheckedChanged -= Sun7_CheckedChanged;
-                }
-
-                _Sun7 = value;
-                if (_Sun7 != null)
-                {
-                    _Sun7.CheckedChanged += Sun7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Mon7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Mon7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Mon7 != null)
-                {
-                    _Mon7.CheckedChanged -= Mon7_CheckedChanged;
-                }
-
-                _Mon7 = value;
-                if (_Mon7 != null)
-                {
-                    _Mon7.CheckedChanged += Mon7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Tue7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Tue7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Tue7 != null)
-                {
-                    _Tue7.CheckedChanged -= Tue7_CheckedChanged;
-                }
-
-                _Tue7 = value;
-                if (_Tue7 != null)
-                {
-                    _Tue7.CheckedChanged += Tue7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Wed7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Wed7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Wed7 != null)
-                {
-                    _Wed7.CheckedChanged -= Wed7_CheckedChanged;
-                }
-
-                _Wed7 = value;
-                if (_Wed7 != null)
-                {
-                    _Wed7.CheckedChanged += Wed7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Thu7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Thu7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Thu7 != null)
-                {
-                    _Thu7.CheckedChanged -= Thu7_CheckedChanged;
-                }
-
-                _Thu7 = value;
-                if (_Thu7 != null)
-                {
-                    _Thu7.CheckedChanged += Thu7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sat7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sat7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sat7 != null)
-                {
-                    _Sat7.CheckedChanged -= Sat7_CheckedChanged;
-                }
-
-                _Sat7 = value;
-                if (_Sat7 != null)
-                {
-                    _Sat7.CheckedChanged += Sat7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Hol7
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Hol7;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Hol7 != null)
-                {
-                    _Hol7.CheckedChanged -= Hol7_CheckedChanged;
-                }
-
-                _Hol7 = value;
-                if (_Hol7 != null)
-                {
-                    _Hol7.CheckedChanged += Hol7_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.TextBox End8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _End8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_End8 != null)
-                {
-                    _End8.LostFocus -= End8_LostFocus;
-                    _End8.KeyPress -= End8_KeyPress1;
-                }
-
-                _End8 = value;
-                if (_End8 != null)
-                {
-                    _End8.LostFocus += End8_LostFocus;
-                    _End8.KeyPress += End8_KeyPress1;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.TextBox Start8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Start8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Start8 != null)
-                {
-                    _Start8.LostFocus -= Start8_LostFocus;
-                    _Start8.KeyPress -= Start8_KeyPress1;
-                }
-
-                _Start8 = value;
-                if (_Start8 != null)
-                {
-                    _Start8.LostFocus += Start8_LostFocus;
-                    _Start8.KeyPress += Start8_KeyPress1;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Fri8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Fri8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Fri8 != null)
-                {
-                    _Fri8.CheckedChanged -= Fri8_CheckedChanged;
-                }
-
-                _Fri8 = value;
-                if (_Fri8 != null)
-                {
-                    _Fri8.CheckedChanged += Fri8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sun8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sun8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sun8 != null)
-                {
-                    _Sun8.CheckedChanged -= Sun8_CheckedChanged;
-                }
-
-                _Sun8 = value;
-                if (_Sun8 != null)
-                {
-                    _Sun8.CheckedChanged += Sun8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Mon8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Mon8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Mon8 != null)
-                {
-                    _Mon8.CheckedChanged -= Mon8_CheckedChanged;
-                }
-
-                _Mon8 = value;
-                if (_Mon8 != null)
-                {
-                    _Mon8.CheckedChanged += Mon8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Tue8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Tue8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Tue8 != null)
-                {
-                    _Tue8.CheckedChanged -= Tue8_CheckedChanged;
-                }
-
-                _Tue8 = value;
-                if (_Tue8 != null)
-                {
-                    _Tue8.CheckedChanged += Tue8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Wed8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Wed8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Wed8 != null)
-                {
-                    _Wed8.CheckedChanged -= Wed8_CheckedChanged;
-                }
-
-                _Wed8 = value;
-                if (_Wed8 != null)
-                {
-                    _Wed8.CheckedChanged += Wed8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Thu8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Thu8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Thu8 != null)
-                {
-                    _Thu8.CheckedChanged -= Thu8_CheckedChanged;
-                }
-
-                _Thu8 = value;
-                if (_Thu8 != null)
-                {
-                    _Thu8.CheckedChanged += Thu8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Sat8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Sat8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Sat8 != null)
-                {
-                    _Sat8.CheckedChanged -= Sat8_CheckedChanged;
-                }
-
-                _Sat8 = value;
-                if (_Sat8 != null)
-                {
-                    _Sat8.CheckedChanged += Sat8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.CheckBox Hol8
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Hol8;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Hol8 != null)
-                {
-                    _Hol8.CheckedChanged -= Hol8_CheckedChanged;
-                }
-
-                _Hol8 = value;
-                if (_Hol8 != null)
-                {
-                    _Hol8.CheckedChanged += Hol8_CheckedChanged;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.TextBox ScheduleName
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _ScheduleName;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_ScheduleName != null)
-                {
-                    _ScheduleName.KeyPress -= ScheduleName_KeyPress;
-                }
-
-                _ScheduleName = value;
-                if (_ScheduleName != null)
-                {
-                    _ScheduleName.KeyPress += ScheduleName_KeyPress;
-                }
-            }
-        }
-
-        internal global::System.Windows.Forms.Button Cancel
-        {
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            get
-            {
-                return _Cancel;
-            }
-
-            [global::System.Runtime.CompilerServices.MethodImpl(global::System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            set
-            {
-                if (_Cancel != null)
-                {
-                    _Cancel.Click -= CancelButton_Click;
-                }
-
-                _Cancel = value;
-                if (_Cancel != null)
-                {
-                    _Cancel.Click += CancelButton_Click;
-                }
-            }
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(EditSchedule));
+            this.GroupBox11.Controls.Add(this.CheckBox65);
+            this.GroupBox11.Controls.Add(this.CheckBox66);
+            this.GroupBox11.Controls.Add(this.CheckBox67);
+            this.GroupBox11.Controls.Add(this.CheckBox68);
+            this.GroupBox11.Controls.Add(this.CheckBox69);
+            this.GroupBox11.Controls.Add(this.CheckBox70);
+            this.GroupBox11.Controls.Add(this.CheckBox71);
+            this.GroupBox11.Controls.Add(this.CheckBox72);
+            this.GroupBox11.Location = new System.Drawing.Point(0, 48);
+            this.GroupBox11.Name = "GroupBox11";
+            this.GroupBox11.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox11.TabIndex = 160;
+            this.GroupBox11.TabStop = false;
+            this.CheckBox65.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox65.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox65.Name = "CheckBox65";
+            this.CheckBox65.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox65.TabIndex = 24;
+            this.CheckBox65.Text = "Fri";
+            this.CheckBox65.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox66.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox66.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox66.Name = "CheckBox66";
+            this.CheckBox66.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox66.TabIndex = 19;
+            this.CheckBox66.Text = "Sun";
+            this.CheckBox66.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox67.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox67.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox67.Name = "CheckBox67";
+            this.CheckBox67.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox67.TabIndex = 20;
+            this.CheckBox67.Text = "Mon";
+            this.CheckBox67.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox68.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox68.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox68.Name = "CheckBox68";
+            this.CheckBox68.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox68.TabIndex = 21;
+            this.CheckBox68.Text = "Tue";
+            this.CheckBox68.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox69.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox69.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox69.Name = "CheckBox69";
+            this.CheckBox69.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox69.TabIndex = 22;
+            this.CheckBox69.Text = "Wed";
+            this.CheckBox69.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox70.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox70.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox70.Name = "CheckBox70";
+            this.CheckBox70.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox70.TabIndex = 23;
+            this.CheckBox70.Text = "Thu";
+            this.CheckBox70.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox71.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox71.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox71.Name = "CheckBox71";
+            this.CheckBox71.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox71.TabIndex = 25;
+            this.CheckBox71.Text = "Sat";
+            this.CheckBox71.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox72.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox72.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox72.Name = "CheckBox72";
+            this.CheckBox72.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox72.TabIndex = 26;
+            this.CheckBox72.Text = "Holidays";
+            this.CheckBox72.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+
+            this._Fri6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Fri6.BackColor = System.Drawing.Color.Red;
+            this._Fri6.ForeColor = System.Drawing.Color.White;
+            this._Fri6.Location = new System.Drawing.Point(392, 16);
+            this._Fri6.Name = "_Fri6";
+            this._Fri6.Size = new System.Drawing.Size(40, 24);
+            this._Fri6.TabIndex = 24;
+            this._Fri6.Text = "Fri";
+            this._Fri6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Fri6.UseVisualStyleBackColor = false;
+            this._Sun6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sun6.BackColor = System.Drawing.Color.Red;
+            this._Sun6.ForeColor = System.Drawing.Color.White;
+            this._Sun6.Location = new System.Drawing.Point(192, 16);
+            this._Sun6.Name = "_Sun6";
+            this._Sun6.Size = new System.Drawing.Size(40, 24);
+            this._Sun6.TabIndex = 19;
+            this._Sun6.Text = "Sun";
+            this._Sun6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sun6.UseVisualStyleBackColor = false;
+            this._Mon6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Mon6.BackColor = System.Drawing.Color.Red;
+            this._Mon6.ForeColor = System.Drawing.Color.White;
+            this._Mon6.Location = new System.Drawing.Point(232, 16);
+            this._Mon6.Name = "_Mon6";
+            this._Mon6.Size = new System.Drawing.Size(40, 24);
+            this._Mon6.TabIndex = 20;
+            this._Mon6.Text = "Mon";
+            this._Mon6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Mon6.UseVisualStyleBackColor = false;
+            this._Tue6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Tue6.BackColor = System.Drawing.Color.Red;
+            this._Tue6.ForeColor = System.Drawing.Color.White;
+            this._Tue6.Location = new System.Drawing.Point(272, 16);
+            this._Tue6.Name = "_Tue6";
+            this._Tue6.Size = new System.Drawing.Size(40, 24);
+            this._Tue6.TabIndex = 21;
+            this._Tue6.Text = "Tue";
+            this._Tue6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Tue6.UseVisualStyleBackColor = false;
+            this._Wed6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Wed6.BackColor = System.Drawing.Color.Red;
+            this._Wed6.ForeColor = System.Drawing.Color.White;
+            this._Wed6.Location = new System.Drawing.Point(312, 16);
+            this._Wed6.Name = "_Wed6";
+            this._Wed6.Size = new System.Drawing.Size(40, 24);
+            this._Wed6.TabIndex = 22;
+            this._Wed6.Text = "Wed";
+            this._Wed6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Wed6.UseVisualStyleBackColor = false;
+            this._Thu6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Thu6.BackColor = System.Drawing.Color.Red;
+            this._Thu6.ForeColor = System.Drawing.Color.White;
+            this._Thu6.Location = new System.Drawing.Point(352, 16);
+            this._Thu6.Name = "_Thu6";
+            this._Thu6.Size = new System.Drawing.Size(40, 24);
+            this._Thu6.TabIndex = 23;
+            this._Thu6.Text = "Thu";
+            this._Thu6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Thu6.UseVisualStyleBackColor = false;
+            this._Sat6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sat6.BackColor = System.Drawing.Color.Red;
+            this._Sat6.ForeColor = System.Drawing.Color.White;
+            this._Sat6.Location = new System.Drawing.Point(432, 16);
+            this._Sat6.Name = "_Sat6";
+            this._Sat6.Size = new System.Drawing.Size(40, 24);
+            this._Sat6.TabIndex = 25;
+            this._Sat6.Text = "Sat";
+            this._Sat6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sat6.UseVisualStyleBackColor = false;
+            this._Hol6.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Hol6.BackColor = System.Drawing.Color.Red;
+            this._Hol6.ForeColor = System.Drawing.Color.White;
+            this._Hol6.Location = new System.Drawing.Point(472, 16);
+            this._Hol6.Name = "_Hol6";
+            this._Hol6.Size = new System.Drawing.Size(64, 24);
+            this._Hol6.TabIndex = 26;
+            this._Hol6.Text = "Holidays";
+            this._Hol6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Hol6.UseVisualStyleBackColor = false;
+
+            this.GroupBox9.Controls.Add(this.CheckBox49);
+            this.GroupBox9.Controls.Add(this.CheckBox50);
+            this.GroupBox9.Controls.Add(this.CheckBox51);
+            this.GroupBox9.Controls.Add(this.CheckBox52);
+            this.GroupBox9.Controls.Add(this.CheckBox53);
+            this.GroupBox9.Controls.Add(this.CheckBox54);
+            this.GroupBox9.Controls.Add(this.CheckBox55);
+            this.GroupBox9.Controls.Add(this.CheckBox56);
+            this.GroupBox9.Location = new System.Drawing.Point(0, 48);
+            this.GroupBox9.Name = "GroupBox9";
+            this.GroupBox9.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox9.TabIndex = 160;
+            this.GroupBox9.TabStop = false;
+            this.CheckBox49.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox49.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox49.Name = "CheckBox49";
+            this.CheckBox49.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox49.TabIndex = 24;
+            this.CheckBox49.Text = "Fri";
+            this.CheckBox49.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox50.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox50.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox50.Name = "CheckBox50";
+            this.CheckBox50.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox50.TabIndex = 19;
+            this.CheckBox50.Text = "Sun";
+            this.CheckBox50.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox51.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox51.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox51.Name = "CheckBox51";
+            this.CheckBox51.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox51.TabIndex = 20;
+            this.CheckBox51.Text = "Mon";
+            this.CheckBox51.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox52.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox52.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox52.Name = "CheckBox52";
+            this.CheckBox52.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox52.TabIndex = 21;
+            this.CheckBox52.Text = "Tue";
+            this.CheckBox52.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox53.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox53.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox53.Name = "CheckBox53";
+            this.CheckBox53.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox53.TabIndex = 22;
+            this.CheckBox53.Text = "Wed";
+            this.CheckBox53.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox54.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox54.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox54.Name = "CheckBox54";
+            this.CheckBox54.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox54.TabIndex = 23;
+            this.CheckBox54.Text = "Thu";
+            this.CheckBox54.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox55.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox55.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox55.Name = "CheckBox55";
+            this.CheckBox55.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox55.TabIndex = 25;
+            this.CheckBox55.Text = "Sat";
+            this.CheckBox55.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox56.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox56.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox56.Name = "CheckBox56";
+            this.CheckBox56.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox56.TabIndex = 26;
+            this.CheckBox56.Text = "Holidays";
+            this.CheckBox56.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox57.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox57.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox57.Name = "CheckBox57";
+            this.CheckBox57.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox57.TabIndex = 24;
+            this.CheckBox57.Text = "Fri";
+            this.CheckBox57.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox58.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox58.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox58.Name = "CheckBox58";
+            this.CheckBox58.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox58.TabIndex = 19;
+            this.CheckBox58.Text = "Sun";
+            this.CheckBox58.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox59.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox59.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox59.Name = "CheckBox59";
+            this.CheckBox59.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox59.TabIndex = 20;
+            this.CheckBox59.Text = "Mon";
+            this.CheckBox59.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox60.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox60.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox60.Name = "CheckBox60";
+            this.CheckBox60.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox60.TabIndex = 21;
+            this.CheckBox60.Text = "Tue";
+            this.CheckBox60.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox61.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox61.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox61.Name = "CheckBox61";
+            this.CheckBox61.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox61.TabIndex = 22;
+            this.CheckBox61.Text = "Wed";
+            this.CheckBox61.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox62.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox62.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox62.Name = "CheckBox62";
+            this.CheckBox62.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox62.TabIndex = 23;
+            this.CheckBox62.Text = "Thu";
+            this.CheckBox62.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox63.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox63.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox63.Name = "CheckBox63";
+            this.CheckBox63.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox63.TabIndex = 25;
+            this.CheckBox63.Text = "Sat";
+            this.CheckBox63.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox64.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox64.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox64.Name = "CheckBox64";
+            this.CheckBox64.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox64.TabIndex = 26;
+            this.CheckBox64.Text = "Holidays";
+            this.CheckBox64.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.GroupBox7.Controls.Add(this.CheckBox33);
+            this.GroupBox7.Controls.Add(this.CheckBox34);
+            this.GroupBox7.Controls.Add(this.CheckBox35);
+            this.GroupBox7.Controls.Add(this.CheckBox36);
+            this.GroupBox7.Controls.Add(this.CheckBox37);
+            this.GroupBox7.Controls.Add(this.CheckBox38);
+            this.GroupBox7.Controls.Add(this.CheckBox39);
+            this.GroupBox7.Controls.Add(this.CheckBox40);
+            this.GroupBox7.Location = new System.Drawing.Point(0, 48);
+            this.GroupBox7.Name = "GroupBox7";
+            this.GroupBox7.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox7.TabIndex = 160;
+            this.GroupBox7.TabStop = false;
+            this.CheckBox33.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox33.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox33.Name = "CheckBox33";
+            this.CheckBox33.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox33.TabIndex = 24;
+            this.CheckBox33.Text = "Fri";
+            this.CheckBox33.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox34.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox34.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox34.Name = "CheckBox34";
+            this.CheckBox34.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox34.TabIndex = 19;
+            this.CheckBox34.Text = "Sun";
+            this.CheckBox34.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox35.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox35.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox35.Name = "CheckBox35";
+            this.CheckBox35.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox35.TabIndex = 20;
+            this.CheckBox35.Text = "Mon";
+            this.CheckBox35.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox36.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox36.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox36.Name = "CheckBox36";
+            this.CheckBox36.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox36.TabIndex = 21;
+            this.CheckBox36.Text = "Tue";
+            this.CheckBox36.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox37.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox37.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox37.Name = "CheckBox37";
+            this.CheckBox37.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox37.TabIndex = 22;
+            this.CheckBox37.Text = "Wed";
+            this.CheckBox37.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox38.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox38.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox38.Name = "CheckBox38";
+            this.CheckBox38.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox38.TabIndex = 23;
+            this.CheckBox38.Text = "Thu";
+            this.CheckBox38.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox39.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox39.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox39.Name = "CheckBox39";
+            this.CheckBox39.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox39.TabIndex = 25;
+            this.CheckBox39.Text = "Sat";
+            this.CheckBox39.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox40.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox40.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox40.Name = "CheckBox40";
+            this.CheckBox40.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox40.TabIndex = 26;
+            this.CheckBox40.Text = "Holidays";
+            this.CheckBox40.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox41.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox41.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox41.Name = "CheckBox41";
+            this.CheckBox41.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox41.TabIndex = 24;
+            this.CheckBox41.Text = "Fri";
+            this.CheckBox41.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox42.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox42.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox42.Name = "CheckBox42";
+            this.CheckBox42.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox42.TabIndex = 19;
+            this.CheckBox42.Text = "Sun";
+            this.CheckBox42.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox43.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox43.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox43.Name = "CheckBox43";
+            this.CheckBox43.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox43.TabIndex = 20;
+            this.CheckBox43.Text = "Mon";
+            this.CheckBox43.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox44.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox44.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox44.Name = "CheckBox44";
+            this.CheckBox44.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox44.TabIndex = 21;
+            this.CheckBox44.Text = "Tue";
+            this.CheckBox44.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox45.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox45.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox45.Name = "CheckBox45";
+            this.CheckBox45.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox45.TabIndex = 22;
+            this.CheckBox45.Text = "Wed";
+            this.CheckBox45.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox46.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox46.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox46.Name = "CheckBox46";
+            this.CheckBox46.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox46.TabIndex = 23;
+            this.CheckBox46.Text = "Thu";
+            this.CheckBox46.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox47.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox47.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox47.Name = "CheckBox47";
+            this.CheckBox47.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox47.TabIndex = 25;
+            this.CheckBox47.Text = "Sat";
+            this.CheckBox47.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox48.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox48.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox48.Name = "CheckBox48";
+            this.CheckBox48.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox48.TabIndex = 26;
+            this.CheckBox48.Text = "Holidays";
+            this.CheckBox48.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+
+            this._End7.Location = new System.Drawing.Point(152, 344);
+            this._End7.MaxLength = 4;
+            this._End7.Name = "_End7";
+            this._End7.Size = new System.Drawing.Size(48, 20);
+            this._End7.TabIndex = 196;
+            this._Start7.Location = new System.Drawing.Point(88, 344);
+            this._Start7.MaxLength = 4;
+            this._Start7.Name = "_Start7";
+            this._Start7.Size = new System.Drawing.Size(48, 20);
+            this._Start7.TabIndex = 195;
+            this.Label2.Location = new System.Drawing.Point(24, 344);
+            this.Label2.Name = "Label2";
+            this.Label2.Size = new System.Drawing.Size(56, 24);
+            this.Label2.TabIndex = 197;
+            this.Label2.Text = "Interval 7:";
+            this.Label2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.GroupBox4.Controls.Add(this.GroupBox5);
+            this.GroupBox4.Controls.Add(this._Fri7);
+            this.GroupBox4.Controls.Add(this._Sun7);
+            this.GroupBox4.Controls.Add(this._Mon7);
+            this.GroupBox4.Controls.Add(this._Tue7);
+            this.GroupBox4.Controls.Add(this._Wed7);
+            this.GroupBox4.Controls.Add(this._Thu7);
+            this.GroupBox4.Controls.Add(this._Sat7);
+            this.GroupBox4.Controls.Add(this._Hol7);
+            this.GroupBox4.Location = new System.Drawing.Point(16, 328);
+            this.GroupBox4.Name = "GroupBox4";
+            this.GroupBox4.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox4.TabIndex = 198;
+            this.GroupBox4.TabStop = false;
+            this.GroupBox5.Controls.Add(this.CheckBox17);
+            this.GroupBox5.Controls.Add(this.CheckBox18);
+            this.GroupBox5.Controls.Add(this.CheckBox19);
+            this.GroupBox5.Controls.Add(this.CheckBox20);
+            this.GroupBox5.Controls.Add(this.CheckBox21);
+            this.GroupBox5.Controls.Add(this.CheckBox22);
+            this.GroupBox5.Controls.Add(this.CheckBox23);
+            this.GroupBox5.Controls.Add(this.CheckBox24);
+            this.GroupBox5.Location = new System.Drawing.Point(0, 48);
+            this.GroupBox5.Name = "GroupBox5";
+            this.GroupBox5.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox5.TabIndex = 160;
+            this.GroupBox5.TabStop = false;
+            this.CheckBox17.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox17.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox17.Name = "CheckBox17";
+            this.CheckBox17.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox17.TabIndex = 24;
+            this.CheckBox17.Text = "Fri";
+            this.CheckBox17.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox18.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox18.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox18.Name = "CheckBox18";
+            this.CheckBox18.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox18.TabIndex = 19;
+            this.CheckBox18.Text = "Sun";
+            this.CheckBox18.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox19.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox19.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox19.Name = "CheckBox19";
+            this.CheckBox19.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox19.TabIndex = 20;
+            this.CheckBox19.Text = "Mon";
+            this.CheckBox19.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox20.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox20.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox20.Name = "CheckBox20";
+            this.CheckBox20.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox20.TabIndex = 21;
+            this.CheckBox20.Text = "Tue";
+            this.CheckBox20.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox21.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox21.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox21.Name = "CheckBox21";
+            this.CheckBox21.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox21.TabIndex = 22;
+            this.CheckBox21.Text = "Wed";
+            this.CheckBox21.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox22.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox22.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox22.Name = "CheckBox22";
+            this.CheckBox22.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox22.TabIndex = 23;
+            this.CheckBox22.Text = "Thu";
+            this.CheckBox22.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox23.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox23.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox23.Name = "CheckBox23";
+            this.CheckBox23.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox23.TabIndex = 25;
+            this.CheckBox23.Text = "Sat";
+            this.CheckBox23.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox24.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox24.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox24.Name = "CheckBox24";
+            this.CheckBox24.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox24.TabIndex = 26;
+            this.CheckBox24.Text = "Holidays";
+            this.CheckBox24.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+
+            this._Fri7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Fri7.BackColor = System.Drawing.Color.Red;
+            this._Fri7.ForeColor = System.Drawing.Color.White;
+            this._Fri7.Location = new System.Drawing.Point(392, 16);
+            this._Fri7.Name = "_Fri7";
+            this._Fri7.Size = new System.Drawing.Size(40, 24);
+            this._Fri7.TabIndex = 24;
+            this._Fri7.Text = "Fri";
+            this._Fri7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Fri7.UseVisualStyleBackColor = false;
+            this._Sun7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sun7.BackColor = System.Drawing.Color.Red;
+            this._Sun7.ForeColor = System.Drawing.Color.White;
+            this._Sun7.Location = new System.Drawing.Point(192, 16);
+            this._Sun7.Name = "_Sun7";
+            this._Sun7.Size = new System.Drawing.Size(40, 24);
+            this._Sun7.TabIndex = 19;
+            this._Sun7.Text = "Sun";
+            this._Sun7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sun7.UseVisualStyleBackColor = false;
+            this._Mon7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Mon7.BackColor = System.Drawing.Color.Red;
+            this._Mon7.ForeColor = System.Drawing.Color.White;
+            this._Mon7.Location = new System.Drawing.Point(232, 16);
+            this._Mon7.Name = "_Mon7";
+            this._Mon7.Size = new System.Drawing.Size(40, 24);
+            this._Mon7.TabIndex = 20;
+            this._Mon7.Text = "Mon";
+            this._Mon7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Mon7.UseVisualStyleBackColor = false;
+            this._Tue7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Tue7.BackColor = System.Drawing.Color.Red;
+            this._Tue7.ForeColor = System.Drawing.Color.White;
+            this._Tue7.Location = new System.Drawing.Point(272, 16);
+            this._Tue7.Name = "_Tue7";
+            this._Tue7.Size = new System.Drawing.Size(40, 24);
+            this._Tue7.TabIndex = 21;
+            this._Tue7.Text = "Tue";
+            this._Tue7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Tue7.UseVisualStyleBackColor = false;
+            this._Wed7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Wed7.BackColor = System.Drawing.Color.Red;
+            this._Wed7.ForeColor = System.Drawing.Color.White;
+            this._Wed7.Location = new System.Drawing.Point(312, 16);
+            this._Wed7.Name = "_Wed7";
+            this._Wed7.Size = new System.Drawing.Size(40, 24);
+            this._Wed7.TabIndex = 22;
+            this._Wed7.Text = "Wed";
+            this._Wed7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Wed7.UseVisualStyleBackColor = false;
+            this._Thu7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Thu7.BackColor = System.Drawing.Color.Red;
+            this._Thu7.ForeColor = System.Drawing.Color.White;
+            this._Thu7.Location = new System.Drawing.Point(352, 16);
+            this._Thu7.Name = "_Thu7";
+            this._Thu7.Size = new System.Drawing.Size(40, 24);
+            this._Thu7.TabIndex = 23;
+            this._Thu7.Text = "Thu";
+            this._Thu7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Thu7.UseVisualStyleBackColor = false;
+            this._Sat7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sat7.BackColor = System.Drawing.Color.Red;
+            this._Sat7.ForeColor = System.Drawing.Color.White;
+            this._Sat7.Location = new System.Drawing.Point(432, 16);
+            this._Sat7.Name = "_Sat7";
+            this._Sat7.Size = new System.Drawing.Size(40, 24);
+            this._Sat7.TabIndex = 25;
+            this._Sat7.Text = "Sat";
+            this._Sat7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sat7.UseVisualStyleBackColor = false;
+            this._Hol7.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Hol7.BackColor = System.Drawing.Color.Red;
+            this._Hol7.ForeColor = System.Drawing.Color.White;
+            this._Hol7.Location = new System.Drawing.Point(472, 16);
+            this._Hol7.Name = "_Hol7";
+            this._Hol7.Size = new System.Drawing.Size(64, 24);
+            this._Hol7.TabIndex = 26;
+            this._Hol7.Text = "Holidays";
+            this._Hol7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Hol7.UseVisualStyleBackColor = false;
+
+            this._End8.Location = new System.Drawing.Point(152, 384);
+            this._End8.MaxLength = 4;
+            this._End8.Name = "_End8";
+            this._End8.Size = new System.Drawing.Size(48, 20);
+            this._End8.TabIndex = 191;
+            this._Start8.Location = new System.Drawing.Point(88, 384);
+            this._Start8.MaxLength = 4;
+            this._Start8.Name = "_Start8";
+            this._Start8.Size = new System.Drawing.Size(48, 20);
+            this._Start8.TabIndex = 190;
+            this.Label1.Location = new System.Drawing.Point(24, 384);
+            this.Label1.Name = "Label1";
+            this.Label1.Size = new System.Drawing.Size(56, 24);
+            this.Label1.TabIndex = 193;
+            this.Label1.Text = "Interval 8:";
+            this.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.GroupBox1.Controls.Add(this.GroupBox3);
+            this.GroupBox1.Controls.Add(this._Fri8);
+            this.GroupBox1.Controls.Add(this._Sun8);
+            this.GroupBox1.Controls.Add(this._Mon8);
+            this.GroupBox1.Controls.Add(this._Tue8);
+            this.GroupBox1.Controls.Add(this._Wed8);
+            this.GroupBox1.Controls.Add(this._Thu8);
+            this.GroupBox1.Controls.Add(this._Sat8);
+            this.GroupBox1.Controls.Add(this._Hol8);
+            this.GroupBox1.Location = new System.Drawing.Point(16, 368);
+            this.GroupBox1.Name = "GroupBox1";
+            this.GroupBox1.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox1.TabIndex = 194;
+            this.GroupBox1.TabStop = false;
+            this.GroupBox3.Controls.Add(this.CheckBox9);
+            this.GroupBox3.Controls.Add(this.CheckBox10);
+            this.GroupBox3.Controls.Add(this.CheckBox11);
+            this.GroupBox3.Controls.Add(this.CheckBox12);
+            this.GroupBox3.Controls.Add(this.CheckBox13);
+            this.GroupBox3.Controls.Add(this.CheckBox14);
+            this.GroupBox3.Controls.Add(this.CheckBox15);
+            this.GroupBox3.Controls.Add(this.CheckBox16);
+            this.GroupBox3.Location = new System.Drawing.Point(0, 48);
+            this.GroupBox3.Name = "GroupBox3";
+            this.GroupBox3.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox3.TabIndex = 160;
+            this.GroupBox3.TabStop = false;
+            this.CheckBox9.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox9.Location = new System.Drawing.Point(392, 16);
+            this.CheckBox9.Name = "CheckBox9";
+            this.CheckBox9.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox9.TabIndex = 24;
+            this.CheckBox9.Text = "Fri";
+            this.CheckBox9.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox10.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox10.Location = new System.Drawing.Point(192, 16);
+            this.CheckBox10.Name = "CheckBox10";
+            this.CheckBox10.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox10.TabIndex = 19;
+            this.CheckBox10.Text = "Sun";
+            this.CheckBox10.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox11.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox11.Location = new System.Drawing.Point(232, 16);
+            this.CheckBox11.Name = "CheckBox11";
+            this.CheckBox11.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox11.TabIndex = 20;
+            this.CheckBox11.Text = "Mon";
+            this.CheckBox11.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox12.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox12.Location = new System.Drawing.Point(272, 16);
+            this.CheckBox12.Name = "CheckBox12";
+            this.CheckBox12.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox12.TabIndex = 21;
+            this.CheckBox12.Text = "Tue";
+            this.CheckBox12.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox13.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox13.Location = new System.Drawing.Point(312, 16);
+            this.CheckBox13.Name = "CheckBox13";
+            this.CheckBox13.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox13.TabIndex = 22;
+            this.CheckBox13.Text = "Wed";
+            this.CheckBox13.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox14.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox14.Location = new System.Drawing.Point(352, 16);
+            this.CheckBox14.Name = "CheckBox14";
+            this.CheckBox14.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox14.TabIndex = 23;
+            this.CheckBox14.Text = "Thu";
+            this.CheckBox14.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox15.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox15.Location = new System.Drawing.Point(432, 16);
+            this.CheckBox15.Name = "CheckBox15";
+            this.CheckBox15.Size = new System.Drawing.Size(40, 24);
+            this.CheckBox15.TabIndex = 25;
+            this.CheckBox15.Text = "Sat";
+            this.CheckBox15.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this.CheckBox16.Appearance = System.Windows.Forms.Appearance.Button;
+            this.CheckBox16.Location = new System.Drawing.Point(472, 16);
+            this.CheckBox16.Name = "CheckBox16";
+            this.CheckBox16.Size = new System.Drawing.Size(56, 24);
+            this.CheckBox16.TabIndex = 26;
+            this.CheckBox16.Text = "Holidays";
+            this.CheckBox16.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+
+            this._Fri8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Fri8.BackColor = System.Drawing.Color.Red;
+            this._Fri8.ForeColor = System.Drawing.Color.White;
+            this._Fri8.Location = new System.Drawing.Point(392, 16);
+            this._Fri8.Name = "_Fri8";
+            this._Fri8.Size = new System.Drawing.Size(40, 24);
+            this._Fri8.TabIndex = 24;
+            this._Fri8.Text = "Fri";
+            this._Fri8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Fri8.UseVisualStyleBackColor = false;
+            this._Sun8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sun8.BackColor = System.Drawing.Color.Red;
+            this._Sun8.ForeColor = System.Drawing.Color.White;
+            this._Sun8.Location = new System.Drawing.Point(192, 16);
+            this._Sun8.Name = "_Sun8";
+            this._Sun8.Size = new System.Drawing.Size(40, 24);
+            this._Sun8.TabIndex = 19;
+            this._Sun8.Text = "Sun";
+            this._Sun8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sun8.UseVisualStyleBackColor = false;
+            this._Mon8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Mon8.BackColor = System.Drawing.Color.Red;
+            this._Mon8.ForeColor = System.Drawing.Color.White;
+            this._Mon8.Location = new System.Drawing.Point(232, 16);
+            this._Mon8.Name = "_Mon8";
+            this._Mon8.Size = new System.Drawing.Size(40, 24);
+            this._Mon8.TabIndex = 20;
+            this._Mon8.Text = "Mon";
+            this._Mon8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Mon8.UseVisualStyleBackColor = false;
+            this._Tue8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Tue8.BackColor = System.Drawing.Color.Red;
+            this._Tue8.ForeColor = System.Drawing.Color.White;
+            this._Tue8.Location = new System.Drawing.Point(272, 16);
+            this._Tue8.Name = "_Tue8";
+            this._Tue8.Size = new System.Drawing.Size(40, 24);
+            this._Tue8.TabIndex = 21;
+            this._Tue8.Text = "Tue";
+            this._Tue8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Tue8.UseVisualStyleBackColor = false;
+            this._Wed8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Wed8.BackColor = System.Drawing.Color.Red;
+            this._Wed8.ForeColor = System.Drawing.Color.White;
+            this._Wed8.Location = new System.Drawing.Point(312, 16);
+            this._Wed8.Name = "_Wed8";
+            this._Wed8.Size = new System.Drawing.Size(40, 24);
+            this._Wed8.TabIndex = 22;
+            this._Wed8.Text = "Wed";
+            this._Wed8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Wed8.UseVisualStyleBackColor = false;
+            this._Thu8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Thu8.BackColor = System.Drawing.Color.Red;
+            this._Thu8.ForeColor = System.Drawing.Color.White;
+            this._Thu8.Location = new System.Drawing.Point(352, 16);
+            this._Thu8.Name = "_Thu8";
+            this._Thu8.Size = new System.Drawing.Size(40, 24);
+            this._Thu8.TabIndex = 23;
+            this._Thu8.Text = "Thu";
+            this._Thu8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Thu8.UseVisualStyleBackColor = false;
+            this._Sat8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Sat8.BackColor = System.Drawing.Color.Red;
+            this._Sat8.ForeColor = System.Drawing.Color.White;
+            this._Sat8.Location = new System.Drawing.Point(432, 16);
+            this._Sat8.Name = "_Sat8";
+            this._Sat8.Size = new System.Drawing.Size(40, 24);
+            this._Sat8.TabIndex = 25;
+            this._Sat8.Text = "Sat";
+            this._Sat8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Sat8.UseVisualStyleBackColor = false;
+            this._Hol8.Appearance = System.Windows.Forms.Appearance.Button;
+            this._Hol8.BackColor = System.Drawing.Color.Red;
+            this._Hol8.ForeColor = System.Drawing.Color.White;
+            this._Hol8.Location = new System.Drawing.Point(472, 16);
+            this._Hol8.Name = "_Hol8";
+            this._Hol8.Size = new System.Drawing.Size(64, 24);
+            this._Hol8.TabIndex = 26;
+            this._Hol8.Text = "Holidays";
+            this._Hol8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+            this._Hol8.UseVisualStyleBackColor = false;
+            this.GroupBox42.Controls.Add(this.DescriptionLabel);
+            this.GroupBox42.Controls.Add(this._ScheduleName);
+            this.GroupBox42.Location = new System.Drawing.Point(16, 8);
+            this.GroupBox42.Name = "GroupBox42";
+            this.GroupBox42.Size = new System.Drawing.Size(544, 48);
+            this.GroupBox42.TabIndex = 225;
+            this.GroupBox42.TabStop = false;
+            this.DescriptionLabel.ImageAlign = System.Drawing.ContentAlignment.TopLeft;
+            this.DescriptionLabel.Location = new System.Drawing.Point(8, 16);
+            this.DescriptionLabel.Name = "DescriptionLabel";
+            this.DescriptionLabel.Size = new System.Drawing.Size(104, 24);
+            this.DescriptionLabel.TabIndex = 226;
+            this.DescriptionLabel.Text = "Name of Schedule:";
+            this.DescriptionLabel.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
+            this._ScheduleName.Location = new System.Drawing.Point(112, 16);
+            this._ScheduleName.Name = "_ScheduleName";
+            this._ScheduleName.Size = new System.Drawing.Size(240, 20);
+            this._ScheduleName.TabIndex = 226;
+
+            this._Cancel.Location = new System.Drawing.Point(400, 432);
+            this._Cancel.Name = "_Cancel";
+            this._Cancel.Size = new System.Drawing.Size(80, 24);
+            this._Cancel.TabIndex = 242;
+            this._Cancel.Text = "Cancel";
+            this.Label24.Location = new System.Drawing.Point(24, 427);
+            this.Label24.Name = "Label24";
+            this.Label24.Size = new System.Drawing.Size(189, 19);
+            this.Label24.TabIndex = 243;
+            this.Label24.Text = "Interval Times are in 24-Hour Format";
+            this.Label24.TextAlign = System.Drawing.ContentAlignment.BottomCenter;
+            this.AcceptButton = this._OKButton;
+            this.AutoScaleBaseSize = new System.Drawing.Size(5, 13);
+            this.ClientSize = new System.Drawing.Size(578, 471);
+            this.ControlBox = false;
+            this.Controls.Add(this.Label24);
+            this.Controls.Add(this._Cancel);
+            this.Controls.Add(this.GroupBox42);
+            this.Controls.Add(this.GroupBox2);
+            this.Controls.Add(this._End1);
+            this.Controls.Add(this._Start1);
+            this.Controls.Add(this._End2);
+            this.Controls.Add(this._Start2);
+            this.Controls.Add(this._End3);
+            this.Controls.Add(this._Start3);
+            this.Controls.Add(this._End4);
+            this.Controls.Add(this._Start4);
+            this.Controls.Add(this._End5);
+            this.Controls.Add(this._Start5);
+            this.Controls.Add(this._End6);
+            this.Controls.Add(this._Start6);
+            this.Controls.Add(this._End7);
+            this.Controls.Add(this._Start7);
+            this.Controls.Add(this._End8);
+            this.Controls.Add(this._Start8);
+            this.Controls.Add(this.Label21);
+            this.Controls.Add(this.GroupBox36);
+            this.Controls.Add(this.Label18);
+            this.Controls.Add(this.GroupBox30);
+            this.Controls.Add(this.Label15);
+            this.Controls.Add(this.GroupBox24);
+            this.Controls.Add(this.Label12);
+            this.Controls.Add(this.GroupBox18);
+            this.Controls.Add(this.Label7);
+            this.Controls.Add(this.GroupBox12);
+            this.Controls.Add(this.Label3);
+            this.Controls.Add(this.GroupBox6);
+            this.Controls.Add(this.Label2);
+            this.Controls.Add(this.GroupBox4);
+            this.Controls.Add(this.Label1);
+            this.Controls.Add(this.GroupBox1);
+            this.Controls.Add(this._OKButton);
+            this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
+            this.Icon = (System.Drawing.Icon)resources.GetObject("$this.Icon");
+            this.Name = "EditSchedule";
+            this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
+            this.Text = "Edit Schedule";
+            this.GroupBox2.ResumeLayout(false);
+            this.GroupBox36.ResumeLayout(false);
+            this.GroupBox36.PerformLayout();
+            this.GroupBox37.ResumeLayout(false);
+            this.GroupBox37.PerformLayout();
+            this.GroupBox38.ResumeLayout(false);
+            this.GroupBox39.ResumeLayout(false);
+            this.GroupBox40.ResumeLayout(false);
+            this.GroupBox41.ResumeLayout(false);
+            this.GroupBox30.ResumeLayout(false);
+            this.GroupBox30.PerformLayout();
+            this.GroupBox31.ResumeLayout(false);
+            this.GroupBox31.PerformLayout();
+            this.GroupBox32.ResumeLayout(false);
+            this.GroupBox33.ResumeLayout(false);
+            this.GroupBox34.ResumeLayout(false);
+            this.GroupBox35.ResumeLayout(false);
+            this.GroupBox24.ResumeLayout(false);
+            this.GroupBox24.PerformLayout();
+            this.GroupBox25.ResumeLayout(false);
+            this.GroupBox25.PerformLayout();
+            this.GroupBox26.ResumeLayout(false);
+            this.GroupBox27.ResumeLayout(false);
+            this.GroupBox28.ResumeLayout(false);
+            this.GroupBox29.ResumeLayout(false);
+            this.GroupBox18.ResumeLayout(false);
+            this.GroupBox18.PerformLayout();
+            this.GroupBox19.ResumeLayout(false);
+            this.GroupBox19.PerformLayout();
+            this.GroupBox20.ResumeLayout(false);
+            this.GroupBox21.ResumeLayout(false);
+            this.GroupBox22.ResumeLayout(false);
+            this.GroupBox23.ResumeLayout(false);
+            this.GroupBox12.ResumeLayout(false);
+            this.GroupBox12.PerformLayout();
+            this.GroupBox13.ResumeLayout(false);
+            this.GroupBox13.PerformLayout();
+            this.GroupBox14.ResumeLayout(false);
+            this.GroupBox15.ResumeLayout(false);
+            this.GroupBox16.ResumeLayout(false);
+            this.GroupBox17.ResumeLayout(false);
+            this.GroupBox6.ResumeLayout(false);
+            this.GroupBox6.PerformLayout();
+            this.GroupBox8.ResumeLayout(false);
+            this.GroupBox8.PerformLayout();
+            this.GroupBox10.ResumeLayout(false);
+            this.GroupBox11.ResumeLayout(false);
+            this.GroupBox9.ResumeLayout(false);
+            this.GroupBox7.ResumeLayout(false);
+            this.GroupBox4.ResumeLayout(false);
+            this.GroupBox5.ResumeLayout(false);
+            this.GroupBox1.ResumeLayout(false);
+            this.GroupBox3.ResumeLayout(false);
+            this.GroupBox42.ResumeLayout(false);
+            this.GroupBox42.PerformLayout();
+            this.ResumeLayout(false);
+            this.PerformLayout();
         }
     }
 }
