@@ -724,7 +724,7 @@ namespace DalvaNix
 		/// Any mouse movement over the form resets the shared inactivity counter, so time spent
 		/// editing here does not count as idle time.
 		/// </summary>
-		private void AddSchedule_MouseMove(object sender, MouseEventArgs e)
+		private void EditSchedule_MouseMove(object sender, MouseEventArgs e)
 		{
 			Global.InactivityTimer = 0;
 		}

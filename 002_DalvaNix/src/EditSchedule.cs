@@ -470,7 +470,7 @@ namespace DalvaNix
             // One constructor call attaches each handler once, and they are not wrapped in a
             // property, so they stay attached for the form's lifetime.
             this.Load += EditSchedule_Load;
-            this.MouseMove += AddSchedule_MouseMove;
+            this.MouseMove += EditSchedule_MouseMove;
 
             ////This call is required by the Windows Form Designer.
             InitializeComponent();
