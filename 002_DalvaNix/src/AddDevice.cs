@@ -466,7 +466,7 @@ namespace DalvaNix
             {
                 string deviceID;
                 var serverAccess = new ServerDataAccess();
-                deviceID = serverAccess.AddDeviceToDatabase(DeviceType.Text.Trim(), this.DeviceTypeNumber, IPName.Text.ToString().Trim(), this.Port.Text.ToString(), (!this.UseEncrypted.Checked | !this.UseEncrypted.Visible) ? "" : this.EncryptionPassword.Text.ToString().Trim());
+                deviceID = serverAccess.AddDeviceToDatabase(DeviceType.Text.Trim(), this.DeviceTypeNumber, IPName.Text.Trim(), this.Port.Text, (!this.UseEncrypted.Checked | !this.UseEncrypted.Visible) ? "" : this.EncryptionPassword.Text.Trim());
                 var serverComm = new ServerCommunications();
 
                 // Logging and the contact command depend on the type ID. "8" uses Log2 and LOW

@@ -332,9 +332,7 @@ namespace DalvaNix
 				// Populate the CSV column names
 				for (int col = 0; col < CSVDataTable.Columns.Count; col++)
 				{
-					string str = (string)CSVDataTable.Columns[col].ColumnName.ToString();
-
-					dataGridView1.Rows.Add(new object[] { str });
+					dataGridView1.Rows.Add(new object[] { CSVDataTable.Columns[col].ColumnName });
 				}
 
 				// Populate default combobox fields

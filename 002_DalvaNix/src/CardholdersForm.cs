@@ -2078,7 +2078,7 @@ namespace DalvaNix
 
                         // New 
                         case 1:
-                    EditMode = Conversions.ToInteger("2");
+                    EditMode = 2;
                     CreateEmptyCardLevels();
                     ModifiedIDs = Array.Empty<string>();
                     ToolBar1.Buttons[0].Enabled = false;
