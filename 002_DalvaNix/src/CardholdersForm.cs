@@ -4009,7 +4009,6 @@ namespace DalvaNix
             {
                 if (ImageAsByteArray.Count() > 0)
                 {
-                    PictureBox1.Image = null;
                     var ReturnImage = Image.FromStream(new MemoryStream(ImageAsByteArray));
                     PictureBox1.Image = ReturnImage;
                     PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage;
