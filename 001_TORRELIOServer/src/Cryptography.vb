@@ -8,15 +8,17 @@ Private Const SaltLength As Integer = 4
 Public Function CreateDBPassword(ByVal password As String) As Byte()
     Dim UnsaltedPasswordHash As Byte() = CreatePasswordHash(password)
     Dim saltValue(SaltLength - 1) As Byte
-    Dim rng As New RNGCryptoServiceProvider
-    rng.GetBytes(saltValue)
+    Using rng As New RNGCryptoServiceProvider
+        rng.GetBytes(saltValue)
+    End Using
     Return CreateSaltedPassword(saltValue, UnsaltedPasswordHash)
 End Function
 
 Private Function CreatePasswordHash(ByVal password As String) As Byte()
     Dim passwordHash As Byte()
-    Dim sha As New SHA256Cng
-    passwordHash = sha.ComputeHash(System.Text.Encoding.UTF8.GetBytes(password))
+    Using sha As New SHA256Cng
+        passwordHash = sha.ComputeHash(System.Text.Encoding.UTF8.GetBytes(password))
+    End Using
     Return passwordHash
 End Function
 
@@ -25,8 +27,10 @@ Private Function CreateSaltedPassword(ByVal saltValue As Byte(), ByVal unsaltedP
     unsaltedPassword.CopyTo(rawSalted, 0)
     saltValue.CopyTo(rawSalted, unsaltedPassword.Length)
 
-    Dim sha As New SHA256Cng
-    Dim saltedPassword As Byte() = sha.ComputeHash(rawSalted)
+    Dim saltedPassword As Byte()
+    Using sha As New SHA256Cng
+        saltedPassword = sha.ComputeHash(rawSalted)
+    End Using
 
     Dim DBField(saltedPassword.Length + saltValue.Length - 1) As Byte
     saltedPassword.CopyTo(DBField, 0)
@@ -59,7 +63,7 @@ Function CompareByteArray(ByVal arrayA() As Byte, ByVal arrayB() As Byte) As Boo
 End Function
 
 Function DecryptPassword(ByVal DBField As String) As Byte()
-    Dim DBField2 As String = DBField.Substring(0, 24)
+    Dim DBField2 As String = DBField.Substring(0, 256 \ 8 + SaltLength)
     Return ConvertStringToByte(DBField2)
 End Function
 Function ComparePasswords(ByVal storedPassword() As Byte, ByVal suppliedPassword As String) As Boolean
