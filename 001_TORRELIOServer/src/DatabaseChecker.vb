@@ -75,7 +75,7 @@ Friend Class DatabaseChecker
             ' Only the part before the last period is compared. "6.2.1" becomes "6.2" (6.2, no
             ' reset), "6.2" becomes "6" (below 6.2, reset runs), and "7" has no period and
             ' stays 7.
-            If Double.Parse(version) < 6.2 Then
+            If Double.Parse(version, System.Globalization.CultureInfo.InvariantCulture) < 6.2 Then
                 ' ClearAdminStates removes every cardholder's admin flag, login and stored
                 ' password, so afterwards the only administrator is the one
                 ' ReplaceAdminAccount writes. If ClearAdminStates throws, ReplaceAdminAccount
@@ -100,7 +100,7 @@ Friend Class DatabaseChecker
         ' "7.0" reads back as 7, so later startups skip this update. If no row has Parameter
         ' 'Version', nothing changes and no row is added. A non-numeric version throws here
         ' uncaught, which ends DatabaseIntegrityCheck before its completion log entry.
-        If Double.Parse(version) < 7 Then
+        If Double.Parse(version, System.Globalization.CultureInfo.InvariantCulture) < 7 Then
             Dim query As String = "UPDATE dbo.DatabaseParameters SET Value = '7.0' WHERE Parameter = 'Version'"
             Using sqlConnection1 As New SqlConnection(LoadConnectionString()), cmd As New SqlCommand(query, sqlConnection1)
                 sqlConnection1.Open()
@@ -551,7 +551,7 @@ Friend Class DatabaseChecker
         ' This runs only below version 6. Each step has its own Try, so a step already done on
         ' an earlier, interrupted run does not stop the later ones (for example, the column
         ' already exists or the procedure is gone).
-        If Double.Parse(version) < 6 Then
+        If Double.Parse(version, System.Globalization.CultureInfo.InvariantCulture) < 6 Then
             Try
                 'Attempt to create AdminPassword replacement field
                 Dim sql As String = "ALTER TABLE Cardholders ADD AdminPasswordNew BINARY(24) NULL"
