@@ -40,10 +40,6 @@ class DatabaseCommandMonitor
 
                         Dim DeviceID = da.LookupDeviceIDByDoorID(strPTA)
 
-                        ' Queued for every row with a Parameter1, even when the device type below
-                        ' matches no case.
-                        Queue("102", DeviceID, "", "", "HIGH", "", "", "", "") ' Ok Break PC Comm
-
                         ' get doors unlock delay
                         Select Case If(da.LookupDeviceTypeByDeviceID(DeviceID), "")
 

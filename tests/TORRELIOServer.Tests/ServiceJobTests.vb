@@ -92,7 +92,7 @@ Public Class ServiceJobTests
         monitor.DatabaseCommandProcessor(Nothing, Nothing)
         [Global].SQLDBCommandProcessorTimer.Stop()
         Assert.Equal("0", ServiceDatabase.Scalar("SELECT COUNT(*) FROM CommandQueue"))
-        Assert.Equal({"102," & device & ",,,HIGH,", "102," & device & ",,,HIGH,", "104," & device & ",!05,,HIGH,200", "104," & device & ",,SUCCESS,HIGH,207", "109,, ,,HIGH,"}, Items([Global].HighPriorityQueue))
+        Assert.Equal({"102," & device & ",,,HIGH,", "104," & device & ",!05,,HIGH,200", "104," & device & ",,SUCCESS,HIGH,207", "109,, ,,HIGH,"}, Items([Global].HighPriorityQueue))
         Assert.Equal({"135,,,,LOW,"}, Items([Global].LowPriorityQueue))
     End Sub
 
