@@ -180,8 +180,11 @@ Public Class Main
                 DeviceID = Convert.ToString(DevicesDataset.Tables("Devices").Rows(i).Item("DeviceID")).Trim
                 ' All enabled devices are queued again at low priority. Duplicates of the high
                 ' starts are ignored by the processor. A null Enabled value throws here and
-                ' skips the remaining rows.
-                If Convert.ToBoolean(DevicesDataset.Tables("Devices").Rows(i).Item("Enabled")) Then Queue("102", DeviceID, "", "", "LOW")
+                ' skips only that row.
+                Try
+                    If Convert.ToBoolean(DevicesDataset.Tables("Devices").Rows(i).Item("Enabled")) Then Queue("102", DeviceID, "", "", "LOW")
+                Catch
+                End Try
                 i += 1
             End While
 
