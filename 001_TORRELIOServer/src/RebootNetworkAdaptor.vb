@@ -59,16 +59,20 @@ Class RebootNetworkAdaptor
                     Return ""
                 End If
 
-                ' The 10-second limit is checked only after each single-byte Read returns.
+                ' Each single-byte Read waits at most 10 seconds; the overall 10-second limit is
+                ' checked after each Read returns.
                 Dim myTimeOut As Date = Date.Now.AddSeconds(10)
+                stm.ReadTimeout = 10000
                 Dim myStop As Char
                 Do
-                    stm.Read(myReadBuffer, 0, 1)
+                    If stm.Read(myReadBuffer, 0, 1) = 0 Then Exit Do
                     myCompleteMessage.AppendFormat("{0}", System.Text.Encoding.ASCII.GetString(myReadBuffer, 0, 1))
                     myStop = myCompleteMessage(myCompleteMessage.Length - 1)
                 Loop Until myStop = Chr(13) Or Date.Now >= myTimeOut
 
-            Catch ex As Exception
+            ' A Read that waited its 10 seconds ends the wait: .NET reports it as TimedOut, Mono as
+            ' WouldBlock.
+            Catch ex As IOException When TypeOf ex.InnerException Is SocketException AndAlso {SocketError.TimedOut, SocketError.WouldBlock}.Contains(CType(ex.InnerException, SocketException).SocketErrorCode)
             End Try
 
             Return myCompleteMessage.ToString()
