@@ -507,7 +507,7 @@ Public Class TransmissionProcessorJ
                     If PreviousPackets = Convert.ToString(ControlChars.Cr) Then
                         PreviousPackets = ""
                     End If
-                    If WorkingTransactionString <> Convert.ToString(ControlChars.Cr) Then
+                    If WorkingTransactionString <> "" Then
                         ' DontLookupReturn turns the next complete line into a command reply
                         ' instead of a card ID, and both flags are cleared after that one line.
                         ' DontPost also suppresses the POST log, which is how keep-alive replies
@@ -772,18 +772,18 @@ Public Class TransmissionProcessorJ
                 For hol As Integer = 0 To RecurringHoliday.Tables("RecurringHolidays").Rows.Count - 1
                     Dim StartMonth As Integer = Convert.ToInt32(RecurringHoliday.Tables("RecurringHolidays").Rows(hol)("StartMonth"))
                     ' Month, day and time are each compared on their own, not as one date value. A
-                    ' row hits only when all three start parts have been reached and the end test
+                    ' row hits only when the start has been reached and the end test
                     ' passes.
                     If Month >= StartMonth Then
                         Dim StartDate As Integer = Convert.ToInt32(RecurringHoliday.Tables("RecurringHolidays").Rows(hol)("StartDate"))
-                        If DayOfMonth >= StartDate Then
+                        If DayOfMonth >= StartDate Or Month > StartMonth Then
                             Dim StartTime As Integer = Convert.ToInt32(RecurringHoliday.Tables("RecurringHolidays").Rows(hol)("StartTime"))
                             Dim localNow As Date = Date.Now.ToLocalTime
                             ' Times are compared as HHMM integers with an unpadded hour: 9:05
                             ' gives 905, 14:30 gives 1430 and 0:07 gives 7. Stored start and end
                             ' values must use the same form, and both bounds are inclusive.
                             Dim currentTime As String = localNow.Hour.ToString & localNow.Minute.ToString.PadLeft(2, "0")
-                            If Convert.ToInt32(currentTime) >= StartTime Then
+                            If Convert.ToInt32(currentTime) >= StartTime Or Month > StartMonth Or DayOfMonth > StartDate Then
                                 Dim EndMonth As Integer = Convert.ToInt32(RecurringHoliday.Tables("RecurringHolidays").Rows(hol)("EndMonth"))
                                 If Month < EndMonth Then
                                     holidayHit = True
