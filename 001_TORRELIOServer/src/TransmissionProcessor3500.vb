@@ -711,7 +711,7 @@ EndOfReceiveFunction:
                                     holidayStartMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartMonth"))
                                     If todayMonth >= holidayStartMonth Then
                                         holidayStartDate = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartDate"))
-                                        If todaysDate >= holidayStartDate Then
+                                        If todaysDate >= holidayStartDate Or todayMonth > holidayStartMonth Then
                                             holidayStartTime = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartTime"))
                                             Dim timeResult As DateTime = DateTime.Now.ToLocalTime
                                             ' Times are compared as HHMM integers with no leading
@@ -719,7 +719,7 @@ EndOfReceiveFunction:
                                             ' Schedule interval and holiday times must be stored
                                             ' in the same form.
                                             Dim timeResultString As String = timeResult.Hour.ToString & timeResult.Minute.ToString.PadLeft(2, "0")
-                                            If Convert.ToInt32(timeResultString) >= holidayStartTime Then
+                                            If Convert.ToInt32(timeResultString) >= holidayStartTime Or todayMonth > holidayStartMonth Or todaysDate > holidayStartDate Then
                                                 holidayEndMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("EndMonth"))
                                                 If todayMonth < holidayEndMonth Then
                                                     RecurringHolidayMatchFound = True
