@@ -1059,7 +1059,7 @@ namespace Server_Manager
 			String CurrentVersion = DatabaseVersion();
 			int i = CurrentVersion.LastIndexOf(".");
 			if (i>0) CurrentVersion = CurrentVersion.Substring(0, i);
-			if (Double.Parse(CurrentVersion) < 6)
+			if (Double.Parse(CurrentVersion, System.Globalization.CultureInfo.InvariantCulture) < 6)
 			{
 				try
 				{
