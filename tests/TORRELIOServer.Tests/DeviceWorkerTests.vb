@@ -170,6 +170,19 @@ Public Class DeviceWorkerTests
         Assert.True(WaitFor(Function() F.Logged(400, "CardID", "7001")))
         Assert.True(WaitFor(Function() d.Controller.Doors(0).Unlocked))
         F.Retire(d)
+        ' A holiday that began before today counts whatever today's day number or time: from
+        ' 23:59 yesterday (on 1 January, from midnight) to 23:59 today.
+        F.Execute("DELETE FROM RecurringHolidays")
+        Dim since As Date = If(Date.Today.DayOfYear = 1, Date.Today, Date.Today.AddMinutes(-1))
+        F.Execute("INSERT INTO RecurringHolidays (Name, StartMonth, StartDate, StartTime, EndMonth, EndDate, EndTime) VALUES ('since yesterday', @p0, @p1, @p2, @p3, @p4, '2359')", since.Month.ToString, since.Day.ToString, since.ToString("Hmm"), Date.Now.Month.ToString, Date.Now.Day.ToString)
+        For Each type As String In {"110", "100"}
+            Dim h = F.Connect(type)
+            Dim card As String = "70" & type
+            F.AddCard(card, h.Doors(0), F.AddSchedule("0000", "2359", "Hol"))
+            F.Controllers.PresentCard(h.Port, 0, card)
+            Assert.True(WaitFor(Function() F.Logged(400, "CardID", card)), type)
+            F.Retire(h)
+        Next
     End Sub
 
     <Fact>
