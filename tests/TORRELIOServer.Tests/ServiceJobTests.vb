@@ -51,6 +51,9 @@ Public Class ServiceJobTests
     <Fact>
     Public Sub StartChecksDatabaseAndStartsService()
         Db.Create()
+        ' Under a comma-decimal culture the version "6.2" still reads as 6.2.
+        Dim culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Dim service As New TestService
         service.Start()
         Try
@@ -62,6 +65,7 @@ Public Class ServiceJobTests
             Assert.True(Logged("The ObdeTro has been started."))
         Finally
             service.Halt()
+            Thread.CurrentThread.CurrentCulture = culture
         End Try
     End Sub
 
@@ -127,6 +131,16 @@ Public Class ServiceJobTests
         Call New ReconnectDevicesService().ReconnectDevices(Nothing, Nothing)
         [Global].ReconnectTimer.Stop()
         Assert.Equal({"102," & idle & ",,,LOW,"}, Items([Global].LowPriorityQueue))
+    End Sub
+
+    <Fact>
+    Public Sub StartupQueuesEnabledDevicesPastOneWithNoEnabledValue()
+        Db.Create()
+        Dim unset As String = AddDevice("150", 1)
+        ServiceDatabase.Execute(LoadConnectionString(), "UPDATE Devices SET Enabled = NULL WHERE DeviceID = @p", CInt(unset))
+        Dim enabled As String = AddDevice("150", 1)
+        Call New Main().StartupAllConnections()
+        Assert.Equal({"102," & enabled & ",,,LOW,"}, Items([Global].LowPriorityQueue))
     End Sub
 
     <Fact>
