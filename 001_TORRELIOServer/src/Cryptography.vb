@@ -42,7 +42,7 @@ Private Function ConvertStringToByte(ByVal S As String) As Byte()
     Dim tmp(S.Length - 1) As Byte
 
     For x = 0 To S.Length - 1
-        tmp(x) = Byte.Parse(Asc(S(x)).ToString)
+        tmp(x) = CByte(Asc(S(x)))
     Next
     Return tmp
 
@@ -67,10 +67,10 @@ Function DecryptPassword(ByVal DBField As String) As Byte()
     Return ConvertStringToByte(DBField2)
 End Function
 Function ComparePasswords(ByVal storedPassword() As Byte, ByVal suppliedPassword As String) As Boolean
-    Dim saltValue(3) As Byte
+    Dim saltValue(SaltLength - 1) As Byte
     Dim i As Integer
-    Dim start As Integer = storedPassword.Length - 1 - 3
-    For i = 0 To 3
+    Dim start As Integer = storedPassword.Length - SaltLength
+    For i = 0 To SaltLength - 1
         saltValue(i) = storedPassword(start + i)
     Next
 
