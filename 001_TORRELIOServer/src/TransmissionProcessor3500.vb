@@ -643,22 +643,22 @@ EndOfReceiveFunction:
                         ' and long time patterns, and the comparison happens in the database.
                         Dim recentActivityDS As DataSet = Access.RetrieveCustomDataset("SELECT HardwareTimestamp,DoorID,CardID,ActionID" & " FROM History WHERE ActionID='400' AND CardID = '" & Replace(CardID, "'", "''") & "' AND HardwareTimestamp >= '" & limitTime.ToShortDateString & " " & limitTime.ToLongTimeString & "';", "History")
                         If recentActivityDS.Tables(0).Rows.Count > 0 Then
-                            For foo As Integer = 0 To (recentActivityDS.Tables(0).Rows.Count - 1)
-                                Dim historyDoorID = Convert.ToString(recentActivityDS.Tables(0).Rows(foo)("DoorID")).Trim
+                            For row As Integer = 0 To (recentActivityDS.Tables(0).Rows.Count - 1)
+                                Dim historyDoorID = Convert.ToString(recentActivityDS.Tables(0).Rows(row)("DoorID")).Trim
                                 If String.IsNullOrEmpty(Access.GetDoorReswipeInterval(historyDoorID).Trim) Then
                                     ' Grants at doors that have no reswipe interval of their own
                                     ' do not count against the card. Delete marks the row instead
                                     ' of shifting the indices used by this loop.
-                                    recentActivityDS.Tables(0).Rows(foo).Delete()
+                                    recentActivityDS.Tables(0).Rows(row).Delete()
                                 End If
                             Next
                         End If
                         If recentActivityDS.Tables(0).Rows.Count > 0 Then
-                            For foo As Integer = 0 To (recentActivityDS.Tables(0).Rows.Count - 1)
+                            For row As Integer = 0 To (recentActivityDS.Tables(0).Rows.Count - 1)
                                 ' Rows marked by the first loop are skipped. Any remaining grant
                                 ' denies the read when the current door has a reswipe interval.
-                                If recentActivityDS.Tables(0).Rows(foo).RowState = DataRowState.Deleted Then Continue For
-                                Dim historyDoorID = Convert.ToString(recentActivityDS.Tables(0).Rows(foo)("DoorID")).Trim
+                                If recentActivityDS.Tables(0).Rows(row).RowState = DataRowState.Deleted Then Continue For
+                                Dim historyDoorID = Convert.ToString(recentActivityDS.Tables(0).Rows(row)("DoorID")).Trim
                                 If Not String.IsNullOrEmpty(Access.GetDoorReswipeInterval(doorID)) Then
                                     ReturnResult = False
                                     CodeNotFoundMessage = "RESWIPE INTERVAL ENFORCED"
@@ -706,13 +706,13 @@ EndOfReceiveFunction:
                                 Dim holidayEndMonth As Integer
                                 Dim holidayEndDate As Integer
                                 Dim holidayEndTime As Integer
-                                Dim foo As Integer = 0
-                                Do While foo <= (RecurringHolidaysData.Tables("RecurringHolidays").Rows.Count - 1)
-                                    holidayStartMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartMonth"))
+                                Dim row As Integer = 0
+                                Do While row <= (RecurringHolidaysData.Tables("RecurringHolidays").Rows.Count - 1)
+                                    holidayStartMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("StartMonth"))
                                     If todayMonth >= holidayStartMonth Then
-                                        holidayStartDate = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartDate"))
+                                        holidayStartDate = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("StartDate"))
                                         If todaysDate >= holidayStartDate Or todayMonth > holidayStartMonth Then
-                                            holidayStartTime = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("StartTime"))
+                                            holidayStartTime = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("StartTime"))
                                             Dim timeResult As DateTime = DateTime.Now.ToLocalTime
                                             ' Times are compared as HHMM integers with no leading
                                             ' hour zero: 9:05 becomes 905 and 14:30 becomes 1430.
@@ -720,19 +720,19 @@ EndOfReceiveFunction:
                                             ' in the same form.
                                             Dim timeResultString As String = timeResult.Hour.ToString & timeResult.Minute.ToString.PadLeft(2, "0")
                                             If Convert.ToInt32(timeResultString) >= holidayStartTime Or todayMonth > holidayStartMonth Or todaysDate > holidayStartDate Then
-                                                holidayEndMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("EndMonth"))
+                                                holidayEndMonth = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("EndMonth"))
                                                 If todayMonth < holidayEndMonth Then
                                                     RecurringHolidayMatchFound = True
                                                 Else
                                                     If todayMonth <= holidayEndMonth Then
                                                         If todayMonth = holidayEndMonth Then
-                                                            holidayEndDate = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("EndDate"))
+                                                            holidayEndDate = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("EndDate"))
                                                             If todaysDate <= holidayEndDate Then
                                                                 If todaysDate < holidayEndDate Then
                                                                     RecurringHolidayMatchFound = True
                                                                 Else
                                                                     If todaysDate = holidayEndDate Then
-                                                                        holidayEndTime = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(foo)("EndTime"))
+                                                                        holidayEndTime = Convert.ToInt32(RecurringHolidaysData.Tables("RecurringHolidays").Rows(row)("EndTime"))
                                                                         timeResult = DateTime.Now.ToLocalTime
                                                                         timeResultString = timeResult.Hour.ToString & timeResult.Minute.ToString.PadLeft(2, "0")
                                                                         If Convert.ToInt32(timeResultString) <= holidayEndTime Then
@@ -769,16 +769,16 @@ EndOfReceiveFunction:
                                             End If
                                         End If
                                     End If
-                                    foo = foo + 1
+                                    row = row + 1
                                 Loop
                             End If
                             Dim EventHolidaysData As DataSet = Access.RetrieveCustomDataset("SELECT StartDate,EndDate FROM EventHolidays;", "EventHolidays")
                             EventHolidaysData.Locale = System.Globalization.CultureInfo.InvariantCulture
                             Dim EventHolidayMatchFound As Boolean = False
                             If EventHolidaysData.Tables("EventHolidays").Rows.Count > 0 Then
-                                For foo As Integer = 0 To (EventHolidaysData.Tables("EventHolidays").Rows.Count - 1)
-                                    Dim holidayStartTime As Date = EventHolidaysData.Tables("EventHolidays").Rows(foo)("StartDate")
-                                    Dim holidayEndTime As Date = EventHolidaysData.Tables("EventHolidays").Rows(foo)("EndDate")
+                                For row As Integer = 0 To (EventHolidaysData.Tables("EventHolidays").Rows.Count - 1)
+                                    Dim holidayStartTime As Date = EventHolidaysData.Tables("EventHolidays").Rows(row)("StartDate")
+                                    Dim holidayEndTime As Date = EventHolidaysData.Tables("EventHolidays").Rows(row)("EndDate")
                                     ' An event holiday is active when its start is before now and
                                     ' its end is at or after now.
                                     If DateTime.Compare(holidayStartTime, DateTime.Now) < 0 And DateTime.Compare(holidayEndTime, DateTime.Now) >= 0 Then
