@@ -13,7 +13,7 @@ class DatabaseCommandMonitor
         Dim SQLDBConnection As New SqlClient.SqlConnection(LoadConnectionString)
         Dim SQLTrsDA As SqlClient.SqlDataAdapter, dsSource As DataSet, cb As SqlClient.SqlCommandBuilder
         Dim currentOperator As String, currentUserID As String
-        Dim strPTA As String
+        Dim strDoorID As String
 
        Try
             currentOperator = "SQL_DB_ADMIN"
@@ -31,14 +31,14 @@ class DatabaseCommandMonitor
             SQLTrsDA.Fill(dsSource, "CommandQueue")
 
             If dsSource.Tables("CommandQueue").Rows.Count > 0 Then
-                strPTA = ""
+                strDoorID = ""
 
                 For i As Integer = 0 To dsSource.Tables("CommandQueue").Rows.Count - 1
 
                     If (dsSource.Tables("CommandQueue").Rows(i)("Parameter1") IsNot DBNull.Value) Then
-                        strPTA = Convert.ToString(dsSource.Tables("CommandQueue").Rows(i)("Parameter1")).Trim
+                        strDoorID = Convert.ToString(dsSource.Tables("CommandQueue").Rows(i)("Parameter1")).Trim
 
-                        Dim DeviceID = da.LookupDeviceIDByDoorID(strPTA)
+                        Dim DeviceID = da.LookupDeviceIDByDoorID(strDoorID)
 
                         ' get doors unlock delay
                         Select Case If(da.LookupDeviceTypeByDeviceID(DeviceID), "")
@@ -47,8 +47,8 @@ class DatabaseCommandMonitor
                                 ' queue up remote door unlock command to V2 control box...
                                 Dim strDoorName As String, VDelay As String
 
-                                strDoorName = da.LookupDoorNameByDoorID(strPTA)
-                                VDelay = da.LookupUnlockDelayForDoor(strPTA)
+                                strDoorName = da.LookupDoorNameByDoorID(strDoorID)
+                                VDelay = da.LookupUnlockDelayForDoor(strDoorID)
 
                                 Queue("102", DeviceID, "", "", "HIGH", "", "", "", "")  ' Ok Break PC Comm
 
@@ -60,8 +60,8 @@ class DatabaseCommandMonitor
                             Case "110"
                                 Dim delaystr As String, Message As String, DoorName As String
 
-                                DoorName = da.LookupDoorNameByDoorID(strPTA)
-                                delaystr = da.LookupUnlockDelayForDoor(strPTA)
+                                DoorName = da.LookupDoorNameByDoorID(strDoorID)
+                                delaystr = da.LookupUnlockDelayForDoor(strDoorID)
 
                                 Queue("102", DeviceID, "", "", "HIGH", "", "", "", "") ' ok Break PC Comm
 
@@ -73,9 +73,9 @@ class DatabaseCommandMonitor
                             Case "150"
                                 Dim DoorName As String, doorNum As String, delayStr As String
 
-                                DoorName = da.LookupDoorNameByDoorID(strPTA)
-                                doorNum = da.LookupDoorNumberByDoorID(strPTA)
-                                delayStr = da.LookupUnlockDelayForDoor(strPTA)
+                                DoorName = da.LookupDoorNameByDoorID(strDoorID)
+                                doorNum = da.LookupDoorNumberByDoorID(strDoorID)
+                                delayStr = da.LookupUnlockDelayForDoor(strDoorID)
 
 
                                 Queue("102", DeviceID, "", "", "HIGH", "", "", "", "") '  Ok Break PC Comm
@@ -86,9 +86,9 @@ class DatabaseCommandMonitor
 
                                 Dim DoorName As String, doorNum As String, delayStr As String
 
-                                DoorName = da.LookupDoorNameByDoorID(strPTA)
-                                doorNum = da.LookupDoorNumberByDoorID(strPTA)
-                                delayStr = da.LookupUnlockDelayForDoor(strPTA)
+                                DoorName = da.LookupDoorNameByDoorID(strDoorID)
+                                doorNum = da.LookupDoorNumberByDoorID(strDoorID)
+                                delayStr = da.LookupUnlockDelayForDoor(strDoorID)
 
                                 ' Only door numbers "0" and "1" send anything for this type. Any
                                 ' other number sends nothing, yet the row is still deleted.
@@ -109,9 +109,9 @@ class DatabaseCommandMonitor
                                 Dim DoorName As String, doorNum As String, delayStr As String
 
                                 ' Eclipse E2 Remote Door Unlock Command
-                                DoorName = da.LookupDoorNameByDoorID(strPTA)
-                                doorNum = da.LookupDoorNumberByDoorID(strPTA)
-                                delayStr = da.LookupUnlockDelayForDoor(strPTA)
+                                DoorName = da.LookupDoorNameByDoorID(strDoorID)
+                                doorNum = da.LookupDoorNumberByDoorID(strDoorID)
+                                delayStr = da.LookupUnlockDelayForDoor(strDoorID)
 
                                 Queue("102", DeviceID, "", "", "HIGH", "", "", "", "")
                                 Queue("104", DeviceID, "F010" + doorNum.TrimEnd + delayStr.PadLeft(2, "0"c), "SUCCESS", "HIGH", "203", "Access Granted by Operator: " + currentOperator, DoorName, "OK")
@@ -161,14 +161,14 @@ class DatabaseCommandMonitor
             SQLTrsDA.Fill(dsSource, "CommandQueue")
 
             If (dsSource.Tables("CommandQueue").Rows.Count > 0) Then
-                strPTA = ""
+                strDoorID = ""
 
                 For i As Integer = 0 To dsSource.Tables("CommandQueue").Rows.Count - 1
                     If (dsSource.Tables("CommandQueue").Rows(i)("Parameter1") IsNot DBNull.Value) Then
-                        strPTA = Convert.ToString(dsSource.Tables("CommandQueue").Rows(i)("Parameter1")).Trim
+                        strDoorID = Convert.ToString(dsSource.Tables("CommandQueue").Rows(i)("Parameter1")).Trim
                         ' Part requests go to the low-priority queue. Rows without a Parameter1
                         ' are deleted unqueued.
-                        Queue("135", "", "", "", "LOW", "", strPTA, "", "")  ' Part Request Table
+                        Queue("135", "", "", "", "LOW", "", strDoorID, "", "")  ' Part Request Table
                     End If
 
                     dsSource.Tables("CommandQueue").Rows(i).Delete()
