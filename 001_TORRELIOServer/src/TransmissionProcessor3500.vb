@@ -107,6 +107,9 @@ Class TransmissionProcessor3500
                         Send("F11" & ChrW(3) & "X")
                         localAccess.Log("Door returned to normal operation by schedule.", "SUCCESS", 441, "", "", "", "", "", "", "", localAccess.LookupDoorNameByDoorID(doorID), "", localAccess.LookupDoorNameByDoorID(doorID), "", "", "")
                     End If
+                    ' A door set to normal or lockdown during the period has nothing to undo, but its
+                    ' schedule ends all the same.
+                    If unlockInterval = False And UnlockScheduleActive = True Then UnlockScheduleActive = False
                     lastScheduleCheck = DateTime.Now
                 End If
                 ' With AutoReset off, the next tick starts only after this one finishes, so ticks
@@ -127,7 +130,7 @@ Class TransmissionProcessor3500
                 KeepAliveReviewTimer.Dispose()
                 Dispose(True)
             End If
-        Catch ex As ObjectDisposedException
+        Catch ex As Exception
             OKToTerminate = True
             If ConnectionEstablished = True Then
                 localAccess.Log("Connection process terminated.", "FAIL", 998, "", "", "", "", "", "", "", channelDescriptor, "", channelDescriptor, "", "", "")
