@@ -195,7 +195,7 @@ Public Class TransmissionProcessorJ
                 Exit Sub
             End If
             TransmitTimer.Start() 'Starts the subcarrier transfer process.
-        Catch obdex As ObjectDisposedException
+        Catch ex As Exception
             OKToTerminate = True
             remote.Log("Connection process terminated.", "FAIL", 998, "", "", "", "", "", "", "", channeldescriptor, "", channeldescriptor, "", "", "")
             ConnectionThreadTable(ConnectionNumber) = "NULL"
