@@ -47,17 +47,17 @@ Partial Public Class DataAccess
                 Case "519"
                     Dim values(32) As String
                     For i As Integer = 0 To 32
-                        values(i) = f(i)
+                        values(i) = Uri.UnescapeDataString(f(i))
                     Next
-                    UpdateCardholderInformation(values, f(33), f(34), f(35), f(36), f(37))
+                    UpdateCardholderInformation(values, f(33), Uri.UnescapeDataString(f(34)), f(35), f(36), f(37))
                     Return ""
                 Case "520" : AddCardDatasetToDatabase(f(0), f(1), f(2)) : Return ""
                 Case "521"
                     Dim values(32) As String
                     For i As Integer = 0 To 32
-                        values(i) = f(i)
+                        values(i) = Uri.UnescapeDataString(f(i))
                     Next
-                    Return AddCardholderToDatabase(values, f(33), f(34), f(35))
+                    Return AddCardholderToDatabase(values, f(33), Uri.UnescapeDataString(f(34)), f(35))
                 Case "522" : Return ""
                 Case "523" : SaveCardholderImage(f(0), f(1)) : Return ""
                 Case "524" : Return LookupCardActivationDate(f(0))
@@ -261,6 +261,7 @@ Partial Public Class DataAccess
     End Function
 
     '519: the 33 text fields in CardholderFieldNames order, then the admin fields and the row ID.
+    ' The text fields and the login come with '%' and '|' as %25 and %7C, decoded in AnswerDataCommand.
     Public Sub UpdateCardholderInformation(values() As String, adminBoolean As String, adminLogin As String, adminPassword As String, updateAdminPassword As String, id As String)
         Dim sets As New List(Of String)
         Dim args As New List(Of Object)

@@ -13,6 +13,13 @@ namespace DalvaNix
         private String parameters = ""; //This will be passed when we are getting data
         ServerCommunications ServerComms = new ServerCommunications();
 
+        // A cardholder's text fields joined for "code|field|…": a '%' or '|' in them is sent as %25 or
+        // %7C, which the server decodes, so the fields after them keep their places.
+        private static String Fields(params String[] values)
+        {
+            return String.Join("|", Array.ConvertAll(values, v => (v ?? "").Replace("%", "%25").Replace("|", "%7C")));
+        }
+
         public String LookupEncryptedLogin(String account, String password)
         {
             parameters = account + "|" + password;
@@ -268,10 +275,10 @@ namespace DalvaNix
             String adminpwsstring = BitConverter.ToString(AdminPassword);
             adminpwsstring = adminpwsstring.Replace("-", "");
 
-            parameters = Firstname + "|" + Lastname + "|" + Initial + "|" + Address1 + "|" + Address2 + "|" + City + "|" + State + "|" + Country + "|" +
-                    Zip + "|" + Phone1 + "|" + Phone2 + "|" + PhoneCell + "|" + Company + "|" + Position + "|" + Department + "|" + Fax + "|" + Email + "|" + Web + "|" +
-                    Data1 + "|" + Data2 + "|" + Data3 + "|" + Data4 + "|" + Data5 + "|" + Data6 + "|" + Data7 + "|" + Data8 + "|" + Data9 + "|" + Data10 + "|" +
-                    Data11 + "|" + Data12 + "|" + Data13 + "|" + Data14 + "|" + Notes + "|" + AdminBoolean.ToString() + "|" + AdminLogin + "|" +
+            parameters = Fields(Firstname, Lastname, Initial, Address1, Address2, City, State, Country,
+                    Zip, Phone1, Phone2, PhoneCell, Company, Position, Department, Fax, Email, Web,
+                    Data1, Data2, Data3, Data4, Data5, Data6, Data7, Data8, Data9, Data10,
+                    Data11, Data12, Data13, Data14, Notes) + "|" + AdminBoolean.ToString() + "|" + Fields(AdminLogin) + "|" +
                     adminpwsstring + "|" + UpdateAdminPassword.ToString() + "|" + ID;
             ServerComms.SendCommandToServer("519", parameters);
         }
@@ -294,10 +301,10 @@ namespace DalvaNix
             String adminpwsstring = BitConverter.ToString(AdminPassword);
             adminpwsstring = adminpwsstring.Replace("-", "");
 
-            parameters = Firstname + "|" + Lastname + "|" + Initial + "|" + Address1 + "|" + Address2 + "|" + City + "|" + State + "|" + Country + "|" +
-                    Zip + "|" + Phone1 + "|" + Phone2 + "|" + PhoneCell + "|" + Company + "|" + Position + "|" + Department + "|" + Fax + "|" + Email + "|" + Web + "|" +
-                    Data1 + "|" + Data2 + "|" + Data3 + "|" + Data4 + "|" + Data5 + "|" + Data6 + "|" + Data7 + "|" + Data8 + "|" + Data9 + "|" + Data10 + "|" +
-                    Data11 + "|" + Data12 + "|" + Data13 + "|" + Data14 + "|" + Notes + "|" + AdminBoolean.ToString() + "|" + AdminLogin + "|" +
+            parameters = Fields(Firstname, Lastname, Initial, Address1, Address2, City, State, Country,
+                    Zip, Phone1, Phone2, PhoneCell, Company, Position, Department, Fax, Email, Web,
+                    Data1, Data2, Data3, Data4, Data5, Data6, Data7, Data8, Data9, Data10,
+                    Data11, Data12, Data13, Data14, Notes) + "|" + AdminBoolean.ToString() + "|" + Fields(AdminLogin) + "|" +
                     adminpwsstring;
 
             return Convert.ToInt64(ServerComms.SendCommandToServer("521", parameters));
