@@ -8,8 +8,8 @@ using System.Windows.Forms;
 namespace DalvaNix
 {
     /// <summary>
-    /// Dialog for the database server name. OK saves the current settings through ParameterHandler
-    /// and closes; Cancel closes without saving.
+    /// Dialog for the database server name. OK keeps the typed name as the server location, saves
+    /// the current settings through ParameterHandler and closes; Cancel closes without saving.
     /// </summary>
     public class DatabaseConnectionForm : Form
     {
@@ -150,10 +150,12 @@ namespace DalvaNix
         private void DatabaseConnection_Load(object sender, EventArgs e)
         {
             Global.InactivityTimer = 0;
+            txtServerName.Text = Global.ServerLocation;
         }
 
         private void OKButton_Click(object sender, EventArgs e)
         {
+            Global.ServerLocation = txtServerName.Text.Trim();
             ParameterHandler.SaveCurrentValues();
             Close();
         }
