@@ -404,6 +404,7 @@ namespace DalvaNix
                     if (CheckVersion.IndexOf(SV2) == -1)
                     {
                         Interaction.MsgBox("The version of the TORRELIO server you are trying to connect to is not compatible with this version of the TORRELIO client.  Please update the client and server applications to the latest, similar versions or connect to a server version that is compatible." + Constants.vbCr + Constants.vbCr + "TORRELIO Server Version: " + CheckVersion + Constants.vbCr + "TORRELIO Client Version: " + SV2 + Constants.vbCr + Constants.vbCr + "The TORRELIO client will now close.", MsgBoxStyle.Critical, "Incompatible Versions");
+                        Global.LoginValid = false;
                         Application.Exit();
                         return;
                     }
