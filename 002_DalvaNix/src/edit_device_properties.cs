@@ -366,7 +366,6 @@ namespace DalvaNix
 			string l_IP = l_ServerData.LookupIPByDeviceID(DeviceIDExternal);
 			
 			IPName.Text = l_IP;
-			Port.Text = l_ServerData.LookupPortByDeviceID(DeviceIDExternal);
 			// Only device types "150" and "160" show and load the encryption fields.
 			if (l_DeviceType == "150" | l_DeviceType == "160")
 			{
@@ -398,9 +397,8 @@ namespace DalvaNix
 				string l_Encrypted = l_ServerData.RetrieveCustomDataset(l_SQL, "Devices").Tables[0].Rows[0]["Property4"].ToString().Trim();
 				EncryptionPassword.Text = l_Encrypted;
 				// Changing Checked here raises UseEncrypted_CheckedChanged, which rewrites
-				// Port.Text and CommLabel.Enabled. Because the designer starts the box checked, an
-				// empty stored password flips the port from 3001 to 3000, and a non-empty one
-				// leaves it at 3001, so for these two types the port follows the encryption setting.
+				// Port.Text and CommLabel.Enabled. The stored port is filled in after this, so it
+				// stays as stored; only a later click on the box proposes 3000 or 3001.
 				if (string.IsNullOrEmpty(l_Encrypted))
 				{
 					UseEncrypted.Checked = false;
@@ -419,6 +417,7 @@ namespace DalvaNix
 				EncryptionPassword.Visible = false;
 				IPAddressLabel.Text = "IP Address";
 			}
+			Port.Text = l_ServerData.LookupPortByDeviceID(DeviceIDExternal);
 			
 		}
 		
