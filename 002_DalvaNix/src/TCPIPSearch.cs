@@ -581,10 +581,9 @@ namespace DalvaNix
                     {
                         col[0] = e.Address.ToString(); // IP
                         // Each byte becomes two hex characters, so characters 48 to 59 are reply
-                        // bytes 24 to 29. The fourth and fifth MAC parts are taken from characters
-                        // 56 and 54, in that order. A reply shorter than 30 bytes throws here and
-                        // is not listed.
-                        col[1] = sb.ToString().Substring(48, 2) + "-" + sb.ToString().Substring(50, 2) + "-" + sb.ToString().Substring(52, 2) + "-" + sb.ToString().Substring(56, 2) + "-" + sb.ToString().Substring(54, 2) + "-" + sb.ToString().Substring(58, 2); // MAC
+                        // bytes 24 to 29, the MAC in order. A reply shorter than 30 bytes throws
+                        // here and is not listed.
+                        col[1] = sb.ToString().Substring(48, 2) + "-" + sb.ToString().Substring(50, 2) + "-" + sb.ToString().Substring(52, 2) + "-" + sb.ToString().Substring(54, 2) + "-" + sb.ToString().Substring(56, 2) + "-" + sb.ToString().Substring(58, 2); // MAC
                         col[2] = "LTRX"; // Lantronix xPort
                         col[3] = "";
                         Post();
