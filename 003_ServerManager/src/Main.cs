@@ -210,6 +210,8 @@ namespace Server_Manager
 			}
 			catch (Exception)
 			{
+				// The failure reaches the caller, so no success message follows it.
+				throw;
 			}
 		}
 
@@ -544,10 +546,12 @@ namespace Server_Manager
 				}
 				//... this method allows calling thread to sleep until service
 				//reaches the status or until the time-out expires ...
+				// A service that cannot reach its database takes about 15 seconds to stop.
+				var timeout = TimeSpan.FromSeconds(30);
 				ctrl.Stop();
-				ctrl.WaitForStatus(ServiceControllerStatus.Stopped);
+				ctrl.WaitForStatus(ServiceControllerStatus.Stopped, timeout);
 				ctrl.Start();
-				ctrl.WaitForStatus(ServiceControllerStatus.Running);
+				ctrl.WaitForStatus(ServiceControllerStatus.Running, timeout);
 
 				MessageBox.Show("The Melveza Server has been restarted.","Server Control");
 			}
@@ -780,10 +784,12 @@ namespace Server_Manager
 				}
 				//... this method allows calling thread to sleep until service
 				//reaches the status or until the time-out expires ...
+				// A service that cannot reach its database takes about 15 seconds to stop.
+				var timeout = TimeSpan.FromSeconds(30);
 				ctrl.Stop();
-				ctrl.WaitForStatus(ServiceControllerStatus.Stopped);
+				ctrl.WaitForStatus(ServiceControllerStatus.Stopped, timeout);
 				ctrl.Start();
-				ctrl.WaitForStatus(ServiceControllerStatus.Running);
+				ctrl.WaitForStatus(ServiceControllerStatus.Running, timeout);
 
 				MessageBox.Show("The Melveza Server has been restarted.","Server Control");
 			}
@@ -1095,6 +1101,8 @@ namespace Server_Manager
 				}
 				catch
 				{
+					// Without the copy the old column still holds the only passwords, so it is not dropped.
+					return;
 				}
 
 				try

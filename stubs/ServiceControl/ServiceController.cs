@@ -69,12 +69,6 @@ namespace Server_Manager
                 kill.WaitForExit();
         }
 
-        public void WaitForStatus(ServiceControllerStatus desiredStatus)
-        {
-            while (Status != desiredStatus)
-                Thread.Sleep(250);
-        }
-
         public void WaitForStatus(ServiceControllerStatus desiredStatus, TimeSpan timeout)
         {
             DateTime end = DateTime.UtcNow + timeout;
