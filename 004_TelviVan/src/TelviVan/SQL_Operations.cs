@@ -8,7 +8,7 @@ using System.Diagnostics;
 namespace TelviVan
 {
     /// <summary>
-    /// Installs SQL Server and its tools, then builds the access-control database. Every method
+    /// Installs SQL Server and its tools, then builds the access-control database. Each step
     /// reports failures itself (message box or console) instead of throwing, so a caller cannot
     /// tell from the call alone whether a step succeeded.
     /// </summary>
@@ -193,8 +193,8 @@ namespace TelviVan
 
         /// <summary>
         /// Writes the connection string under HKLM in the 64-bit view, so a 32-bit process writes
-        /// to the same key a 64-bit server reads. This needs administrator rights; any failure is
-        /// swallowed, leaving no value and no error.
+        /// to the same key a 64-bit server reads. This needs administrator rights; a failure goes to
+        /// the caller.
         /// </summary>
         public static void WriteConnectionStringToRegistry(string ConnectionString)
         {
@@ -216,7 +216,8 @@ namespace TelviVan
             }
             catch (Exception)
             {
-
+                // CreateDatabase reports the failure in place of its success message.
+                throw;
             }
         }
     }
