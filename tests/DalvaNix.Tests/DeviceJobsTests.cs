@@ -295,8 +295,6 @@ namespace DalvaNix.Tests
             {
                 Assert.Equal("127.0.0.1", Field<TextBox>(dialog, "IPName").Text);
                 Field<TextBox>(dialog, "DeviceName").Text = "Lobby " + port;
-                if (type == "150")
-                    Field<TextBox>(dialog, "_Port").Text = port;   // the MelvezaOne port follows the encryption box
                 Click(dialog, "OKButton_Click");
             });
             Assert.Equal("Lobby " + port, f.Value("SELECT DeviceName FROM Devices WHERE DeviceID = @p0", int.Parse(d.ID)));
@@ -421,6 +419,25 @@ namespace DalvaNix.Tests
             Click(main, "ToolBar1_ButtonClick", DialogResult.Yes, new ToolBarButtonClickEventArgs(bar.Buttons.Cast<ToolBarButton>().Single(t => (string)t.Tag == "sync")));
             Assert.True(WaitFor(() => a.Controller.ReceivedSoFar().Count(c => c == "F200") > swaps, 30));
             Assert.Equal("Ready.", f.Value("SELECT Value FROM DatabaseParameters WHERE Parameter = 'ClientStatus'"));
+        }
+
+        // Device search: a serial server's reply (its MAC in bytes 24 to 29) is listed with the MAC in order.
+        [Fact]
+        public void DeviceSearchListsASerialServersReplyWithItsMac()
+        {
+            using (TCPIPSearch search = new TCPIPSearch())
+            {
+                _ = search.Handle;
+                typeof(TCPIPSearch).GetMethod("LantronixListener", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(search, null);
+                byte[] reply = new byte[30];
+                new byte[] { 0x00, 0x20, 0x4A, 0x01, 0x02, 0x03 }.CopyTo(reply, 24);
+                using (UdpClient device = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
+                    device.Send(reply, reply.Length, new IPEndPoint(IPAddress.Loopback, 30718));
+                ListView found = Field<ListView>(search, "FoundDevices");
+                Assert.True(WaitFor(() => { Application.DoEvents(); return found.Items.Count > 0; }));
+                Field<UdpClient>(search, "u_LX").Dispose();
+                Assert.Equal("00-20-4A-01-02-03", found.Items[0].SubItems[1].Text);
+            }
         }
 
         [Fact]

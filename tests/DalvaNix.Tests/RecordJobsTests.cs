@@ -131,18 +131,19 @@ namespace DalvaNix.Tests
             Tool(form, 1);
             Text(form, "FirstName", "Ray");
             Text(form, "LastNameTextBox", "Ortiz");
-            Text(form, "Address1Text", "1 Main St");
+            Text(form, "Address1Text", "1 Main St | Unit 4");
             Text(form, "Phone1Text", "555-0100");
             Text(form, "CompanyText", "Acme");
             Text(form, "Data1Text", "Blue");
             Assert.Empty(Tool(form, 4));
             DataRow ray = Table("SELECT * FROM Cardholders WHERE LastName = 'Ortiz'").Rows[0];
-            Assert.Equal(new[] { "Ray", "1 Main St", "555-0100", "Acme", "Blue" }, new[] { "FirstName", "Address1", "Phone1", "Company", "Data1" }.Select(c => ray[c].ToString().Trim()));
+            Assert.Equal(new[] { "Ray", "1 Main St | Unit 4", "555-0100", "Acme", "Blue" }, new[] { "FirstName", "Address1", "Phone1", "Company", "Data1" }.Select(c => ray[c].ToString().Trim()));
             Assert.Equal("Ortiz, Ray", Field<ComboBox>(form, "_LastNameBox").Text);
 
             // Edit: an administrator with a login and password, who can then log in.
             Tool(form, 0);
             Text(form, "CityText", "Springfield");
+            Text(form, "NotesText", "Keys 3|4, 100%");
             Field<CheckBox>(form, "_AdminCheck").Checked = true;
             Text(form, "AdminLogin", "ray");
             Text(form, "_AdminPassword", "secret1");
@@ -150,6 +151,7 @@ namespace DalvaNix.Tests
             Field<PictureBox>(form, "PictureBox1").Image = new System.Drawing.Bitmap(4, 4);
             Assert.Empty(Tool(form, 4));
             Assert.Equal("Springfield", Value("SELECT City FROM Cardholders WHERE LastName = 'Ortiz'"));
+            Assert.Equal("Keys 3|4, 100%", Value("SELECT Notes FROM Cardholders WHERE LastName = 'Ortiz'"));
             Assert.Equal("True", new ServerDataAccess().LookupEncryptedLogin("ray", "secret1"));
 
             // Browse back and forth, refresh.

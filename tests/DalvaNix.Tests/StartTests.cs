@@ -122,6 +122,19 @@ namespace DalvaNix.Tests
         }
 
         [Fact]
+        public void DatabaseConnectionDialogKeepsTheTypedServerName()
+        {
+            using (DatabaseConnectionForm form = new DatabaseConnectionForm())
+            {
+                Field<TextBox>(form, "txtServerName").Text = "SERVER3";
+                Click(form, "OKButton_Click");
+            }
+            Global.ServerLocation = "";
+            ParameterHandler.LoadDefaultValues();
+            Assert.Equal("SERVER3", Global.ServerLocation);
+        }
+
+        [Fact]
         public void AdminLogsInAndIsLogged()
         {
             using (WireServer server = new WireServer(r => Server(r, Client)))
@@ -150,6 +163,7 @@ namespace DalvaNix.Tests
             using (WireServer server = new WireServer(r => Server(r, "99.99.0.0")))
             {
                 Assert.Contains("not compatible", LogIn(server, "password").Single());
+                Assert.False(Global.LoginValid);
                 Assert.DoesNotContain(server.Requests, r => r.StartsWith("504|"));
             }
         }

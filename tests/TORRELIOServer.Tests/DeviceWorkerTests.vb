@@ -213,7 +213,7 @@ Public Class DeviceWorkerTests
     End Sub
 
     <Fact>
-    Public Sub FirstPersonInHoldsTheUnlockScheduleUntilAGrant()
+    Public Sub FirstPersonInHoldsTheUnlockScheduleUntilAGrantAndItsEndReleasesTheDoor()
         Dim d = F.Connect("100")
         F.Send("104|" & d.ID & "||SUCCESS|HIGH|225|First person in feature enabled.|door|OK")
         Assert.True(WaitFor(Function() F.Logged(0, "Location", d.Name & "-0")))
@@ -223,7 +223,29 @@ Public Class DeviceWorkerTests
         Assert.Equal(DoorMode.Normal, d.Controller.Doors(0).Mode)
         F.Controllers.PresentCard(d.Port, 0, "7301")
         Assert.True(WaitFor(Function() d.Controller.Doors(0).Mode = DoorMode.Passage AndAlso F.Logged(440, "DoorName", d.Name & "-0")))
+        ' Set to normal during the period, the door still leaves the schedule when it ends: the next grant unlocks.
+        F.Send("128")
+        Assert.True(WaitFor(Function() d.Controller.Doors(0).Mode = DoorMode.Normal))
+        F.Execute("DELETE FROM UnlockSchedules WHERE DoorID = @p0", d.Doors(0))
+        Threading.Thread.Sleep(2500)
+        F.Controllers.PresentCard(d.Port, 0, "7301")
+        Assert.True(WaitFor(Function() F.Rows("SELECT * FROM History WHERE ActionID = 400").Count(Function(r) Convert.ToString(r("CardID")).Trim = "7301") = 2))
         F.Retire(d)
+    End Sub
+
+    <Fact>
+    Public Sub PicoAndJGivenAHostNameLetTheDeviceGoAndConnectOnceItIsAnAddress()
+        For Each type As String In {"100", "110"}
+            Dim c = F.Controllers.Add(type)
+            Dim d = F.AddDevice(type, c.Port)
+            d.Controller = c
+            F.Execute("UPDATE Networks SET IP = 'localhost' WHERE Name = @p0", d.Name)
+            F.Send("102|" & d.ID & "|||HIGH")
+            Threading.Thread.Sleep(1000)
+            F.Execute("UPDATE Networks SET IP = '127.0.0.1' WHERE Name = @p0", d.Name)
+            Assert.True(WaitFor(Function() F.Send("102|" & d.ID & "|||HIGH") = "" AndAlso F.Send("133|" & d.ID) = "TRUE"), type)
+            F.Retire(d)
+        Next
     End Sub
 
     <Fact>
